@@ -1,0 +1,63 @@
+Module MapSetup
+    Public _mapWriter As MapFileWriter
+    Public _mapGenerator As MapGenerator
+    Public MapIndex As Integer
+
+    Public IsMapReady As Boolean
+    Public CurrentAction As MapAction
+    Public CurrentMapName As String
+    Public _isGenerating As Boolean	'checks if a script needs to be generated before launching w3x
+
+    Private _wavesPerMinute As Integer
+    Private _getUnitCount As Integer
+    Private _seed As Integer
+    Private _campaignName As String
+
+    ''' <summary>
+    ''' Path generates a level at once and shows it in the preview. Script only stores its arguments
+    ''' and locks the group for a later RunMapGeneration.
+    ''' </summary>
+    Public Sub BeginMapAction(ByVal seed As Long, ByVal action As MapAction, ByVal wavesPerMinute As Integer, ByVal getUnitCount As Boolean, ByVal campaign As String)
+        If action = MapAction.Path Then	 'path
+            Dim group As SlotGroup = AppState.ys.gc.axf(AppState.ys.awa)
+            group.SetLocked(False)
+            _mapWriter = New MapFileWriter
+            _mapWriter.SetLevelOption(wavesPerMinute)	'waves per minute
+            _mapWriter.SetFlagOption(getUnitCount) 'getunitcount
+            _mapWriter.Generate(seed) 'seed 
+            _mapWriter.FillLevelBuffer()
+            _mapWriter.WriteHeader(wavesPerMinute)
+            _mapWriter.ReadLevelFromGame()
+
+        ElseIf action = MapAction.Script Then	'script
+            Dim group As SlotGroup = AppState.ys.gc.axf(AppState.ys.awa)
+            group.SetLocked(True)
+            group.SetTooltip(campaign)
+            _mapGenerator = New MapGenerator
+            _isGenerating = True
+            _wavesPerMinute = wavesPerMinute	'waves per minute
+            ' CInt(True) is -1 in VB, so this holds -1 or 0.
+            _getUnitCount = CInt(getUnitCount)	'getunitcount
+            _campaignName = campaign	'campaign name
+            ' Throws OverflowException for seeds outside the Integer range.
+            _seed = CInt(seed)	'seed 
+            AppState.ys.gk(campaign)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Uses the values stored by the last Script action. Without one, _mapGenerator is Nothing.
+    ''' </summary>
+    Public Sub RunMapGeneration()
+        _mapGenerator.GenerateMap(AppState.xv.ayv & AppState.xv.ayx(_campaignName), CByte(_wavesPerMinute), _seed)
+        _mapGenerator.FetchMapFiles()
+        _mapGenerator.LoadMapIntoGame()
+        _isGenerating = False
+    End Sub
+
+    Public Enum MapAction
+        Path = 10
+        Script = 20
+    End Enum
+
+End Module

@@ -1,0 +1,69 @@
+''' <summary>
+''' Installed map packs, one entry per base name. Add ignores a name that Find already matches.
+''' </summary>
+Public NotInheritable Class MappackCollection
+
+    Private myFiles() As MappackRecord
+    Public _entries As System.Collections.ArrayList
+
+#Region "Structures"
+    Public Structure MappackRecord
+        Public Key As String
+        Public Title As String
+        Public Source As String
+        Public Target As String
+
+    End Structure
+#End Region
+
+
+    Public Sub New()
+        _entries = New System.Collections.ArrayList
+
+    End Sub
+
+    Public Sub Clear()
+        _entries.Clear()
+    End Sub
+
+    Private Function Find(ByVal Filename As String) As MappackEntry
+        Dim ValidateItm As MappackEntry
+        Dim f As MappackEntry
+
+        ' Only the argument is lowered, so a stored base name must already be lower case to match.
+        Filename = Strings.LCase(Filename)
+
+        For Each ValidateItm In _entries
+            If ValidateItm.BaseName() = Filename Then
+                f = ValidateItm
+                Exit For
+
+            End If
+        Next
+
+        If f Is Nothing Then Return Nothing
+
+        Return f
+    End Function
+
+    Public Sub Add(ByRef ValidateItm As MappackEntry)
+        If Find( _
+                           ValidateItm.BaseName()) Is Nothing Then
+            _entries.Add(ValidateItm)
+        End If
+    End Sub
+
+    Public Sub FillList(ByRef ValidateItm As Windows.Forms.ListBox)
+        Dim item As MappackEntry
+
+        ' The list box is cleared first, so it ends with exactly the entries in insertion order.
+        ValidateItm.Items.Clear()
+
+        For Each item In _entries
+            ValidateItm.Items.Add(item.BaseName())
+        Next
+
+
+    End Sub
+
+End Class

@@ -1,0 +1,238 @@
+Imports System.IO
+
+''' <summary>
+''' Gets the server's pack list and shows the packs not yet installed. Downloads either a queue of
+''' packs or a single pack, extracting each one afterwards.
+''' </summary>
+Public NotInheritable Class MappackDownloadController
+
+#Region "Class Members"
+
+    Private WithEvents _downloader As AsyncDownloader
+    Private WithEvents M_MapDownloader As AsyncDownloader
+    Private WithEvents mMappackDL As FileDownloader
+    Private WithEvents S_MappackDL As FileDownloader
+
+    Private _active As Boolean
+    Private _logger As Logger
+    Private _installedPacks As MappackCollection
+    Private _worker As System.Threading.Thread
+    Private _packCount As Integer
+    ''' <summary>
+    ''' Used from index 1 to _queueCount; index 0 stays empty.
+    ''' </summary>
+    Private _queue() As String
+    Private _queueCount As Integer
+    Private _queueIndex As Integer
+    ''' <summary>
+    ''' Filled in the same order as the list box in ParseList, so a list box position is also an
+    ''' index here.
+    ''' </summary>
+    Private _items() As DownloadItem
+
+#End Region
+
+#Region "Structures"
+    Private Structure DownloadItem
+        Public Label As String
+        Public Name As String
+        Public Key As String
+        Public Url As String
+    End Structure
+#End Region
+
+    Public Sub New()
+        _logger = New Logger
+        Initialize()
+    End Sub
+
+    Public Function IsActive() As Boolean
+        Return _active
+    End Function
+
+    Public Sub SetActive(ByVal value As Boolean)
+        _active = value
+    End Sub
+
+    Public Sub Initialize()
+        ' Each Initialize makes a new list downloader and rereads the installed packs, so
+        ' ParseList compares against the current set.
+        _downloader = New AsyncDownloader(StringTable.zj(98196074), AsyncDownloader.DownloadMode.Stream)
+        _installedPacks = AppState.xu.GetManifest()
+    End Sub
+
+    ' Description: Starts the download of the next queued map pack
+    Public Sub DownloadNext()
+        ' The index moves before the read, so the first call after queuing takes _queue(1).
+        _queueIndex += 1
+        mMappackDL = New FileDownloader()
+        If _queue(_queueIndex) IsNot Nothing Then
+            mMappackDL._sourceUrl = StringTable.zj(98196386) & _queue(_queueIndex)
+            AppGlobals.avv().azv().__n34e2fda3f107f959826e8f10().Text = StringTable.zj(98196365) & _queue(_queueIndex)
+            AppGlobals.avv().azv().__nfcd6387bebde7efc7e64555c().Value = 0
+            ' Every pack goes to the same temporary path, so each must be extracted and deleted
+            ' before the next download starts.
+            mMappackDL._destinationPath = AppState.yh & StringTable.zj(98196449)
+            mMappackDL.DownloadWithProgress()
+        End If
+    End Sub
+
+    ' Description: Downloads the map pack with the given key on its own
+    Public Sub DownloadSingle(ByVal key As String)
+        Dim i As Integer
+
+        For i = 0 To _packCount
+            If _items(i).Key = key Then
+                _queueIndex = 1
+                _queueCount = 1
+                S_MappackDL = New FileDownloader()
+                S_MappackDL._sourceUrl = StringTable.zj(98196386) & _items(i).Name
+                S_MappackDL._destinationPath = AppState.yh & StringTable.zj(98196449)
+                S_MappackDL.DownloadWithProgress()
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Private Sub SetQueueMaximum(ByVal e As Long) Handles mMappackDL.TotalSize
+        ' CInt throws an OverflowException for sizes above 2,147,483,647 bytes.
+        AppGlobals.avv().azv().__nfcd6387bebde7efc7e64555c().Maximum = CInt(e)
+    End Sub
+
+    Private Sub SetQueueProgress(ByVal e As Long) Handles mMappackDL.Progress
+        AppGlobals.avv().azv().__nfcd6387bebde7efc7e64555c().Value = CInt(e)
+        ' Lets the form repaint the progress bar between updates.
+        Application.DoEvents()
+    End Sub
+
+    Private Sub SetSingleMaximum(ByVal e As Long) Handles S_MappackDL.TotalSize
+        AppGlobals.avv().azu().__nd3d2beca7d6585eb9496cf25().Max = CInt(e)
+    End Sub
+
+    Private Sub SetSingleProgress(ByVal e As Long) Handles S_MappackDL.Progress
+        AppGlobals.avv().azu().__nd3d2beca7d6585eb9496cf25().Value = CInt(e)
+        Application.DoEvents()
+    End Sub
+
+    Private Sub OnSingleCompleted() Handles S_MappackDL.Completed
+        ' Extract first, then delete the temporary file that the next download will reuse.
+        ExtractPack(AppState.yh & StringTable.zj(98196449))
+        If File.Exists(AppState.yh & StringTable.zj(98196449)) Then
+            Kill(AppState.yh & StringTable.zj(98196449))
+        End If
+
+        AppGlobals.avv().azu().fader.za(Fader.FadeState.FadeIn, False)
+        AppGlobals.avv().azu().__na5829bb775ede116d95aa50a().Enabled = True
+        AppGlobals.avv().azu().__n13ef03e4e4678376dcff5564().Enabled = True
+
+        Dim group As SlotGroup
+
+        ' Refresh the installed map packs
+        AppState.xu.SyncFiles(AppGlobals.avv().azt().ProgressBar1)
+        AppGlobals.avv().azt().GetFileListBox.Items.Clear()
+        AppState.xu.GetManifest().FillList(AppGlobals.avv().azt().GetFileListBox)
+        AppGlobals.avv().azp().GetMapListBox.Items.Clear()
+        AppState.xu.GetManifest().FillList(AppGlobals.avv().azp().GetMapListBox)
+        ' Rebuilds the list downloader and the installed set after the lists are refreshed.
+        Initialize()
+
+        group = AppState.ys().gc().axf(AppState.ys().awa())
+        AppState.ys().gl(group.GetCaption())
+    End Sub
+
+    Private Sub OnQueueCompleted() Handles mMappackDL.Completed
+        ExtractPack(AppState.yh & StringTable.zj(98196449))
+        Kill(AppState.yh & StringTable.zj(98196449))
+
+        ' Downloads run one at a time, each started from the previous Completed. Example: with
+        ' three packs queued, the third completion leaves _queueIndex at 3 and ends the chain.
+        If _queueIndex < _queueCount Then
+            DownloadNext()
+        Else
+            If File.Exists(AppState.yh & StringTable.zj(98196449)) Then
+                Kill(AppState.yh & StringTable.zj(98196449))
+            End If
+
+            ' Resets the index and count so the next queue starts at 1 again.
+            ClearQueue()
+
+            AppGlobals.avv().azv().__n34e2fda3f107f959826e8f10().Text = StringTable.zj(98196466)
+            AppGlobals.avv().azv().__ne3ee384f3218d027b9307fb1().Enabled = True
+            AppGlobals.avv().azv().__nb591f21f070facf15354e9ff().Enabled = True
+            AppGlobals.avv().azv().__n721affe74c687982447c5018().Enabled = True
+            AppGlobals.avv().azv().__n6a8cacddb6406bd2c06792ac().Enabled = True
+
+            ' Refresh the installed map packs
+            AppState.xu.SyncFiles(AppGlobals.avv().azt().ProgressBar1)
+            AppGlobals.avv().azt().GetFileListBox.Items.Clear()
+            AppState.xu.GetManifest().FillList(AppGlobals.avv().azt().GetFileListBox)
+            AppGlobals.avv().azp().GetMapListBox.Items.Clear()
+            AppState.xu.GetManifest().FillList(AppGlobals.avv().azp().GetMapListBox)
+            Initialize()
+        End If
+    End Sub
+
+    Private Sub ExtractPack(ByVal path As String)
+        _logger.lo(path, AppState.yh)
+    End Sub
+
+    Public Sub ClearQueue()
+        If _queue IsNot Nothing Then
+            _queue = Nothing
+            _queueIndex = 0
+            _queueCount = 0
+        End If
+    End Sub
+
+    Public Sub QueueMappack(ByVal index As Integer)
+        ' The count is raised first, so the first queued pack lands at index 1.
+        _queueCount += 1
+        ReDim Preserve _queue(_queueCount)
+        _queue(_queueCount) = _items(index).Name
+    End Sub
+
+    ' Description: Reads the server's list of map packs and lists those
+    ' that are not installed yet
+    Public Sub ParseList(ByRef e As Stream) Handles _downloader.StreamDownloaded
+        Dim reader As TokenReader
+        Dim packs As New MappackCollection
+        Dim listReader As New StreamReader(e)
+
+        ' Records are four tokens in order: label, name, key, URL. Reading stops at the end-marker
+        ' token.
+        reader = New TokenReader(listReader.ReadToEnd(), StringTable.zj(98196426))
+
+        Do While reader.HasMore() AndAlso reader.Current() <> StringTable.zj(98196439)
+            Dim index As Integer = _packCount
+            Dim key, url, name As String
+            Dim label As String = reader.Next()
+            name = reader.Next()
+            key = reader.Next()
+            url = reader.Next()
+
+            ' The slot is made before the installed check. A skipped pack leaves it to be
+            ' overwritten by the next one, because _packCount does not move.
+            ReDim Preserve _items(index)
+
+            For Each entry As MappackEntry In _installedPacks._entries
+                Dim content As String
+                content = entry.LoadContent(False)
+                ' A pack counts as installed when its key equals the content read from an
+                ' installed entry.
+                If content = key Then
+                    Continue Do
+                End If
+            Next
+
+            _items(index).Label = label
+            _items(index).Name = name
+            _items(index).Key = key
+            _items(index).Url = url
+            ' The label is added in the same step that _packCount grows, keeping the list box
+            ' position and the _items index equal.
+            AppGlobals.avv().azv().__ne3ee384f3218d027b9307fb1().Items.Add(label)
+            _packCount += 1
+        Loop
+    End Sub
+
+End Class

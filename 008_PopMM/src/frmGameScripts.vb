@@ -1,0 +1,29 @@
+Public Class frmGameScripts
+    Private sScriptSelected As String
+    Private Sub sScript_Approve(ByVal sender As Object, ByVal e As EventArgs) Handles ApproveButton.Click
+        Dim strArg As String = sScriptSelected
+        MapSetup.CurrentMapName = strArg
+        ' MapSetup is set first and the request reads it back, so the server and local setup get
+        ' the same name.
+        AppState.getInstance.SendTableFlags(ServerConnection.TableOption.RedirectToGame0v1, True, True, MapSetup.CurrentMapName)
+        ' Hidden, not closed, so the last choice is kept for the next showing.
+        Visible = False
+    End Sub
+
+    Private Sub sScripts_SelectedItem(ByVal sender As Object, ByVal e As EventArgs) Handles lstInstalledScripts.SelectedIndexChanged
+        If lstInstalledScripts.ToString IsNot Nothing Then
+            Dim elem As ScriptInfo
+            ' There is no Exit For, so when display names repeat, the last match in sInfo sets the
+            ' program name.
+            For Each elem In AppState.gameData.clientScripts.sInfo
+                If elem.ScriptName = lstInstalledScripts.SelectedItem.ToString Then
+                    sScriptSelected = elem.exeName(False)
+                End If
+            Next
+        End If
+    End Sub
+
+    Private Sub sScript_Cancel(ByVal sender As Object, ByVal e As EventArgs) Handles CancelButton.Click
+        Visible = False
+    End Sub
+End Class

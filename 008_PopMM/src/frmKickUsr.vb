@@ -1,0 +1,27 @@
+Public Class frmKickUsr
+    Public nUserName As String
+    Public nUserID As Integer
+    Private Sub KU_Kick(ByVal sender As Object, ByVal e As EventArgs) Handles KickButton.Click
+        Dim nTime As Long
+        ' With a non-numeric time nothing is sent and the form stays open.
+        If IsNumeric(TimeTextBox.Text) Then
+            ' Val returns a Double and storing it in a Long rounds it, so "12.5" gives 12.
+            nTime = Val(TimeTextBox.Text)
+            AppState.getInstance.SendTableMessage(nUserID, nTime, ReasonTextBox.Text, nUserName)
+            Visible = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Set nUserName before showing, since the title is only rebuilt when the form becomes visible.
+    ''' </summary>
+    Private Sub KU_Show(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        If Visible = True Then
+            KickGroup.Text = "Kick: " & nUserName
+        End If
+    End Sub
+
+    Private Sub KU_Cancel(ByVal sender As Object, ByVal e As EventArgs) Handles CancelButton.Click
+        Visible = False
+    End Sub
+End Class

@@ -1,0 +1,57 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents scriptRefreshButton As MMControls.MMButton
+    Friend WithEvents skinList As System.Windows.Forms.ListBox
+    Friend WithEvents tickBlue As System.Windows.Forms.TrackBar
+    Friend WithEvents tickGreen As System.Windows.Forms.TrackBar
+    Friend WithEvents tickRed As System.Windows.Forms.TrackBar
+    Friend WithEvents colorList As System.Windows.Forms.ListBox
+    Friend WithEvents colorChangeLabel As System.Windows.Forms.Label
+    Friend WithEvents setColorButton As MMControls.MMButton
+    Friend WithEvents tedEngineRadio As MMControls.MMRadiobutton
+    Friend WithEvents madManEngineRadio As MMControls.MMRadiobutton
+    Friend WithEvents mapSymmetricalCheck As MMControls.MMCheckBox
+    Friend WithEvents fixTexturesCheck As MMControls.MMCheckBox
+    Friend WithEvents customResCheck As MMControls.MMCheckBox
+    Friend WithEvents lowerCaseCheck As MMControls.MMCheckBox
+    Friend WithEvents filterChatCheck As MMControls.MMCheckBox
+    Friend WithEvents fadeInOutCheck As MMControls.MMCheckBox
+    Friend WithEvents softwareRadio As MMControls.MMRadiobutton
+    Friend WithEvents hardwareRadio As MMControls.MMRadiobutton
+    Friend WithEvents modePicture As System.Windows.Forms.PictureBox
+    Friend WithEvents kickUserMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents settingsGroup9 As MMControls.MMGroupBox
+    Friend WithEvents previewBlue As System.Windows.Forms.PictureBox
+    Friend WithEvents previewRed As System.Windows.Forms.PictureBox
+    Friend WithEvents previewYellow As System.Windows.Forms.PictureBox
+    Friend WithEvents previewGreen As System.Windows.Forms.PictureBox
+    Friend WithEvents blockUserMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents userInfoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents optionsMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents resizePicture As System.Windows.Forms.PictureBox
+    Friend WithEvents skinRefreshButton As MMControls.MMButton
+    Friend WithEvents displaySmileysCheck As MMControls.MMCheckBox
+    Friend WithEvents smileyImages As System.Windows.Forms.ImageList
+    Friend WithEvents settingsGroup10 As MMControls.MMGroupBox
+    Friend WithEvents colorBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents colorBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents colorBox8 As System.Windows.Forms.PictureBox
+    Friend WithEvents colorBox7 As System.Windows.Forms.PictureBox
+    Friend WithEvents colorBox6 As System.Windows.Forms.PictureBox
+    Friend WithEvents colorBox5 As System.Windows.Forms.PictureBox
+    Friend WithEvents colorBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents colorBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents trackBar2 As System.Windows.Forms.TrackBar
+    Friend WithEvents trackBar1 As System.Windows.Forms.TrackBar
+    Friend WithEvents pictureBox11 As System.Windows.Forms.PictureBox
+    Friend WithEvents valueBox3 As System.Windows.Forms.TextBox
+    Friend WithEvents valueBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents valueBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents trackBar3 As System.Windows.Forms.TrackBar
+    Friend WithEvents pictureBox12 As System.Windows.Forms.PictureBox
+    Friend WithEvents pictureBox15 As System.Windows.Forms.PictureBox
+    Friend WithEvents pictureBox14 As System.Windows.Forms.PictureBox
+    Friend WithEvents pictureBox13 As System.Windows.Forms.PictureBox
+    Friend WithEvents extraButton4 As MMControls.MMButton
+End Class

@@ -1,0 +1,594 @@
+Imports AppState
+
+Partial Public Class frmMain
+    Inherits Form
+
+
+#Region "Form sizes and stuff for it"
+
+#End Region
+
+    Sub resizeControls()
+        log.Track("frmMain-ResizeControls")
+
+
+        Dim hasGame As Boolean = False
+
+        If trd IsNot Nothing Then
+
+            If trd.getGameNumber <> -1 Then
+
+                If Not trd.GameIsCustom Then
+                    hasGame = True
+                Else
+                    hasGame = False
+                End If
+            End If
+        End If
+
+        ' A minimized form's Width and Height no longer describe the restored window, so laying
+        ' out against them would squeeze every control. The hasGame check above still runs first
+        ' but changes nothing.
+        If Me.WindowState = FormWindowState.Minimized Then Exit Sub
+
+        GetMainTabControl.SetBounds(5, TITLEBAR_HEIGHT, Me.Width - RIGHT_MARGIN, Me.Height - BOTTOM_MARGIN)
+
+        'left pane (top-left)
+        GetOptionsGroup.Height = GetMainTabControl.Height / 2 - 10
+        GetOptionsGroup.Top = 5
+        GetOptionsGroup.Left = 5
+
+        'left pane (bottom-left)
+        GroupBox2.Top = GetMainTabControl.Height / 2
+        GroupBox2.Height = (GetMainTabControl.Height / 2) - 90
+        GroupBox2.Left = GetOptionsGroup.Left
+
+        MapPreviewer1.Left = GroupBox2.Right + 5
+        MapPreviewer1.Width = GetMainTabControl.Width - GroupBox2.Width - 10
+        MapPreviewer1.Height = GetMainTabControl.Height - 10
+
+        pnlRooms.Top = GroupBox2.Bottom + 10
+
+        Button5.Top = GetBrowseButton.Top
+
+        ' GetNavigationTree.Width is only recalculated further down, from the space left over.
+        ' Here, and when GetInfoText.Width is set, the width from the previous pass or the
+        ' designer is used, so the three columns settle over repeated resizes.
+        GetSecondaryTree.Width = GetNavigationTree.Width
+        GetItemList.Width = GetNavigationTree.Width
+
+        GetSecondaryTree.Left = 5
+        GetSecondaryTree.Top = 5 + GetPageTabControl.Height + 5
+
+        ' This leaves room below the tree for the join button row, which is as tall as the search
+        ' box. For example, with a tab height of 600, a top of 30 and a search box of 20, the
+        ' height is 600 - 30 - 30 - 20 - 5 = 515.
+        GetSecondaryTree.Height = GetMainTabControl.Height - GetSecondaryTree.Top - BOTTOM_MARGIN2 - GetSearchBox.Height - 5
+
+        '------
+        cmdJoin.Left = GetSecondaryTree.Left
+        cmdJoin.Top = GetSecondaryTree.Top + GetSecondaryTree.Height + 5
+
+        cmdJoin.Width = GetSecondaryTree.Width
+        cmdJoin.Height = GetSearchBox.Height
+        GetSecondButton3.Left = cmdJoin.Left
+        GetSecondButton3.Top = cmdJoin.Top
+
+        GetSecondButton3.Height = cmdJoin.Height
+
+        ' The two buttons share cmdJoin's width, with a 5 px gap. For example, a width of 200
+        ' gives 95 each, and the second starts 100 px right.
+        GetSecondButton3.Width = (cmdJoin.Width / 2) - 5
+        GetFirstButton.Left = GetSecondButton3.Left + GetSecondButton3.Width + 5
+        GetFirstButton.Top = GetSecondButton3.Top
+        GetFirstButton.Width = GetSecondButton3.Width
+        GetFirstButton.Height = GetSecondButton3.Height
+        '-------
+
+        GetSubtitleLabel.Left = GetSecondaryTree.Left
+        GetSubtitleLabel.Top = GetSecondaryTree.Top - (GetSubtitleLabel.Height) - 5
+        Dim Tmp As Integer
+        Tmp = GetSecondaryTree.Height
+
+        'Middle one-third
+        GetInfoText.Left = GetSecondaryTree.Left + GetSecondaryTree.Width + 5
+        GetInfoText.Width = GetMainTabControl.Width - GetInfoText.Left - RIGHT_MARGIN - GetNavigationTree.Width - 5
+        GetPageTabControl.Left = GetSecondaryTree.Left + GetSecondaryTree.Width + 5
+        GetPageTabControl.Width = GetInfoText.Width - GetFourthButton3.Width - 5
+
+        GetSecondaryTabControl.Visible = hasGame
+        If hasGame Then
+            GetSecondaryTabControl.Left = GetSecondaryTree.Left + GetSecondaryTree.Width + 5
+            GetSecondaryTabControl.Top = 5
+            GetSecondaryTabControl.Width = GetMainTabControl.Width - GetInfoText.Left - RIGHT_MARGIN - GetNavigationTree.Width - 5
+
+            GetProgressBar.Left = lblLoginInfo.Left
+        End If
+
+        'adjust tab top based on whether game is there or not
+        'defautly set to 5
+        GetPageTabControl.Top = IIf(hasGame, GetSecondaryTabControl.Top + GetSecondaryTabControl.Height + 5, 5)
+        GetInfoText.Top = GetPageTabControl.Top + GetPageTabControl.Height + 5
+        ' The info text fills from below the room tabs down to the secondary tree's bottom edge,
+        ' so the middle and left columns end level.
+        GetInfoText.Height = (GetSecondaryTree.Height + GetSecondaryTree.Top) - (GetPageTabControl.Top + GetPageTabControl.Height + 5)
+
+        GetFourthButton3.Left = GetPageTabControl.Left + GetPageTabControl.Width + 5
+        GetFourthButton3.Top = GetPageTabControl.Top
+        GetFourthButton3.Height = GetPageTabControl.Height
+
+        ' This right-aligns the settings group 10 px inside the game tab control. It uses that
+        ' control's width even while it is hidden.
+        GetSettingsGroup.Left = GetSecondaryTabControl.Width - GetSettingsGroup.Width - 10
+
+        'right one-third
+        GetNavigationTree.Top = GetSecondaryTree.Top
+        GetNavigationTree.Left = GetInfoText.Left + GetInfoText.Width + 5
+        GetNavigationTree.Width = GetMainTabControl.Width - GetNavigationTree.Left - RIGHT_MARGIN
+        ' The navigation tree takes two thirds of the secondary tree's height, less the status
+        ' label. The item list below gets the rest. For example, 515 / 3 * 2 = 343.3, then minus
+        ' 15 and 10 gives 318.
+        GetNavigationTree.Height = (GetSecondaryTree.Height / 3 * 2) - GetStatusLabel3.Height - 10
+
+        GetTitleLabel2.Top = GetNavigationTree.Top - GetTitleLabel2.Height - 5
+        GetTitleLabel2.Left = GetNavigationTree.Left
+
+        GetStatusLabel3.Top = GetNavigationTree.Top + GetNavigationTree.Height + 5
+        GetStatusLabel3.Left = GetNavigationTree.Left
+
+        GetItemList.Top = GetStatusLabel3.Top + GetStatusLabel3.Height + 5
+        GetItemList.Left = GetStatusLabel3.Left
+
+        ' The item list ends level with the bottom of the secondary tree, so the right column
+        ' lines up with the left one.
+        GetItemList.Height = GetSecondaryTree.Height + GetSecondaryTree.Top - GetItemList.Top
+
+        GetFifthButton2.Left = GetItemList.Left
+        GetFifthButton2.Top = GetItemList.Top + GetItemList.Height + 5
+        GetFifthButton2.Width = (GetItemList.Width / 2) - 5
+        GetFifthButton2.Height = GetSearchBox.Height
+
+        GetApplyButton.Left = GetFifthButton2.Left + GetFifthButton2.Width + 5
+        GetApplyButton.Top = GetFifthButton2.Top
+        GetApplyButton.Width = (GetItemList.Width / 2) - 5
+
+        GetSearchBox.Left = GetInfoText.Left
+        GetSearchBox.Top = GetInfoText.Top + GetInfoText.Height + 5
+        GetSearchBox.Width = GetInfoText.Width
+
+        Button6.Left = pnlStatus.Right + 20
+
+    End Sub
+
+    Sub RemoveTabPages()
+        log.Track("frmMain-RemoveTabPages")
+        GetPageTabControl.TabPages.Clear()
+    End Sub
+
+    Sub AddTabPage(ByVal roomName As String)
+        log.Track("frmMain-AddTabPage(" & roomName & ")")
+        ' The room name is both the key and the caption. RemoveTabPage, selectTab and
+        ' HandleRoomTabChanged all find the page by that name, so names must be unique.
+        GetPageTabControl.TabPages.Add(roomName, roomName)
+    End Sub
+
+    Sub RemoveTabPage(ByVal roomName As String)
+        log.Track("frmMain-RemoveTabPage(" & roomName & ")")
+        GetPageTabControl.TabPages.RemoveByKey(roomName)
+    End Sub
+
+    Sub selectTab(ByVal roomName As String)
+        log.Track("frmMain-selectTab(" & roomName & ")")
+        Dim newTabIndex As Integer = (GetPageTabControl.TabPages.IndexOfKey(roomName))
+        GetPageTabControl.SelectedIndex = newTabIndex
+    End Sub
+
+    Sub addChatLog(ByVal uName As String, ByVal Msg As String)
+        ' Text is appended at the end through the selection. No line break is added, so Msg must
+        ' carry its own. The caret is then moved to the end so ScrollToCaret shows the newest
+        ' line.
+        GetInfoText.SelectionStart = Len(GetInfoText.Text)
+        GetInfoText.SelectedText = "<" & uName & ">" & Msg
+
+        GetInfoText.SelectionStart = Len(GetInfoText.Text)
+        GetInfoText.ScrollToCaret()
+    End Sub
+    Private Sub HandleRoomTabKeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    End Sub
+
+    Private Sub HandleRoomTabChanged(ByVal Sender As Object, ByVal EvArgs As Dotnetrix.Controls.TabPageChangeEventArgs)
+        ' NextTab.Name is the key set in AddTabPage, which is the room name.
+        trd.selectTab(EvArgs.NextTab.Name)
+    End Sub
+
+    Sub SetStateLayout(ByVal DesiredButtons As Integer)
+        'make sure we aren't resetting buttons that are already set correctly
+        'a needless load
+        If _currentLayoutState <> DesiredButtons Then
+
+            Select Case DesiredButtons
+
+                Case 0
+                    GetSecondButton3.Visible = False
+                    GetFirstButton.Visible = False
+                    cmdJoin.Visible = True
+                    lblLoggedIn.Visible = False
+                    lblLoginInfo.Visible = False
+
+
+                Case 1
+                    GetSecondButton3.Visible = True
+                    GetFirstButton.Visible = True
+                    cmdJoin.Visible = False
+                    lblLoggedIn.Visible = True
+                    lblLoginInfo.Visible = True
+
+                    GetSaveButton.Visible = True
+                    GetPathGroup.Visible = True
+                    GetResetButton.Visible = True
+                    lblTotals.Visible = True
+                    GetFirstCheckBox.Visible = True
+                    txtTotals.Visible = True
+                    Button3.Visible = True
+                    Button2.Visible = True
+
+                Case 2
+                    GetSecondButton3.Visible = False
+                    GetFirstButton.Visible = True
+                    cmdJoin.Visible = False
+                    lblLoggedIn.Visible = False
+                    lblLoginInfo.Visible = False
+
+                    GetSaveButton.Visible = False
+                    GetPathGroup.Visible = False
+                    GetResetButton.Visible = False
+                    lblTotals.Visible = False
+                    GetFirstCheckBox.Visible = False
+                    txtTotals.Visible = False
+                    Button3.Visible = False
+                    Button2.Visible = False
+            End Select
+
+            _currentLayoutState = DesiredButtons
+
+        End If
+    End Sub
+
+    Sub updateGameTab()
+        'so basically, if this is the current game tab, update lblStatus and 
+        'lblPings
+        log.Track("frmMain-updateGameTab")
+        log.BeginSection(True)
+        'now we actually update it
+        If trd.getGameNumber = -1 Then
+            log.Track("No game selected", "frmMain-updateGameTab")
+            Exit Sub
+        End If
+
+        Dim I As Integer
+        Dim cg As SlotGroup = trd.rooms.getRoom(trd.getGameNumber)
+
+        If cg Is Nothing Then
+            log.Track("Game is nothing", "frmMain-updateGameTab")
+            Exit Sub
+        End If
+
+        Dim itm As Slot
+        Dim u As CharacterInfo
+
+
+        ' There are always exactly four seats, so lblName, lblStatus and lblPing each need at
+        ' least four labels. Seats past the room's slot count are blanked.
+        For I = 0 To 3
+            If I < cg.GetSlotCount() Then
+                itm = cg.GetSlot(I)
+                If itm IsNot Nothing Then
+                    u = itm.GetItem()
+                    lblName(I).Text = u.getUser
+
+                    ' The connection state is only shown when the room is dirty; otherwise every
+                    ' occupant reads "Playing". A status outside these three keeps the previous
+                    ' text. Ping is not written for occupied seats.
+                    If cg.GetDirty() Then
+                        Select Case u.getStatus()
+                            Case CharacterInfo.OccupantStatus.Connected
+                                lblStatus(I).Text = "Playing"
+                            Case CharacterInfo.OccupantStatus.NotConnected
+                                lblStatus(I).Text = "N/a"
+                            Case CharacterInfo.OccupantStatus.Dropped
+                                lblStatus(I).Text = "Dropped"
+                        End Select
+                    Else
+                        lblStatus(I).Text = "Playing"
+                    End If
+                Else
+                    lblName(I).Text = "AI"
+                    lblStatus(I).Text = "n/a"
+                    lblPing(I).Text = "n/a"
+                End If
+            Else
+                lblName(I).Text = String.Empty
+                lblStatus(I).Text = String.Empty
+                lblPing(I).Text = String.Empty
+            End If
+        Next
+
+        log.EndSection(True)
+    End Sub
+
+    Sub updateIfNeededStr(ByRef s1 As String, ByRef s2 As String)
+        If s1 <> s2 Then
+            s1 = s2
+        End If
+    End Sub
+
+    Sub updateIfNeededInt(ByRef i1 As Integer, ByRef i2 As Integer)
+        If i1 <> i2 Then
+            i1 = i2
+        End If
+    End Sub
+
+    Private Sub HandleGameTreeClick(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' An empty Password is taken to mean not logged in, so no room action is allowed.
+        If Password <> String.Empty Then
+            log.Track("frmMain-tvFriends_MouseDown")
+
+            'what node was selected?
+            Dim thisNode As TreeNode = GetSecondaryTree.GetNodeAt(e.Location)
+
+            If thisNode IsNot Nothing Then
+                Dim thisRoom As SlotGroup
+                ' The tag is "User,<room>,<seat>" for a player node and "<kind>,<room>" otherwise,
+                ' in which case seat 0 is used. Val turns non-numeric parts into 0.
+                Dim spacer() As String = Split(thisNode.Tag, ",")
+                Dim thisGame As Integer = -1
+                Dim thisUsr As Integer = -1
+                Dim reconPass As String = String.Empty
+
+                If spacer(0) = "User" Then
+                    thisGame = Val(spacer(1))
+                    thisUsr = Val(spacer(2))
+                Else
+                    'roomid
+                    thisGame = Val(spacer(1))
+                    thisUsr = 0
+                End If
+
+                thisRoom = trd.rooms.getRoom(thisGame)
+
+                If thisRoom IsNot Nothing Then
+
+                    ' An occupied seat only expands the node. Joining happens only for an empty
+                    ' seat.
+                    If thisRoom.GetSlot(thisUsr) IsNot Nothing Then
+
+                        'select node, expand
+                        thisNode.ExpandAll()
+
+                    Else
+                        If Not thisRoom.GetVisible() Then
+                            'if required ask for password
+
+                            If trd.rooms.getRoom(thisGame).GetLabel() <> String.Empty Then
+                                ' Cancelling the prompt returns an empty string, and the join
+                                ' still goes ahead with it.
+                                reconPass = InputBox("Enter your game password", "Game password")
+                            End If
+
+                            trd.joinRoom(thisGame, thisUsr, reconPass)
+                        Else
+                            'cannot do this
+                            MsgBox("Cannot swap seats with a forced-mute user.")
+                        End If
+                    End If
+                Else
+                    MsgBox("No room")
+                End If
+            End If
+        Else
+            MsgBox("Cannot join or change rooms when not logged in.")
+        End If
+
+    End Sub
+
+    Private Sub ShowFloatingPanelAtButton(ByVal Sender As Object, ByVal e As EventArgs)
+        If Password <> String.Empty Then
+            log.Track("frmMain-joinButton_Click")
+
+            frmJoin.StartAnimation()
+            frmJoin.Visible = True
+
+            Dim tmp As Point
+
+            ' The join panel animates towards the point just under cmdJoin.
+            tmp = BottomLeft(cmdJoin)
+            frmJoin.goalTop = tmp.Y
+            frmJoin.goalLeft = tmp.X
+
+        Else
+            MsgBox("Cannot join or change rooms when not logged in.")
+        End If
+
+    End Sub
+
+    Private Sub HandleAction1Click(ByVal Sender As Object, ByVal e As EventArgs)
+        log.Track("frmMain-cmdReconnect_Click")
+        trd.reconnect()
+    End Sub
+
+    Private Sub HandleAction2Click(ByVal Sender As Object, ByVal e As EventArgs)
+        log.Track("frmMain-cmdReadyOrStart_Click")
+        trd.readyOrStart()
+    End Sub
+
+    Private Sub ShowPopupAtButton(ByVal Sender As Object, ByVal e As EventArgs)
+        log.Track("cmdMgr_Click")
+
+        frmManager.StartAnimation()
+        frmManager.Visible = True
+
+        Dim tmp As Point
+
+        tmp = BottomLeft(GetFifthButton2)
+        frmManager.goalTop = tmp.Y
+        ' This aligns the popup's right edge with the button's right edge. For example, a button
+        ' at x 400 with width 100 and a popup of 300 gives a left of 200.
+        frmManager.goalLeft = tmp.X + GetFifthButton2.Width - frmManager.Width
+
+        frmManager.txtSearch.Focus()
+
+
+    End Sub
+
+    Private Sub HandleRoomListClick(ByVal Sender As Object, ByVal e As MouseEventArgs)
+        log.Track("lstRegistered_DblClick")
+
+        Dim thisItem As ListViewItem = GetItemList.GetItemAt(e.X, e.Y)
+
+        If thisItem IsNot Nothing Then
+            trd.joinRoom(thisItem.Text)
+        End If
+    End Sub
+
+    Private Sub HandleRefreshRoomsClick(ByVal Sender As Object, ByVal e As EventArgs)
+        trd.updatebadgedisplay()
+    End Sub
+
+    Private Sub HandleOptionOneChanged(ByVal Sender As Object, ByVal e As EventArgs)
+        ' CheckedChanged also fires on the button being unchecked; this check makes only the newly
+        ' selected type write the setting.
+        If GetFourthRadioButton.Checked Then
+            Settings.setKey("MMLoginType", "GameLogin")
+            Settings.loginMode = String.Empty
+        End If
+    End Sub
+
+    Private Sub HandleOptionTwoChanged(ByVal Sender As Object, ByVal e As EventArgs)
+        If rdoCustom.Checked Then
+            Settings.setKey("MMLoginType", "SuperNetLogin")
+            Settings.loginMode = String.Empty
+        End If
+    End Sub
+
+    Private Sub HandleGameTreeRightClick(ByVal Sender As Object, ByVal e As MouseEventArgs)
+        Dim thisNode As TreeNode = GetNavigationTree.GetNodeAt(e.X, e.Y)
+
+        If e.Button = MouseButtons.Right Then
+            Dim myUser, thisUser As CharacterInfo
+            Dim thisUsr As Integer
+
+            If thisNode IsNot Nothing Then
+                thisUsr = Val(thisNode.Tag)
+                thisUser = trd.users.getUserById(thisUsr)
+
+                If Not friendList.IsFriend(thisUser.getUser) Then
+                    GetSecondMenuItem.Text = "Add friend"
+                Else
+                    GetSecondMenuItem.Text = "Remove friend"
+                End If
+
+                myUser = trd.users.getUserById(trd.getMyUserId)
+
+                ' Only Admin and Moderator ranks see the admin items. The ElseIf is the exact
+                ' complement, so one branch always runs.
+                If Not (myUser.getRank = "Admin") And Not (myUser.getRank = "Moderator") Then
+                    AdminMenuItem.Visible = False
+                    AdminMenuItem.Enabled = False
+                    GetThirdMenuItem.Visible = False
+                    GetThirdMenuItem.Enabled = False
+                ElseIf myUser.getRank = "Admin" Or myUser.getRank = "Moderator" Then
+                    AdminMenuItem.Visible = True
+                    AdminMenuItem.Enabled = True
+                    GetThirdMenuItem.Visible = True
+                    GetThirdMenuItem.Enabled = True
+                End If
+            End If
+
+            ' The menu opens even when no node is under the cursor. In that case the friend and
+            ' admin items keep their text and visibility from the last node.
+            ContextMenu1.Show(GetNavigationTree, New Point(e.X, e.Y))
+            ' The click point is stored for the menu handlers; _clickCount holds the Y coordinate.
+            _contextMenuX = e.X
+            _clickCount = e.Y
+        End If
+    End Sub
+
+    Private Sub HandlePlayerTreeClick(ByVal Sender As Object, ByVal e As MouseEventArgs)
+        Dim thisNode As TreeNode = GetNavigationTree.GetNodeAt(e.X, e.Y)
+
+        If thisNode IsNot Nothing Then
+            Dim thisUsr As Integer = Val(thisNode.Tag)
+
+            ' Tags that are not a positive id, including non-numeric ones that Val turns into 0,
+            ' are ignored.
+            If thisUsr > 0 Then
+                ' This prefills a whisper to the clicked player and puts the caret after it, so
+                ' typing continues the command.
+                GetSearchBox.Text = "/w "
+                _editingId = thisUsr
+                GetSearchBox.SelectionStart = GetSearchBox.TextLength
+                GetSearchBox.Focus()
+            End If
+        End If
+    End Sub
+
+    Private Sub HandleMaximizeClick(ByVal Sender As Object, ByVal e As EventArgs)
+        MaximizeToggle()
+    End Sub
+
+    Public Sub MaximizeToggle()
+        ' Restoring always sets a fixed 500 x 500 size rather than the earlier one. A minimized
+        ' window matches neither branch and is left alone.
+        If WindowState = FormWindowState.Maximized Then
+            WindowState = FormWindowState.Normal
+            Me.Width = 500
+            Me.Height = 500
+        ElseIf WindowState = FormWindowState.Normal Then
+            WindowState = FormWindowState.Maximized
+        End If
+    End Sub
+
+    Private Sub HandleMinimizeClick(ByVal Sender As Object, ByVal e As EventArgs)
+        WindowState = FormWindowState.Minimized
+    End Sub
+
+    Private Sub HandleTitleBarMouseDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If e.Button = MouseButtons.Left Then
+            _isDragging = True
+            _dragStartWidth = Me.Width
+            _dragStartHeight = Me.Height
+
+            _dragStartX2 = e.X
+            _dragStartY2 = e.Y
+        End If
+    End Sub
+    Private Sub HandleTitleBarMouseMove(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If e.Button = MouseButtons.Left And _isDragging = True Then
+            If WindowState <> FormWindowState.Maximized Then
+                ' This acts as a resize grip: the picture box follows the mouse and the form is
+                ' sized to end 20 px past it. DoEvents repaints while dragging. Maximized windows
+                ' are not resized.
+                MoveForm(GetSixthPictureBox, e.X, e.Y)
+                Me.Width = GetSixthPictureBox.Left + 20
+                Me.Height = GetSixthPictureBox.Top + 20
+                Application.DoEvents()
+            End If
+        End If
+    End Sub
+
+    'when released, not moving mainform
+    Private Sub HandleTitleBarMouseUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' Releasing the button ends the drag, so later moves with the button held do nothing until
+        ' the next press.
+        _isDragging = False
+    End Sub
+
+    Private Sub HandleNoOpClick(ByVal Sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub ShowStartupPanel(ByVal Sender As Object, ByVal e As EventArgs)
+        frmHistory.Visible = True
+        frmHistory.Initialize()
+    End Sub
+End Class

@@ -1,0 +1,19 @@
+Public Class cDownloader
+    Private DownLURL As String
+    Private DSave As String
+    Public Shadows Event DownloadComplete()
+
+    Public Sub DownloadFile(ByVal SURL As String, ByVal DPlace As String)
+        DownLURL = SURL
+        DSave = DPlace
+        Dim DownloadThread As New Threading.Thread(AddressOf DDownloadFile)
+        If IO.File.Exists(DPlace) = True Then
+            Kill(DPlace)
+        End If
+        DownloadThread.Start()
+    End Sub
+    Private Sub DDownloadFile()
+        My.Computer.Network.DownloadFile(DownLURL, DSave)
+        RaiseEvent DownloadComplete()
+    End Sub
+End Class

@@ -1,0 +1,108 @@
+using System;
+using System.Runtime.InteropServices;
+
+public class RandomGenerator : IDisposable
+{
+	private const uint NativeSize = 104u;
+	private const int SecondOptionOffset = 12;
+	private const int FirstOptionOffset = 16;
+	private const int OptionCountOffset = 20;
+
+	private unsafe RGGClass* mrgg;
+
+	public unsafe RandomGenerator()
+	{
+		RGGClass* instance = (RGGClass*)Module1.@new(NativeSize);
+		bool constructed = false;
+		RGGClass* generator;
+		try
+		{
+			if (instance != null)
+			{
+				generator = Module1.gk(instance);
+			}
+			else
+			{
+				generator = null;
+			}
+			constructed = true;
+		}
+		finally
+		{
+			// If Module1.gk throws, constructed stays false and the raw allocation is deleted here
+			// instead of leaking.
+			if (!constructed)
+			{
+				Module1.delete((void*)instance);
+			}
+		}
+		mrgg = generator;
+	}
+
+	private unsafe void DestroyGenerator()
+	{
+		RGGClass* generator = mrgg;
+		if (generator != null)
+		{
+			Module1.gl(generator);
+			Module1.delete((void*)generator);
+			// Clearing the pointer makes a second dispose skip the native calls, so the memory is
+			// freed only once.
+			mrgg = null;
+		}
+	}
+
+	public unsafe void generate(uint seed)
+	{
+		Module1.gw(mrgg, seed);
+	}
+
+	public unsafe void setOption(int option, int value)
+	{
+		byte* generator = (byte*)mrgg;
+		// Valid options run from 1 to the count stored at byte 20; others are ignored.
+		if (option <= *(int*)(generator + OptionCountOffset) && option > 0)
+		{
+			if (option == 1)
+			{
+				*(int*)(generator + FirstOptionOffset) = value;
+			}
+			else if (option == 2)
+			{
+				*(int*)(generator + SecondOptionOffset) = value;
+			}
+		}
+	}
+
+	public unsafe int getOption(int option)
+	{
+		byte* generator = (byte*)mrgg;
+		if (option <= *(int*)(generator + OptionCountOffset) && option > 0)
+		{
+			if (option == 1)
+			{
+				return *(int*)(generator + FirstOptionOffset);
+			}
+			if (option == 2)
+			{
+				return *(int*)(generator + SecondOptionOffset);
+			}
+		}
+		// Out-of-range options read as 0.
+		return 0;
+	}
+
+	protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
+	{
+		if (disposing)
+		{
+			DestroyGenerator();
+		}
+	}
+
+	public void Dispose()
+	{
+		Dispose(true);
+		GC.SuppressFinalize(this);
+	}
+}

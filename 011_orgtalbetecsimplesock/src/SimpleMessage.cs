@@ -1,0 +1,9 @@
+namespace org.talbetec.simplesock
+{
+    class SimpleMessage
+    {
+        public SimpleMessage(int messageId)
+        {
+        }
+    }
+}
