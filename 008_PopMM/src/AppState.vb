@@ -1,0 +1,34 @@
+''' <summary>
+''' The program's shared state: the log, the settings, the skin, the map packs, the script loader and the lobby
+''' connection. It sets itself up on first use, before the login form loads.
+''' </summary>
+Public Module AppState
+    Public Log As LogWriter
+    Public Config As SettingsFile
+    Public ThemeName As String
+    Public Images As SkinEditor
+    Public Patcher As PatchManager
+    Public Downloader As MappackDownloadController
+    Public Loader As BulkLoader
+    Private _connection As ServerConnection
+
+    Sub New()
+        Logger2.Open(AppPaths.GetAppPath() & "\logs\PopMM.log")
+        Config = New SettingsFile(AppPaths.GetAppPath() & "\PopMM.ini")
+        ThemeName = Config.GetOrSetValue("PopMMSkin", "Default")
+    End Sub
+
+    Public Sub Connect(ByVal connection As ServerConnection)
+        _connection = connection
+    End Sub
+
+    Public Function GetConnection() As ServerConnection
+        Return _connection
+    End Function
+
+    ''' <summary>Saves the settings and ends the program</summary>
+    Public Sub ExitApplication()
+        Config.SaveFile(String.Empty)
+        Application.Exit()
+    End Sub
+End Module
