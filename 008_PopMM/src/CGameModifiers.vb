@@ -8,16 +8,16 @@ Public Class CGameModifiers
         InitializeComponent()
 
         ' animations
-        fader = New Fader(Me, 100, Fader.FadeState._easein)
+        fader = New Fader(Me, 100, Fader.FadeState.FadeIn)
     End Sub
 
     ' for easeIn & fade
     Public WithEvents fader As Fader
 
     Private Sub cmdCloseForm_click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCloseForm.Click
-        If AppFlags.canAnimate Then
+        If AppFlags.UseAnimations Then
             ' The form is hidden in doFade once the fade-out finishes.
-            fader.FadeMe(Fader.FadeState._easeout, False)
+            fader.FadeTo(Fader.FadeState.FadeOut, False)
         Else : Me.Visible = False
         End If
     End Sub
@@ -29,15 +29,15 @@ Public Class CGameModifiers
 #Region " Transitions & Animations " ' ----------------------------------------
 
     ' for easeIn & fade
-    Private Sub doFade(ByVal why As Fader.FadeState) Handles fader.FadeDone
+    Private Sub doFade(ByVal why As Fader.FadeState) Handles fader.FadeFinished
         ' Only the ease-out hides the form; a finished ease-in leaves it shown.
-        If why = Fader.FadeState._easeout Then Me.Visible = False
+        If why = Fader.FadeState.FadeOut Then Me.Visible = False
     End Sub
 
     Dim WithEvents tmr As Timer
     Public Sub StartAnimation()
         ' fade in
-        If AppFlags.canAnimate Then fader.FadeMe(Fader.FadeState._easein, True) : Me.Opacity = 0.85 ' initial
+        If AppFlags.UseAnimations Then fader.FadeTo(Fader.FadeState.FadeIn, True) : Me.Opacity = 0.85 ' initial
         ' slide  down
         tmr = New Timer
 
@@ -85,7 +85,7 @@ Public Class CGameModifiers
     ' random map
     Private Sub GoRandomMap_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles GoRandomMap.CheckedChanged
         ' Every change goes to the server at once, including changes made from code.
-        AppState.GetConnection().SendTableFlags(ServerConnection.TableOption._RandomMap, GoRandomMap.Checked, False, "")
+        AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Script, GoRandomMap.Checked, False, "")
     End Sub
 
     ' random pack
@@ -95,26 +95,26 @@ Public Class CGameModifiers
         If GoMapPacks.Checked Then
             ' animated presentation of what types there are
             Dim pt As Point = AppState.goFindFunctionPoint(GoMapPacks)
-            AppGlobals.singleton.getRendezvousForm.goalLeft = Me.Left + Me.Width
-            AppGlobals.singleton.getRendezvousForm.goalTop = pt.Y
-            AppGlobals.singleton.getRendezvousForm.StartAnimation()
-            AppGlobals.singleton.getRendezvousForm.Visible = True
+            AppGlobals.Forms().MappacksForm.goalLeft = Me.Left + Me.Width
+            AppGlobals.Forms().MappacksForm.goalTop = pt.Y
+            AppGlobals.Forms().MappacksForm.StartAnimation()
+            AppGlobals.Forms().MappacksForm.Visible = True
         ElseIf Not GoMapPacks.Checked Then
-            AppState.GetConnection().SendTableFlags(ServerConnection.TableOption._RandomPack, False, False, "")
+            AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Mappack, False, False, "")
         End If
     End Sub
 
     Private Sub GoCConst_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles GoCConst.CheckedChanged
-        AppState.GetConnection().SendTableFlags(ServerConnection.TableOption._conquerConstantly, GoCConst.Checked, False, "")
+        AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Cards, GoCConst.Checked, False, "")
     End Sub
 
     Private Sub GoFriendlyGame_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles GoFriendlyGame.CheckedChanged
         Dim True1 As Boolean = True
         Dim baseState As Boolean = GoFriendlyGame.Checked
         If baseState = False Then
-            AppState.GetConnection().SendTableFlags(ServerConnection.TableOption._FriendlyGame, False, False, "")
+            AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Open, False, False, "")
         ElseIf baseState = True1 Then
-            AppState.GetConnection().SendTableFlags(ServerConnection.TableOption._FriendlyGame, True, False, "")
+            AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Open, True, False, "")
         End If
     End Sub
 

@@ -19,8 +19,8 @@ Public NotInheritable Class FileEnumerator
                    Optional ByVal Extension As String = "*.*")
 
         ' The trailing separator lets NextFile strip the folder from each path.
-        If Strings.Right(Source, 1) <> StringTable.zj(98196771) Then
-            Source &= StringTable.zj(98196771)
+        If Strings.Right(Source, 1) <> StringTable.GetString(98196771) Then
+            Source &= StringTable.GetString(98196771)
         End If
 
         _source = Source

@@ -33,7 +33,7 @@ Public NotInheritable Class GameFileCopier
     End Sub
 
     Private Sub LoadFileList()
-        Dim sr As IO.StreamReader = IO.File.OpenText(AppPaths.lj() & "pzchecksum.txt")
+        Dim sr As IO.StreamReader = IO.File.OpenText(AppPaths.appPath & "pzchecksum.txt")
         Dim reader As TokenReader = New TokenReader(sr.ReadToEnd, "#")
         Dim count As Long
         Dim token As String
@@ -104,12 +104,12 @@ Public NotInheritable Class GameFileCopier
         End Try
     End Function
 
-    Private Sub OnDownloadProgress() Handles GameDL.Progress
+    Private Sub OnDownloadProgress() Handles GameDL.ProgressChanged
         Application.DoEvents()
     End Sub
 
 
-    Private Sub OnDownloadCompleted() Handles GameDL.Completed
+    Private Sub OnDownloadCompleted() Handles GameDL.DownloadCompleted
 
         Do While _currentIndex < UBound(FileNames)
             'Add One To Current File Count

@@ -23,7 +23,7 @@ Public NotInheritable Class GameProcessMonitor
         _launchTimer.Interval = 5000
         _proc = FindGameProcess()
         If _proc Is Nothing = False Then
-            AppState.xs.kk("Active game found - activating memory timer", bf.vf, False)
+            AppState.Log.WriteLogEvent("Active game found - activating memory timer", bf.vf, False)
             _checkTimer.Enabled = True
             _checkTimer.Interval = 1000 '1 s per game tick
             _isActive = True
@@ -61,7 +61,7 @@ Public NotInheritable Class GameProcessMonitor
     End Function
 
     Private Sub OnProcessExited(ByVal sender As Object, ByVal e As EventArgs) Handles _proc.Exited
-        AppState.xs.kk("W3 Process Exited -> set ThreadIsRunning = False", bf.vf, False)
+        AppState.Log.WriteLogEvent("W3 Process Exited -> set ThreadIsRunning = False", bf.vf, False)
     End Sub
 
     Private Sub OnLaunchTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles _launchTimer.Tick
@@ -175,9 +175,9 @@ Public NotInheritable Class GameProcessMonitor
     ''' way the check timer stops.
     ''' </summary>
     Private Sub EndMonitoring()
-        AppState.xs.kk("W3 Process gone -> disable timer + set ThreadIsRunning = False", bf.vf, False)
+        AppState.Log.WriteLogEvent("W3 Process gone -> disable timer + set ThreadIsRunning = False", bf.vf, False)
         If _getMemory = True Then
-            AppState.xs.kk("Running DoPurges + Saving Data", bf.vf, False)
+            AppState.Log.WriteLogEvent("Running DoPurges + Saving Data", bf.vf, False)
             If _group.GetSelected() = True Then
                 Dim writer As New ConfigWriter
                 Dim store As New LineStore
@@ -191,7 +191,7 @@ Public NotInheritable Class GameProcessMonitor
             End If
 
             If _group.GetDirty() = True Then
-                AppState.xu.RestoreBackups()
+                AppState.Patcher.RestoreBackups()
             End If
 
             Dim group As SlotGroup = AppState.ys.gc.axf(GetProfileIndex())
@@ -202,7 +202,7 @@ Public NotInheritable Class GameProcessMonitor
             End If
             AppState.ys.gh(AppState.ys.awd)
         Else
-            AppState.xs.kk("Requested not to get memory values, set to: ", bf.vf, False)
+            AppState.Log.WriteLogEvent("Requested not to get memory values, set to: ", bf.vf, False)
         End If
 
         _checkTimer.Enabled = False	 'stop
@@ -213,7 +213,7 @@ Public NotInheritable Class GameProcessMonitor
     ''' Setting _getMemory makes the later exit run the save steps.
     ''' </summary>
     Public Sub LaunchGame(ByVal e As String)
-        AppState.xs.kk(AppState.xz.ue(bb.vc, bb.vd) & " running path: " & e, String.Empty, False)
+        AppState.Log.WriteLogEvent(AppState.xz.ue(bb.vc, bb.vd) & " running path: " & e, String.Empty, False)
         Dim info As New ProcessStartInfo(AppState.xz.ue(bb.vc, bb.vd), e)
         info.WorkingDirectory = AppState.xt
         _proc = Process.Start(info)

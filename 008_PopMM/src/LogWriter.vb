@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Writes the program's log file.
 ''' </summary>
-Partial Public Class LogWriter
+Public NotInheritable Class LogWriter
     Private _filePath As String
     Private _writer As System.IO.StreamWriter
     Private _autoIndent As Boolean
@@ -50,6 +50,33 @@ Partial Public Class LogWriter
     End Sub
 
     Public Sub WriteBlankLine()
-        WriteLine(StringTable.GetString(98196893), String.Empty, False)
+        WriteLogEvent(StringTable.GetString(98196893), String.Empty, False)
     End Sub
+    ''' <summary>
+    ''' Writes event information to file
+    ''' </summary>
+    Public Sub WriteLogEvent(ByVal strEventDescription As String, ByVal strEventType As String, ByVal blnForceUpdate As Boolean)
+        ' Unforced events are always written; forced ones only when logging is enabled.
+        If Not blnForceUpdate Or (blnForceUpdate And IsEnabled()) Then
+            'use strEventType variable for categorizing type of error  
+            Dim strEventPrefix As String
+            strEventPrefix = String.Empty
+            If _autoIndent Then
+                ' Lowercases, then drops am/pm and spaces: "3:05:09 PM" becomes "3:05:09 ".
+                strEventPrefix = Replace(Replace(Replace(LCase(FormatDateTime(Date.Now, DateFormat.LongTime)), " am", ""), " pm", ""), " ", "") & " "
+            End If
+
+            ' Right-aligns the type in 15 characters; a longer type keeps only its last 15.
+            strEventType = Space(15) & strEventType
+            strEventType = Right(strEventType, 15)
+
+            strEventDescription = strEventPrefix & strEventType & " - " & _indentText & strEventDescription
+
+            'Writes to the log file
+            _writer.WriteLine(strEventDescription)
+
+            System.Diagnostics.Debug.WriteLine(strEventDescription)
+        End If
+    End Sub
+
 End Class

@@ -30,7 +30,7 @@ Public NotInheritable Class MapGenerator
     ''' Needs FetchMapFiles first, or _levelData is Nothing.
     ''' </summary>
     Public Sub LoadMapIntoGame()
-        AppGlobals.avv.azt.MapPreview.ReadMap(_levelData)
+        AppGlobals.Forms().MainForm.MapPreview.ReadMap(_levelData)
     End Sub
 
     Public Sub WriteMapFiles()
@@ -43,11 +43,11 @@ Public NotInheritable Class MapGenerator
     ''' when writing fails.
     ''' </summary>
     Public Sub WriteLevelFile()
-        If IO.File.Exists(AppState.yh & bb.vl) Then Kill(AppState.yh & bb.vl)
+        If IO.File.Exists(AppPaths.appPath & bb.vl) Then Kill(AppPaths.appPath & bb.vl)
 
         Dim stream As IO.FileStream = Nothing
         Try
-            stream = New IO.FileStream(AppState.yh & bb.vl, IO.FileMode.Create, IO.FileAccess.Write)
+            stream = New IO.FileStream(AppPaths.appPath & bb.vl, IO.FileMode.Create, IO.FileAccess.Write)
             Dim writer As New IO.BinaryWriter(stream)
             writer.Write(_levelData)
         Catch ex As Exception
@@ -59,11 +59,11 @@ Public NotInheritable Class MapGenerator
     End Sub
 
     Public Sub WriteHeaderFile()
-        If IO.File.Exists(AppState.yh & bb.vm) Then Kill(AppState.yh & bb.vm)
+        If IO.File.Exists(AppPaths.appPath & bb.vm) Then Kill(AppPaths.appPath & bb.vm)
 
         Dim stream As IO.FileStream = Nothing
         Try
-            stream = New IO.FileStream(AppState.yh & bb.vm, IO.FileMode.Create, IO.FileAccess.Write)
+            stream = New IO.FileStream(AppPaths.appPath & bb.vm, IO.FileMode.Create, IO.FileAccess.Write)
             Dim writer As New IO.BinaryWriter(stream)
             writer.Write(_headerData)
         Catch ex As Exception

@@ -56,15 +56,15 @@ Public NotInheritable Class MapPreviewController
         myLoadedCurrentPack = NewMapPack
 
         ' The pack's infoext.txt is extracted to the Temp folder and read whole before parsing.
-        myIniParse.Load(AppState.yh & "Mappacks\" & NewMapPack)
+        myIniParse.Load(AppPaths.appPath & "Mappacks\" & NewMapPack)
 
         myIniParse.ExtractFile( _
                   "infoext.txt", _
-                  AppState.yh & "Temp\infoext.txt")
+                  AppPaths.appPath & "Temp\infoext.txt")
 
         ' Open infoext.txt file
         Dim myInfoext As New IO.StreamReader( _
-                  AppState.yh & "Temp\infoext.txt")
+                  AppPaths.appPath & "Temp\infoext.txt")
         Dim myInfoextParse As New TokenReader( _
                 myInfoext.ReadToEnd(), vbCrLf)
 
@@ -76,7 +76,7 @@ Public NotInheritable Class MapPreviewController
 
             ' A map record is a marker line followed by four lines: name, map file, image file,
             ' model file.
-            If Strings.Left(element, 6) = StringTable.zj(98182588) Then
+            If Strings.Left(element, 6) = StringTable.GetString(98182588) Then
                 maxmaps += 1
                 pos = maxmaps
 
@@ -92,7 +92,7 @@ Public NotInheritable Class MapPreviewController
         ' Add maps to map selection listbox  
         For pos = 1 To maxmaps
             ' ListBox2 is not cleared here, so items are added after any already present.
-            AppGlobals.avv().azt().ListBox2.Items.Add(mapcol(pos).Name)
+            AppGlobals.Forms().MainForm().ListBox2.Items.Add(mapcol(pos).Name)
         Next
 
 
@@ -102,17 +102,17 @@ Public NotInheritable Class MapPreviewController
     Public Sub LoadMap(ByVal index As Integer)
         ' Load the map pack
         myIniParse.Load( _
-                  AppState.yh & "Mappacks\" & myLoadedCurrentPack)
+                  AppPaths.appPath & "Mappacks\" & myLoadedCurrentPack)
 
         ' Extract the map files
-        myIniParse.ExtractFile(mapcol(index).MapFile, AppState.yh & StringTable.zj(98182842))
+        myIniParse.ExtractFile(mapcol(index).MapFile, AppPaths.appPath & StringTable.GetString(98182842))
         ' mapcol is 1-based, so index must be a ListBox2 position plus 1.
-        myIniParse.ExtractFile(mapcol(index).ImageFile, AppState.yh & StringTable.zj(98182811))
+        myIniParse.ExtractFile(mapcol(index).ImageFile, AppPaths.appPath & StringTable.GetString(98182811))
 
         ' Add the map to the preview pane
-        AppGlobals.avv().azt().MapPreviewer1.LoadModels()
+        AppGlobals.Forms().MainForm().MapPreviewer1.LoadModels()
         ' The preview reads the map from the same path the map file was just extracted to.
-        AppGlobals.avv().azt().MapPreviewer1.LoadMap(AppState.yh & StringTable.zj(98182842))
+        AppGlobals.Forms().MainForm().MapPreviewer1.LoadMap(AppPaths.appPath & StringTable.GetString(98182842))
 
     End Sub
 

@@ -19,7 +19,7 @@ Module MapSetup
     ''' </summary>
     Public Sub BeginMapAction(ByVal seed As Long, ByVal action As MapAction, ByVal wavesPerMinute As Integer, ByVal getUnitCount As Boolean, ByVal campaign As String)
         If action = MapAction.Path Then	 'path
-            Dim group As SlotGroup = AppState.ys.gc.axf(AppState.ys.awa)
+            Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
             group.SetLocked(False)
             _mapWriter = New MapFileWriter
             _mapWriter.SetLevelOption(wavesPerMinute)	'waves per minute
@@ -30,7 +30,7 @@ Module MapSetup
             _mapWriter.ReadLevelFromGame()
 
         ElseIf action = MapAction.Script Then	'script
-            Dim group As SlotGroup = AppState.ys.gc.axf(AppState.ys.awa)
+            Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
             group.SetLocked(True)
             group.SetTooltip(campaign)
             _mapGenerator = New MapGenerator
@@ -41,7 +41,7 @@ Module MapSetup
             _campaignName = campaign	'campaign name
             ' Throws OverflowException for seeds outside the Integer range.
             _seed = CInt(seed)	'seed 
-            AppState.ys.gk(campaign)
+            AppState.GetConnection().JoinTableByName(campaign)
         End If
     End Sub
 

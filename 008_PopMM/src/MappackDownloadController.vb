@@ -57,8 +57,8 @@ Public NotInheritable Class MappackDownloadController
     Public Sub Initialize()
         ' Each Initialize makes a new list downloader and rereads the installed packs, so
         ' ParseList compares against the current set.
-        _downloader = New AsyncDownloader(StringTable.zj(98196074), AsyncDownloader.DownloadMode.Stream)
-        _installedPacks = AppState.xu.GetManifest()
+        _downloader = New AsyncDownloader(StringTable.GetString(98196074), AsyncDownloader.DownloadMode.Stream)
+        _installedPacks = AppState.Patcher.GetManifest()
     End Sub
 
     ' Description: Starts the download of the next queued map pack
@@ -67,12 +67,12 @@ Public NotInheritable Class MappackDownloadController
         _queueIndex += 1
         mMappackDL = New FileDownloader()
         If _queue(_queueIndex) IsNot Nothing Then
-            mMappackDL._sourceUrl = StringTable.zj(98196386) & _queue(_queueIndex)
-            AppGlobals.avv().azv().__n34e2fda3f107f959826e8f10().Text = StringTable.zj(98196365) & _queue(_queueIndex)
-            AppGlobals.avv().azv().__nfcd6387bebde7efc7e64555c().Value = 0
+            mMappackDL._sourceUrl = StringTable.GetString(98196386) & _queue(_queueIndex)
+            AppGlobals.Forms().MappackListForm().__n34e2fda3f107f959826e8f10().Text = StringTable.GetString(98196365) & _queue(_queueIndex)
+            AppGlobals.Forms().MappackListForm().__nfcd6387bebde7efc7e64555c().Value = 0
             ' Every pack goes to the same temporary path, so each must be extracted and deleted
             ' before the next download starts.
-            mMappackDL._destinationPath = AppState.yh & StringTable.zj(98196449)
+            mMappackDL._destinationPath = AppPaths.appPath & StringTable.GetString(98196449)
             mMappackDL.DownloadWithProgress()
         End If
     End Sub
@@ -86,94 +86,94 @@ Public NotInheritable Class MappackDownloadController
                 _queueIndex = 1
                 _queueCount = 1
                 S_MappackDL = New FileDownloader()
-                S_MappackDL._sourceUrl = StringTable.zj(98196386) & _items(i).Name
-                S_MappackDL._destinationPath = AppState.yh & StringTable.zj(98196449)
+                S_MappackDL._sourceUrl = StringTable.GetString(98196386) & _items(i).Name
+                S_MappackDL._destinationPath = AppPaths.appPath & StringTable.GetString(98196449)
                 S_MappackDL.DownloadWithProgress()
                 Exit For
             End If
         Next
     End Sub
 
-    Private Sub SetQueueMaximum(ByVal e As Long) Handles mMappackDL.TotalSize
+    Private Sub SetQueueMaximum(ByVal e As Long) Handles mMappackDL.StartingDownload
         ' CInt throws an OverflowException for sizes above 2,147,483,647 bytes.
-        AppGlobals.avv().azv().__nfcd6387bebde7efc7e64555c().Maximum = CInt(e)
+        AppGlobals.Forms().MappackListForm().__nfcd6387bebde7efc7e64555c().Maximum = CInt(e)
     End Sub
 
-    Private Sub SetQueueProgress(ByVal e As Long) Handles mMappackDL.Progress
-        AppGlobals.avv().azv().__nfcd6387bebde7efc7e64555c().Value = CInt(e)
+    Private Sub SetQueueProgress(ByVal e As Long) Handles mMappackDL.ProgressChanged
+        AppGlobals.Forms().MappackListForm().__nfcd6387bebde7efc7e64555c().Value = CInt(e)
         ' Lets the form repaint the progress bar between updates.
         Application.DoEvents()
     End Sub
 
-    Private Sub SetSingleMaximum(ByVal e As Long) Handles S_MappackDL.TotalSize
-        AppGlobals.avv().azu().__nd3d2beca7d6585eb9496cf25().Max = CInt(e)
+    Private Sub SetSingleMaximum(ByVal e As Long) Handles S_MappackDL.StartingDownload
+        AppGlobals.Forms().MappackDownloadForm().__nd3d2beca7d6585eb9496cf25().Max = CInt(e)
     End Sub
 
-    Private Sub SetSingleProgress(ByVal e As Long) Handles S_MappackDL.Progress
-        AppGlobals.avv().azu().__nd3d2beca7d6585eb9496cf25().Value = CInt(e)
+    Private Sub SetSingleProgress(ByVal e As Long) Handles S_MappackDL.ProgressChanged
+        AppGlobals.Forms().MappackDownloadForm().__nd3d2beca7d6585eb9496cf25().Value = CInt(e)
         Application.DoEvents()
     End Sub
 
-    Private Sub OnSingleCompleted() Handles S_MappackDL.Completed
+    Private Sub OnSingleCompleted() Handles S_MappackDL.DownloadCompleted
         ' Extract first, then delete the temporary file that the next download will reuse.
-        ExtractPack(AppState.yh & StringTable.zj(98196449))
-        If File.Exists(AppState.yh & StringTable.zj(98196449)) Then
-            Kill(AppState.yh & StringTable.zj(98196449))
+        ExtractPack(AppPaths.appPath & StringTable.GetString(98196449))
+        If File.Exists(AppPaths.appPath & StringTable.GetString(98196449)) Then
+            Kill(AppPaths.appPath & StringTable.GetString(98196449))
         End If
 
-        AppGlobals.avv().azu().fader.za(Fader.FadeState.FadeIn, False)
-        AppGlobals.avv().azu().__na5829bb775ede116d95aa50a().Enabled = True
-        AppGlobals.avv().azu().__n13ef03e4e4678376dcff5564().Enabled = True
+        AppGlobals.Forms().MappackDownloadForm().fader.FadeTo(Fader.FadeState.FadeIn, False)
+        AppGlobals.Forms().MappackDownloadForm().__na5829bb775ede116d95aa50a().Enabled = True
+        AppGlobals.Forms().MappackDownloadForm().__n13ef03e4e4678376dcff5564().Enabled = True
 
         Dim group As SlotGroup
 
         ' Refresh the installed map packs
-        AppState.xu.SyncFiles(AppGlobals.avv().azt().ProgressBar1)
-        AppGlobals.avv().azt().GetFileListBox.Items.Clear()
-        AppState.xu.GetManifest().FillList(AppGlobals.avv().azt().GetFileListBox)
-        AppGlobals.avv().azp().GetMapListBox.Items.Clear()
-        AppState.xu.GetManifest().FillList(AppGlobals.avv().azp().GetMapListBox)
+        AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().ProgressBar1)
+        AppGlobals.Forms().MainForm().GetFileListBox.Items.Clear()
+        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
+        AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Clear()
+        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
         ' Rebuilds the list downloader and the installed set after the lists are refreshed.
         Initialize()
 
-        group = AppState.ys().gc().axf(AppState.ys().awa())
-        AppState.ys().gl(group.GetCaption())
+        group = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
+        AppState.GetConnection().JoinMappack(group.GetCaption())
     End Sub
 
-    Private Sub OnQueueCompleted() Handles mMappackDL.Completed
-        ExtractPack(AppState.yh & StringTable.zj(98196449))
-        Kill(AppState.yh & StringTable.zj(98196449))
+    Private Sub OnQueueCompleted() Handles mMappackDL.DownloadCompleted
+        ExtractPack(AppPaths.appPath & StringTable.GetString(98196449))
+        Kill(AppPaths.appPath & StringTable.GetString(98196449))
 
         ' Downloads run one at a time, each started from the previous Completed. Example: with
         ' three packs queued, the third completion leaves _queueIndex at 3 and ends the chain.
         If _queueIndex < _queueCount Then
             DownloadNext()
         Else
-            If File.Exists(AppState.yh & StringTable.zj(98196449)) Then
-                Kill(AppState.yh & StringTable.zj(98196449))
+            If File.Exists(AppPaths.appPath & StringTable.GetString(98196449)) Then
+                Kill(AppPaths.appPath & StringTable.GetString(98196449))
             End If
 
             ' Resets the index and count so the next queue starts at 1 again.
             ClearQueue()
 
-            AppGlobals.avv().azv().__n34e2fda3f107f959826e8f10().Text = StringTable.zj(98196466)
-            AppGlobals.avv().azv().__ne3ee384f3218d027b9307fb1().Enabled = True
-            AppGlobals.avv().azv().__nb591f21f070facf15354e9ff().Enabled = True
-            AppGlobals.avv().azv().__n721affe74c687982447c5018().Enabled = True
-            AppGlobals.avv().azv().__n6a8cacddb6406bd2c06792ac().Enabled = True
+            AppGlobals.Forms().MappackListForm().__n34e2fda3f107f959826e8f10().Text = StringTable.GetString(98196466)
+            AppGlobals.Forms().MappackListForm().__ne3ee384f3218d027b9307fb1().Enabled = True
+            AppGlobals.Forms().MappackListForm().__nb591f21f070facf15354e9ff().Enabled = True
+            AppGlobals.Forms().MappackListForm().__n721affe74c687982447c5018().Enabled = True
+            AppGlobals.Forms().MappackListForm().__n6a8cacddb6406bd2c06792ac().Enabled = True
 
             ' Refresh the installed map packs
-            AppState.xu.SyncFiles(AppGlobals.avv().azt().ProgressBar1)
-            AppGlobals.avv().azt().GetFileListBox.Items.Clear()
-            AppState.xu.GetManifest().FillList(AppGlobals.avv().azt().GetFileListBox)
-            AppGlobals.avv().azp().GetMapListBox.Items.Clear()
-            AppState.xu.GetManifest().FillList(AppGlobals.avv().azp().GetMapListBox)
+            AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().ProgressBar1)
+            AppGlobals.Forms().MainForm().GetFileListBox.Items.Clear()
+            AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
+            AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Clear()
+            AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
             Initialize()
         End If
     End Sub
 
     Private Sub ExtractPack(ByVal path As String)
-        _logger.lo(path, AppState.yh)
+        _logger.ExtractArchive(path, AppPaths.appPath)
     End Sub
 
     Public Sub ClearQueue()
@@ -200,9 +200,9 @@ Public NotInheritable Class MappackDownloadController
 
         ' Records are four tokens in order: label, name, key, URL. Reading stops at the end-marker
         ' token.
-        reader = New TokenReader(listReader.ReadToEnd(), StringTable.zj(98196426))
+        reader = New TokenReader(listReader.ReadToEnd(), StringTable.GetString(98196426))
 
-        Do While reader.HasMore() AndAlso reader.Current() <> StringTable.zj(98196439)
+        Do While reader.HasMore() AndAlso reader.Current() <> StringTable.GetString(98196439)
             Dim index As Integer = _packCount
             Dim key, url, name As String
             Dim label As String = reader.Next()
@@ -230,7 +230,7 @@ Public NotInheritable Class MappackDownloadController
             _items(index).Url = url
             ' The label is added in the same step that _packCount grows, keeping the list box
             ' position and the _items index equal.
-            AppGlobals.avv().azv().__ne3ee384f3218d027b9307fb1().Items.Add(label)
+            AppGlobals.Forms().MappackListForm().__ne3ee384f3218d027b9307fb1().Items.Add(label)
             _packCount += 1
         Loop
     End Sub

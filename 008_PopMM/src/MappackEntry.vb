@@ -13,7 +13,7 @@ Public NotInheritable Class MappackEntry
     ''' </summary>
     Public Sub New(ByVal FileName As String)
         myFileName = FileName
-        myFilePath = AppState.xu.GetBasePath() & myFileName
+        myFilePath = AppState.Patcher.GetBasePath() & myFileName
     End Sub
 
     Public Function BaseName() As String

@@ -19,7 +19,7 @@ Public NotInheritable Class MappackList
             If _entries IsNot Nothing Then
                 Dim myLCase() As String = Nothing
                 myLCase = Strings.Split( _
-                    input, StringTable.zj(98197599))
+                    input, StringTable.GetString(98197599))
 
                 Dim LastStringNo As Integer = UBound(myLCase)
 
@@ -29,7 +29,7 @@ Public NotInheritable Class MappackList
                 For i = 0 To UBound(_entries)
                     For i2 = 0 To LastStringNo
                         If myLCase(i2) = _entries(i) Then
-                            myLCase(i2) = StringTable.zj(98195722)
+                            myLCase(i2) = StringTable.GetString(98195722)
                         End If
                         ' Runs once per entry and piece pair, keeping the window responsive on
                         ' long lists.
@@ -39,7 +39,7 @@ Public NotInheritable Class MappackList
 
                 input = String.Empty
                 For i = 0 To LastStringNo
-                    input &= myLCase(i) & StringTable.zj(98197599)
+                    input &= myLCase(i) & StringTable.GetString(98197599)
                 Next
             End If
         End If
@@ -65,7 +65,7 @@ Public NotInheritable Class MappackList
 
                 _entries(Item) = FilePath
 
-                AppGlobals.avv().azt().ListBox1.Items.Add(FilePath)
+                AppGlobals.Forms().MainForm().ListBox1.Items.Add(FilePath)
 
                 ' With NoUpdateListbox True the list box still gets the item; only the file save
                 ' is skipped.
@@ -81,7 +81,7 @@ Public NotInheritable Class MappackList
         ' Using Length + 1 as the new upper bound grows the array by two. With Length 3 the path
         ' goes to index 4, and index 3 stays Nothing, free for the next Add.
         ReDim Preserve _entries(LastIte)
-        AppGlobals.avv().azt().ListBox1.Items.Add(FilePath)
+        AppGlobals.Forms().MainForm().ListBox1.Items.Add(FilePath)
 
         _entries(LastIte) = FilePath
 
@@ -100,8 +100,8 @@ Public NotInheritable Class MappackList
 
                 _entries(Item) = String.Empty
 
-                AppGlobals.avv().azt().ListBox1.Items.RemoveAt( _
-                    AppGlobals.avv().azt().ListBox1.SelectedIndex)
+                AppGlobals.Forms().MainForm().ListBox1.Items.RemoveAt( _
+                    AppGlobals.Forms().MainForm().ListBox1.SelectedIndex)
                 Exit Sub
 
             End If
@@ -116,7 +116,7 @@ Public NotInheritable Class MappackList
     Public Sub Load()
         Dim d As Integer
         Dim pData As String
-        Dim shipfile As String = AppState.yh & StringTable.zj(98195734)
+        Dim shipfile As String = AppPaths.appPath & StringTable.GetString(98195734)
 
         Dim file As System.IO.StreamReader = System.IO.File.OpenText(shipfile)
 
@@ -127,7 +127,7 @@ Public NotInheritable Class MappackList
             ReDim _entries(0)
             _entries(0) = pData
 
-            AppGlobals.avv().azt().ListBox1.Items.Add(_entries(0))
+            AppGlobals.Forms().MainForm().ListBox1.Items.Add(_entries(0))
         End If
 
 
@@ -142,7 +142,7 @@ Public NotInheritable Class MappackList
                 _entries(d) = pData
 
                 Application.DoEvents()
-                AppGlobals.avv().azt().ListBox1.Items.Add(_entries(d))
+                AppGlobals.Forms().MainForm().ListBox1.Items.Add(_entries(d))
             End If
 
         Loop
@@ -157,11 +157,11 @@ Public NotInheritable Class MappackList
         Dim i As Integer
 
         ' Only non-empty slots are written, so positions are packed together on the next Load.
-        If System.IO.File.Exists(AppState.yh & StringTable.zj(98195734)) Then
-            Kill(AppState.yh & StringTable.zj(98195734))
+        If System.IO.File.Exists(AppPaths.appPath & StringTable.GetString(98195734)) Then
+            Kill(AppPaths.appPath & StringTable.GetString(98195734))
         End If
 
-        Dim shipfile As String = AppState.yh & StringTable.zj(98195734)
+        Dim shipfile As String = AppPaths.appPath & StringTable.GetString(98195734)
 
         Dim file As System.IO.StreamWriter = System.IO.File.CreateText(shipfile)
 

@@ -24,7 +24,7 @@ Public NotInheritable Class PageCache
     End Sub
 
     Private Sub OnStreamDownloaded(ByRef data As Stream) Handles listDownloader.StreamDownloaded
-        AppState.Log.Write(StringTable.GetString(98184259), String.Empty, False)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98184259), String.Empty, False)
         Dim line As String
         Dim reader As New StreamReader(data)
         ' Each entry is a marker line followed by name, address and hash lines, and other lines
@@ -72,7 +72,7 @@ Public NotInheritable Class PageCache
             reader.Close()
             client.Dispose()
         Catch ex As Exception
-            AppState.Log.Write(ex.Message, StringTable.GetString(98184615), False)
+            AppState.Log.WriteLogEvent(ex.Message, StringTable.GetString(98184615), False)
             MsgBox(StringTable.GetString(98184634), MsgBoxStyle.OkOnly)
         End Try
     End Sub

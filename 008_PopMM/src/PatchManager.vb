@@ -37,15 +37,15 @@ Partial Public NotInheritable Class PatchManager
     Public Manifest As New MappackCollection
 
     Public Sub New()
-        AppState.xs.kk("CoDManager: Initializing", bf.pf, False)
+        AppState.Log.WriteLogEvent("CoDManager: Initializing", bf.pf, False)
 
         _archive = New ArchiveIndex
-        _basePath = AppPaths.lj & bb.pd
+        _basePath = AppPaths.appPath & bb.pd
 
-        AppState.xs.kk("CoDManager: Path: " & Right(_basePath, 60), bf.pf, False)
+        AppState.Log.WriteLogEvent("CoDManager: Path: " & Right(_basePath, 60), bf.pf, False)
 
         If IO.Directory.Exists(_basePath) = False Then
-            AppState.xs.kk("CoDManager: Campaign folder does not exist - attempting to create", bf.pf, False)
+            AppState.Log.WriteLogEvent("CoDManager: Campaign folder does not exist - attempting to create", bf.pf, False)
             IO.Directory.CreateDirectory(_basePath)
         End If
 
@@ -111,8 +111,8 @@ Partial Public NotInheritable Class PatchManager
     ''' Only the first manifest entry whose content equals e is applied. If none matches, no files
     ''' or lines change.
     ''' </summary>
-    Public Function ApplyEntry(ByVal e As String) As PatchResult
-        Dim result As PatchResult
+    Public Function ApplyEntry(ByVal e As String) As Boolean
+        Dim result As Boolean
 
         ' Loaded before editing so SetLine changes apply on top of the current lines and Save
         ' writes them all back.
@@ -125,11 +125,11 @@ Partial Public NotInheritable Class PatchManager
                 ' before.
                 Entries = Nothing
                 EntryCount = 0
-                _archive.Load(AppState.yh & bb.pd & entry.BaseName())
-                _archive.ReplaceEntry(bb.qe, AppState.yh & bb.qf)
+                _archive.Load(AppPaths.appPath & bb.pd & entry.BaseName())
+                _archive.ReplaceEntry(bb.qe, AppPaths.appPath & bb.qf)
 
                 Dim reader As TokenReader	'to read ini files from buffers
-                Dim fileReader As New IO.StreamReader(AppState.yh & bb.qf)
+                Dim fileReader As New IO.StreamReader(AppPaths.appPath & bb.qf)
 
                 ' The reader holds the whole text, so the file can be closed right away and is not
                 ' held open while parsing.
@@ -169,12 +169,12 @@ Partial Public NotInheritable Class PatchManager
                     'start purge
                     For i As Integer = 1 To 16
                         If IO.File.Exists(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh) Then
-                            AppPaths.lj(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
+                            AppPaths.ClearFileAttributes(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
                             Kill(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
                         End If
 
                         If IO.File.Exists(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi) Then
-                            AppPaths.lj(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
+                            AppPaths.ClearFileAttributes(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
                             Kill(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
                         End If
                     Next
@@ -217,17 +217,17 @@ Partial Public NotInheritable Class PatchManager
         Try
             For i As Integer = 1 To 16
                 If IO.File.Exists(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh) Then
-                    AppPaths.lj(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
+                    AppPaths.ClearFileAttributes(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
                     Kill(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
                 End If
 
                 If IO.File.Exists(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi) Then
-                    AppPaths.lj(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
+                    AppPaths.ClearFileAttributes(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
                     Kill(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
                 End If
 
-                FileCopy(AppState.yh & bb.qk & FileNames(i) & "." & bb.qh, AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
-                FileCopy(AppState.yh & bb.qk & FileNames(i) & "." & bb.qi, AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
+                FileCopy(AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qh, AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
+                FileCopy(AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qi, AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
             Next
 
             AppState.ya.azd(qv.qk, 0)
@@ -265,7 +265,7 @@ Partial Public NotInheritable Class PatchManager
     Public Sub SyncFiles(ByRef e As MMProgressBar)
         If _isSyncing = False Then
             _isSyncing = True
-            AppState.xs.kk("CoDManager: Calculating total size of campaigns", bf.pf, False)
+            AppState.Log.WriteLogEvent("CoDManager: Calculating total size of campaigns", bf.pf, False)
             Dim files As New FileEnumerator(GetBasePath(), bb.ra)
             e.Value = 0
             e.Max = files.Count()

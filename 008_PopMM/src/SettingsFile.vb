@@ -22,7 +22,7 @@ Public NotInheritable Class SettingsFile
     End Sub
 
     Public Sub LoadFile(ByVal fileName As String)
-        AppState.Log.Write(StringTable.GetString(98184496) & fileName & StringTable.GetString(98198846), logCategory, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98184496) & fileName & StringTable.GetString(98198846), logCategory, True)
         ' Kept even when the file is missing, so SaveFile with an empty name still writes here.
         currentFile = fileName
         If Not My.Computer.FileSystem.FileExists(fileName) Then
@@ -49,7 +49,7 @@ Public NotInheritable Class SettingsFile
 
     Public Sub SaveFile(ByVal fileName As String)
         ' This logs the name as passed, which is empty when the current file is used.
-        AppState.Log.Write(StringTable.GetString(98184456) & fileName & StringTable.GetString(98198846), logCategory, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98184456) & fileName & StringTable.GetString(98198846), logCategory, True)
         If fileName = String.Empty Then
             fileName = currentFile
         End If
@@ -72,13 +72,13 @@ Public NotInheritable Class SettingsFile
     End Function
 
     Public Sub SetValue(ByVal key As String, ByVal value As String)
-        AppState.Log.Write(StringTable.GetString(98184472) & key & StringTable.GetString(98199536) & value & StringTable.GetString(98198846), logCategory, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98184472) & key & StringTable.GetString(98199536) & value & StringTable.GetString(98198846), logCategory, True)
         StoreValue(key, value)
     End Sub
 
     Private Sub StoreValue(ByVal key As String, ByVal value As String)
         Dim index As Integer
-        AppState.Log.Write(StringTable.GetString(98184557) & key & StringTable.GetString(98199536) & value & StringTable.GetString(98198846), logCategory, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98184557) & key & StringTable.GetString(98199536) & value & StringTable.GetString(98198846), logCategory, True)
         ' Lookup ignores case. An existing key is overwritten and takes the casing of the new key.
         index = FindKey(key)
         If index = -1 Then
@@ -91,7 +91,7 @@ Public NotInheritable Class SettingsFile
     End Sub
 
     Private Function FindKey(ByVal key As String) As Integer
-        AppState.Log.Write(StringTable.GetString(98184571) & key & StringTable.GetString(98198846), logCategory, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98184571) & key & StringTable.GetString(98198846), logCategory, True)
         For index As Integer = 1 To entryCount
             If LCase(entries(index).Key) = LCase(key) Then
                 Return index

@@ -48,11 +48,11 @@ Public NotInheritable Class SkinEditor
         ' ReadToEnd has already taken the whole text, so the reader can be closed before the
         ' tokens are walked.
         reader.Close()
-        AppGlobals.Forms.SkinForm.SkinList.Items.Clear()
+        AppGlobals.Forms.MainForm.SkinList.Items.Clear()
         While tokens.HasMore
             Dim pageName As String = tokens.Next
             PageNames.Add(pageName)
-            AppGlobals.Forms.SkinForm.SkinList.Items.Add(pageName)
+            AppGlobals.Forms.MainForm.SkinList.Items.Add(pageName)
         End While
     End Sub
     Public Sub ApplyTheme(ByVal skinName As String)
@@ -76,9 +76,9 @@ Public NotInheritable Class SkinEditor
         IconImage = Image.FromFile(BasePath & skinName & StringTable.GetString(98183373))
         ArrowImage = Image.FromFile(BasePath & skinName & StringTable.GetString(98183203))
         PanelImage = Image.FromFile(BasePath & skinName & StringTable.GetString(98183223))
-        AppGlobals.Forms.SkinForm.LogoPicture.Image = LogoImage
-        AppGlobals.Forms.SkinForm.MenuPicture.Image = MenuImage
-        AppGlobals.Forms.SkinForm.HeaderPicture.Image = HeaderImage
+        AppGlobals.Forms.MainForm.LogoPicture.Image = LogoImage
+        AppGlobals.Forms.MainForm.MenuPicture.Image = MenuImage
+        AppGlobals.Forms.MainForm.HeaderPicture.Image = HeaderImage
 
         ' These eight colours go to controls below and are not kept once this method returns.
         Dim formColor, labelColor, panelColor, tabTextColor, selectedTabColor, listBackColor, listTextColor As RgbColor
@@ -121,187 +121,187 @@ Public NotInheritable Class SkinEditor
         AppGlobals.Forms.MainForm.InfoLabel1.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
         AppGlobals.Forms.MainForm.InfoLabel2.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
         AppGlobals.Forms.MainForm.InfoLabel3.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.SkinForm.BackColor = Color.FromArgb(CInt(formColor.Red), CInt(formColor.Green), CInt(formColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs1.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs1.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs1.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs2.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs2.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs2.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.SkinForm.Page1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Page2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Page3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Page4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Page5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Page6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Page7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Page8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Page9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Page10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs3.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs3.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs3.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs4.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs4.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs4.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs5.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs5.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Tabs5.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.SkinForm.Group1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group1.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group2.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group3.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group4.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group5.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group6.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group7.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group8.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Group8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox11.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox12.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox13.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox1.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox2.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox3.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox4.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox5.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox6.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox7.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox9.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox8.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox10.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox11.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox12.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox13.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox1.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox2.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox3.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox4.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox5.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox6.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox7.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox9.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox8.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox10.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox11.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox12.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.StyledBox13.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.SkinList.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.SkinList.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox1.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox1.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox2.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox2.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox3.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox3.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox4.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox4.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox5.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox5.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox6.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox6.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox7.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.SkinForm.ListBox7.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button1.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Button2.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Button3.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Button4.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Button5.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Button6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Button6.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Button7.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Button8.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button9.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.SkinForm.Button10.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.SkinForm.Button10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.BackColor = Color.FromArgb(CInt(formColor.Red), CInt(formColor.Green), CInt(formColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs1.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs1.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs1.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs2.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs2.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs2.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.Page1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Page2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Page3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Page4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Page5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Page6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Page7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Page8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Page9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Page10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs3.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs3.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs3.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs4.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs4.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs4.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs5.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs5.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs5.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.Group1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Group2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Group1.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.Group2.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.Group3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Group3.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.Group4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Group4.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.Group5.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.Group6.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.Group7.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.Group8.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.Group5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Group6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Group7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Group8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox11.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox12.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox13.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox1.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox2.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox3.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox4.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox5.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox6.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox7.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox9.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox8.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox10.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox11.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox12.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox13.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox1.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox2.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox3.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox4.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox5.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox6.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox7.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox9.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox8.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox10.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox11.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox12.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.StyledBox13.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.SkinList.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.SkinList.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox1.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox1.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox2.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox2.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox3.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox3.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox4.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox4.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox5.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox5.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox6.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox6.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox7.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.ListBox7.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button1.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Button2.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Button3.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Button4.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Button5.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Button6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Button6.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Button7.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Button8.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button9.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Button10.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.Button10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
         If useBackground Then
-            AppGlobals.Forms.SkinForm.BackgroundCheck.Checked = True
+            AppGlobals.Forms.MainForm.BackgroundCheck.Checked = True
             ' Read only when the flag is on, so a skin with the background turned off needs no
             ' file under this name.
             backgroundImg = Image.FromFile(BasePath & skinName & StringTable.GetString(98183499))
-            AppGlobals.Forms.SkinForm.BackgroundImage = backgroundImg
+            AppGlobals.Forms.MainForm.BackgroundImage = backgroundImg
             ' The Integer is taken as an ImageLayout value: 0 None, 1 Tile, 2 Center, 3 Stretch, 4
             ' Zoom. Windows Forms rejects any other number with InvalidEnumArgumentException.
-            AppGlobals.Forms.SkinForm.BackgroundImageLayout = backgroundLayout
+            AppGlobals.Forms.MainForm.BackgroundImageLayout = backgroundLayout
         Else
-            AppGlobals.Forms.SkinForm.BackgroundCheck.Checked = False
-            AppGlobals.Forms.SkinForm.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.BackgroundCheck.Checked = False
+            AppGlobals.Forms.MainForm.BackgroundImage = Nothing
         End If
 
         ' This block runs after the panel colours above, so Transparent overrides the panel colour
         ' on Tabs1, Tabs2, Tabs3 and Tabs5 only. When tiling is off, the assignments above have
         ' already put the panel colour back on these tabs.
         If useTile Then
-            AppGlobals.Forms.SkinForm.TileCheck.Checked = True
-            AppGlobals.Forms.SkinForm.Tabs2.BackColor = System.Drawing.Color.Transparent
-            AppGlobals.Forms.SkinForm.Tabs5.BackColor = System.Drawing.Color.Transparent
-            AppGlobals.Forms.SkinForm.Tabs1.BackColor = System.Drawing.Color.Transparent
-            AppGlobals.Forms.SkinForm.Tabs3.BackColor = System.Drawing.Color.Transparent
+            AppGlobals.Forms.MainForm.TileCheck.Checked = True
+            AppGlobals.Forms.MainForm.Tabs2.BackColor = System.Drawing.Color.Transparent
+            AppGlobals.Forms.MainForm.Tabs5.BackColor = System.Drawing.Color.Transparent
+            AppGlobals.Forms.MainForm.Tabs1.BackColor = System.Drawing.Color.Transparent
+            AppGlobals.Forms.MainForm.Tabs3.BackColor = System.Drawing.Color.Transparent
             ' Read only when tiling is on. One Image instance is shared by all ten pages.
             tileImg = Image.FromFile(BasePath & skinName & StringTable.GetString(98183517))
-            AppGlobals.Forms.SkinForm.Page1.BackgroundImage = tileImg
-            AppGlobals.Forms.SkinForm.Page2.BackgroundImage = tileImg
-            AppGlobals.Forms.SkinForm.Page4.BackgroundImage = tileImg
-            AppGlobals.Forms.SkinForm.Page3.BackgroundImage = tileImg
-            AppGlobals.Forms.SkinForm.Page5.BackgroundImage = tileImg
-            AppGlobals.Forms.SkinForm.Page6.BackgroundImage = tileImg
-            AppGlobals.Forms.SkinForm.Page7.BackgroundImage = tileImg
-            AppGlobals.Forms.SkinForm.Page8.BackgroundImage = tileImg
-            AppGlobals.Forms.SkinForm.Page10.BackgroundImage = tileImg
-            AppGlobals.Forms.SkinForm.Page9.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page1.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page2.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page4.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page3.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page5.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page6.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page7.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page8.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page10.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.Page9.BackgroundImage = tileImg
 
             ' Same ImageLayout mapping and range as the background layout: 0 to 4.
-            AppGlobals.Forms.SkinForm.Page1.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.SkinForm.Page2.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.SkinForm.Page3.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.SkinForm.Page4.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.SkinForm.Page5.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.SkinForm.Page6.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.SkinForm.Page7.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.SkinForm.Page8.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.SkinForm.Page9.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.SkinForm.Page10.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page1.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page2.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page3.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page4.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page5.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page6.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page7.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page8.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page9.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.Page10.BackgroundImageLayout = tileLayout
         Else
-            AppGlobals.Forms.SkinForm.TileCheck.Checked = False
-            AppGlobals.Forms.SkinForm.Page1.BackgroundImage = Nothing
-            AppGlobals.Forms.SkinForm.Page2.BackgroundImage = Nothing
-            AppGlobals.Forms.SkinForm.Page4.BackgroundImage = Nothing
-            AppGlobals.Forms.SkinForm.Page3.BackgroundImage = Nothing
-            AppGlobals.Forms.SkinForm.Page5.BackgroundImage = Nothing
-            AppGlobals.Forms.SkinForm.Page6.BackgroundImage = Nothing
-            AppGlobals.Forms.SkinForm.Page7.BackgroundImage = Nothing
-            AppGlobals.Forms.SkinForm.Page8.BackgroundImage = Nothing
-            AppGlobals.Forms.SkinForm.Page10.BackgroundImage = Nothing
-            AppGlobals.Forms.SkinForm.Page9.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TileCheck.Checked = False
+            AppGlobals.Forms.MainForm.Page1.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.Page2.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.Page4.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.Page3.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.Page5.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.Page6.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.Page7.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.Page8.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.Page10.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.Page9.BackgroundImage = Nothing
         End If
 
 
@@ -382,9 +382,9 @@ Public NotInheritable Class SkinEditor
         settings.SaveFile(String.Empty)
         ' ApplyTheme begins with settings.LoadFile, so the new value has to be saved before this
         ' call or the reload would not contain it. settings holds the file of the skin last passed
-        ' to ApplyTheme, while this redraw uses AppState.CurrentSkin; the two must name the same
+        ' to ApplyTheme, while this redraw uses AppState.ThemeName; the two must name the same
         ' skin for the saved colour to show.
-        ApplyTheme(AppState.CurrentSkin)
+        ApplyTheme(AppState.ThemeName)
     End Sub
     Public Enum RgbChannel
         Red = 0
@@ -399,13 +399,13 @@ Public NotInheritable Class SkinEditor
         Select Case channel
             Case RgbChannel.Red
                 SelectedColor.Red = value
-                ApplyColorToPreview(AppGlobals.Forms.SkinForm.ColorPreview)
+                ApplyColorToPreview(AppGlobals.Forms.MainForm.ColorPreview)
             Case RgbChannel.Green
                 SelectedColor.Green = value
-                ApplyColorToPreview(AppGlobals.Forms.SkinForm.ColorPreview)
+                ApplyColorToPreview(AppGlobals.Forms.MainForm.ColorPreview)
             Case RgbChannel.Blue
                 SelectedColor.Blue = value
-                ApplyColorToPreview(AppGlobals.Forms.SkinForm.ColorPreview)
+                ApplyColorToPreview(AppGlobals.Forms.MainForm.ColorPreview)
         End Select
     End Sub
     ''' <summary>
@@ -463,10 +463,10 @@ Public NotInheritable Class SkinEditor
         End Select
         ' A slot number that matches no case leaves color at 0, 0, 0, because a structure local
         ' starts zeroed.
-        AppGlobals.Forms.SkinForm.RedBar.Value = color.Red
-        AppGlobals.Forms.SkinForm.GreenBar.Value = color.Green
-        AppGlobals.Forms.SkinForm.BlueBar.Value = color.Blue
-        AppGlobals.Forms.SkinForm.ColorPreview.BackColor = Drawing.Color.FromArgb(CInt(color.Red), CInt(color.Green), CInt(color.Blue))
+        AppGlobals.Forms.MainForm.RedBar.Value = color.Red
+        AppGlobals.Forms.MainForm.GreenBar.Value = color.Green
+        AppGlobals.Forms.MainForm.BlueBar.Value = color.Blue
+        AppGlobals.Forms.MainForm.ColorPreview.BackColor = Drawing.Color.FromArgb(CInt(color.Red), CInt(color.Green), CInt(color.Blue))
     End Sub
     ''' <summary>
     ''' Uses whatever channel values SelectedColor holds, so all three must already be within 0 to

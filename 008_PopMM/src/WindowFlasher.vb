@@ -18,6 +18,16 @@ Partial Public Class WindowFlasher
         FlashWindowEx(info)
     End Sub
 
+    ''' <summary>What FlashWindowEx flashes (FLASHWINFO flags)</summary>
+    Public Enum FlashMode As UInteger
+        [Stop] = 0
+        Caption = 1
+        Tray = 2
+        All = 3
+        Timer = 4
+        TimerNoForeground = 12
+    End Enum
+
     ''' <summary>
     ''' The field order and types must match the native FLASHWINFO layout that FlashWindowEx reads.
     ''' </summary>

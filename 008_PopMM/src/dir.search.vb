@@ -38,7 +38,7 @@ Public NotInheritable Class LineStore
         Dim myStringBuilder As Text.StringBuilder
 
         Try
-            myFileNumber = New System.IO.StreamReader(AppState.xt & StringTable.zj(98195818))
+            myFileNumber = New System.IO.StreamReader(AppState.xt & StringTable.GetString(98195818))
 
             myByte = 0
             myLastbyte = 0
@@ -87,7 +87,7 @@ Public NotInheritable Class LineStore
             myCount = myItem - 1
 
         Catch ex As Exception
-            MsgBox(StringTable.zj(98195780), CType(CInt(StringTable.zj(98196138)), MsgBoxStyle))
+            MsgBox(StringTable.GetString(98195780), CType(CInt(StringTable.GetString(98196138)), MsgBoxStyle))
         End Try
 
     End Sub
@@ -116,10 +116,10 @@ Public NotInheritable Class LineStore
             Dim nIndex2 As Integer
 
             Try
-                myFileAddress = AppState.xt & StringTable.zj(98195818)
+                myFileAddress = AppState.xt & StringTable.GetString(98195818)
 
                 ' Delete old file
-                AppPaths.lj(myFileAddress)
+                AppPaths.ClearFileAttributes(myFileAddress)
                 If System.IO.File.Exists( _
                           myFileAddress) Then
                     System.IO.File.Delete( _
@@ -152,7 +152,7 @@ Public NotInheritable Class LineStore
                 ' Closing the BinaryWriter also closes the stream it was built on.
                 myBW.Close()
             Catch ex As Exception
-                MsgBox(StringTable.zj(98196150), CType(CInt(StringTable.zj(98196138)), MsgBoxStyle))
+                MsgBox(StringTable.GetString(98196150), CType(CInt(StringTable.GetString(98196138)), MsgBoxStyle))
             End Try
 
         End If
@@ -166,16 +166,16 @@ Public NotInheritable Class LineStore
         Dim myResult As Boolean
 
         Try
-            AppPaths.lj(AppState.xt & StringTable.zj(98196120))
+            AppPaths.ClearFileAttributes(AppState.xt & StringTable.GetString(98196120))
 
-            FileSystem.FileCopy(AppState.yh & StringTable.zj(98196210), AppState.xt & StringTable.zj(98196120))
-            AppState.ya.azd(StringTable.zj(98201236), 0)
+            FileSystem.FileCopy(AppPaths.appPath & StringTable.GetString(98196210), AppState.xt & StringTable.GetString(98196120))
+            AppState.ya.azd(StringTable.GetString(98201236), 0)
             AppState.ya.uf(String.Empty)
             myResult = True
         Catch ex As Exception
-            MsgBox(StringTable.zj(98196185), _
+            MsgBox(StringTable.GetString(98196185), _
                    MsgBoxStyle.OkOnly, _
-                   StringTable.zj(98195997))
+                   StringTable.GetString(98195997))
 
 
             myResult = False

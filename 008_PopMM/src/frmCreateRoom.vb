@@ -53,10 +53,10 @@ Public Class frmCreateRoom
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call.
-        If AppFlags.vd = True Then
-            ' The fader is only created when AppFlags.vd is set, and every later use of it is
+        If AppFlags.UseAnimations = True Then
+            ' The fader is only created when AppFlags.UseAnimations is set, and every later use of it is
             ' guarded by the same flag.
-            formFader = New Fader(Me, 100, Fader.FadeState.LEFT)
+            formFader = New Fader(Me, 100, Fader.FadeState.FadeIn)
         End If
     End Sub
 
@@ -100,7 +100,7 @@ Public Class frmCreateRoom
             ' With an empty name nothing is created and the form stays open. The box is cleared
             ' either way.
             If txtRoomName.Text <> String.Empty Then
-                AppState.ys().gd(txtRoomName.Text)
+                AppState.GetConnection().SendChat(txtRoomName.Text)
                 Visible = False
             End If
             txtRoomName.Text = String.Empty
@@ -115,8 +115,8 @@ Public Class frmCreateRoom
     Private Sub frmCreateRoom_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
         ' Hides through the fader animation when enabled; formFader_WidthChanged then sets Visible
         ' once the slide ends.
-        If AppFlags.vd = True Then
-            formFader.za(Fader.FadeState.RIGHT, True)
+        If AppFlags.UseAnimations = True Then
+            formFader.FadeTo(Fader.FadeState.FadeOut, True)
         Else
             Visible = False
         End If
@@ -130,8 +130,8 @@ Public Class frmCreateRoom
     Private Sub cmdCloseForm_Click(ByVal sender As System.Object, _
                 ByVal e As System.EventArgs) _
                 Handles cmdCloseForm.Click
-        If AppFlags.vd = True Then
-            formFader.za(Fader.FadeState.RIGHT, True)
+        If AppFlags.UseAnimations = True Then
+            formFader.FadeTo(Fader.FadeState.FadeOut, True)
         Else
             Visible = False
         End If
@@ -141,8 +141,8 @@ Public Class frmCreateRoom
     ''' </summary>
     ''' <param name="sElement"></param>
     ''' <remarks></remarks>
-    Private Sub formFader_WidthChanged(ByVal sElement As Fader.FadeState) Handles formFader.WidthChanged
-        Visible = False
+    Private Sub formFader_WidthChanged(ByVal sElement As Fader.FadeState) Handles formFader.FadeFinished
+        If sElement = Fader.FadeState.FadeOut Then Visible = False
     End Sub
     ''' <summary>
     ''' Handles the form being moved.
@@ -233,8 +233,8 @@ Public Class frmCreateRoom
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub StartAnimation()
-        If AppFlags.vd = True Then
-            formFader.za(Fader.FadeState.LEFT, True)
+        If AppFlags.UseAnimations = True Then
+            formFader.FadeTo(Fader.FadeState.FadeIn, True)
             Opacity = 0.85
         End If
 
@@ -302,7 +302,7 @@ Public Class frmCreateRoom
     Private Sub cmdCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCreate.Click
         ' Same rules as pressing Enter in the name box.
         If txtRoomName.Text <> String.Empty Then
-            AppState.ys().gd(txtRoomName.Text)
+            AppState.GetConnection().SendChat(txtRoomName.Text)
             Visible = False
         End If
         txtRoomName.Text = String.Empty

@@ -35,7 +35,7 @@ Public Class frmFixBadFiles
             Dim fn As String = d.Next()
             arcFile(I) = fn
             FileMD5temp(I).FileName = fn
-            FileMD5temp(I).Hash = AppState.MD5.FileToMD5(AppState.dirMaindir & fn)
+            FileMD5temp(I).Hash = AppState.MD5.FileToMD5(AppPaths.appPath & fn)
             FileMD5(I).Hash = GetMD5(ArcList & fn & ".md5")
             FileMD5(I).FileName = fn
             FileMD5(I).IsCorrupt = False
@@ -82,14 +82,14 @@ Public Class frmFixBadFiles
         FileDL.DownloadWithProgress()
     End Sub
 
-    Private Sub VerifyFiles() Handles FileDL.Progress
+    Private Sub VerifyFiles() Handles FileDL.ProgressChanged
         Application.DoEvents()
 
     End Sub
 
     Private Sub InstallDownloadedFile(ByVal index As Long)
         If String.IsNullOrEmpty(DownloadPath) OrElse Not File.Exists(DownloadPath) Then Return
-        Dim target As String = AppState.dirMaindir & FileMD5(index).FileName
+        Dim target As String = AppPaths.appPath & FileMD5(index).FileName
         If AppState.MD5.FileToMD5(DownloadPath) = FileMD5(index).Hash Then
             Dim targetDir As String = Path.GetDirectoryName(target)
             If Not String.IsNullOrEmpty(targetDir) Then Directory.CreateDirectory(targetDir)
@@ -102,7 +102,7 @@ Public Class frmFixBadFiles
         DownloadPath = Nothing
     End Sub
 
-    Private Sub httpDone() Handles FileDL.Completed
+    Private Sub httpDone() Handles FileDL.DownloadCompleted
 
         InstallDownloadedFile(TargetFile)
         FileMD5(TargetFile).IsCorrupt = False
@@ -110,8 +110,8 @@ Public Class frmFixBadFiles
         For I = 0 To arcFile.Length - 1
             If FileMD5(I).IsCorrupt Then
                 ' verify if file exist
-                If File.Exists(AppState.dirMaindir & FileMD5(I).FileName) Then
-                    Kill(AppState.dirMaindir & FileMD5(I).FileName)
+                If File.Exists(AppPaths.appPath & FileMD5(I).FileName) Then
+                    Kill(AppPaths.appPath & FileMD5(I).FileName)
                 End If
                 TargetFile = I
                 DLfile(I)

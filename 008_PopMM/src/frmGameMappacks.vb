@@ -11,7 +11,7 @@ Public Class frmGameMappacks
 
     Public Sub New()
         InitializeComponent()
-        fader = New Fader(Me, 100, Fader.FadeState.fsView)
+        fader = New Fader(Me, 100, Fader.FadeState.FadeIn)
     End Sub
 
     ''' <summary>
@@ -21,8 +21,8 @@ Public Class frmGameMappacks
         Me.Focus()
     End Sub
 
-    Private Sub FadeOnFinish(ByVal state As Fader.FadeState) Handles fader.onFinish
-        If state = Fader.FadeState.fsClosed Then
+    Private Sub FadeOnFinish(ByVal state As Fader.FadeState) Handles fader.FadeFinished
+        If state = Fader.FadeState.FadeOut Then
             Me.Visible = False
         End If
     End Sub
@@ -33,8 +33,8 @@ Public Class frmGameMappacks
     ''' overshoot: from 0 it stops at 200 after 20 ticks.
     ''' </summary>
     Public Sub StartAnimation()
-        If AppFlags.permitOpacity Then
-            fader.fade(Fader.FadeState.fsView, True)
+        If AppFlags.UseAnimations Then
+            fader.FadeTo(Fader.FadeState.FadeIn, True)
             Me.Opacity = 0.85
         End If
 
@@ -91,22 +91,22 @@ Public Class frmGameMappacks
 
 
     Private Sub FGP_Abort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FGP_Abort.Click
-        If AppFlags.permitOpacity Then
-            fader.fade(Fader.FadeState.fsClosed, False)
+        If AppFlags.UseAnimations Then
+            fader.FadeTo(Fader.FadeState.FadeOut, False)
         Else
             Me.Visible = False
         End If
     End Sub
 
     Private Sub FGP_Submit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FGP_Submit.Click
-        AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.MapPack, True, False, gmpString)
-        fader.fade(Fader.FadeState.fsClosed, False)
+        AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Mappack, True, False, gmpString)
+        fader.FadeTo(Fader.FadeState.FadeOut, False)
     End Sub
 
     Private Sub FGP_Maps_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FGP_Maps.SelectedIndexChanged
         ' Match by BaseName against the selected text. If several entries share a name, the last
         ' one wins.
-        For Each tmp As MappackEntry In AppState.MapData.Mappacks._entries
+        For Each tmp As MappackEntry In AppState.Patcher.GetManifest()._entries
             If tmp.BaseName() = FGP_Maps.SelectedItem.ToString Then
                 gmpString = tmp.LoadContent(False)
             End If

@@ -5,7 +5,7 @@ Public Class frmGameScripts
         MapSetup.CurrentMapName = strArg
         ' MapSetup is set first and the request reads it back, so the server and local setup get
         ' the same name.
-        AppState.getInstance.SendTableFlags(ServerConnection.TableOption.RedirectToGame0v1, True, True, MapSetup.CurrentMapName)
+        AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Script, True, True, MapSetup.CurrentMapName)
         ' Hidden, not closed, so the last choice is kept for the next showing.
         Visible = False
     End Sub

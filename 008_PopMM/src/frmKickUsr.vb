@@ -7,7 +7,7 @@ Public Class frmKickUsr
         If IsNumeric(TimeTextBox.Text) Then
             ' Val returns a Double and storing it in a Long rounds it, so "12.5" gives 12.
             nTime = Val(TimeTextBox.Text)
-            AppState.getInstance.SendTableMessage(nUserID, nTime, ReasonTextBox.Text, nUserName)
+            AppState.GetConnection().SendTableMessage(nUserID, nTime, ReasonTextBox.Text, nUserName)
             Visible = False
         End If
     End Sub

@@ -77,8 +77,8 @@ Partial Public Class frmLogin
         AccountLabel.BackColor = Color.Transparent
 
         ' textbox values
-        UserNameTextBox.Text = AppState.Config.ReadValue("PopMMUsername", String.Empty)
-        PasswordTextBox.Text = AppState.Config.ReadValue("PopMMPassword", String.Empty)
+        UserNameTextBox.Text = AppState.Config.GetOrSetValue("PopMMUsername", String.Empty)
+        PasswordTextBox.Text = AppState.Config.GetOrSetValue("PopMMPassword", String.Empty)
         CommentLabel.Text = "Unable loading mapserver... load again?"
 
         ' disable
@@ -92,15 +92,15 @@ Partial Public Class frmLogin
 
         AppState.Patcher = New PatchManager
         AppState.Patcher.SyncFiles(LoginProgressBar)
-        AppState.Patcher.GetManifest().FillList(AppGlobals.GetForms().GetMainForm().GetFileListBox)
-        AppState.Patcher.GetManifest().FillList(AppGlobals.GetForms().GetMappacksForm().GetMapListBox)
+        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
+        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
 
         AppState.Downloader = New MappackDownloadController
 
         AppState.Loader = New BulkLoader
         AppState.Loader.LoadFiles(LoginProgressBar)
-        AppState.Loader.GetPopulator().PopulateList(AppGlobals.GetForms().GetMainForm().ListBox5)
-        AppState.Loader.GetPopulator().PopulateList(AppGlobals.GetForms().GetScriptsForm().ScriptListBox)
+        AppState.Loader.GetPopulator().PopulateList(AppGlobals.Forms().MainForm().ListBox5)
+        AppState.Loader.GetPopulator().PopulateList(AppGlobals.Forms().ScriptsForm().ScriptListBox)
 
         ' hide progress bar
         LoginProgressBar.Visible = False
@@ -140,7 +140,7 @@ Partial Public Class frmLogin
         ServerComboBox.Items.Clear()
 
         ' get last server
-        Dim lastServer As String = AppState.Config.ReadValue("PopMMServer2", String.Empty)
+        Dim lastServer As String = AppState.Config.GetOrSetValue("PopMMServer2", String.Empty)
 
         ' add default value
         Dim curSelIt As Integer = 0, i As Integer = 0
@@ -188,13 +188,13 @@ Partial Public Class frmLogin
     ' close form, connect
     ' -----------------------------------------------------------------------------
     Private Sub CloseButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseButton.Click
-        fader.Fade(Fader.FadeState.FadeOut, True)
+        fader.FadeTo(Fader.FadeState.FadeOut, True)
         closingNow = True
     End Sub
-    Private Sub fader_StateDone(ByVal sv As Fader.FadeState) Handles fader.StateDone
+    Private Sub fader_StateDone(ByVal sv As Fader.FadeState) Handles fader.FadeFinished
         If sv = Fader.FadeState.FadeIn Then Me.Opacity = 0.93
         If sv = Fader.FadeState.FadeOut Then
-            If closingNow Then AppState.Quit()
+            If closingNow Then AppState.ExitApplication()
             Me.Visible = False
         End If
     End Sub
@@ -206,9 +206,9 @@ Partial Public Class frmLogin
         ConnectButton.Enabled = False
 
         ' set options
-        AppState.Config.WriteValue("PopMMUsername", UserNameTextBox.Text)
-        AppState.Config.WriteValue("PopMMPassword", PasswordTextBox.Text)
-        AppState.Config.WriteValue("PopMMServer2", sList.GetPageAddress(ServerComboBox.SelectedIndex))
+        AppState.Config.SetValue("PopMMUsername", UserNameTextBox.Text)
+        AppState.Config.SetValue("PopMMPassword", PasswordTextBox.Text)
+        AppState.Config.SetValue("PopMMServer2", sList.GetPageAddress(ServerComboBox.SelectedIndex))
 
         ' disable
         enableControls(False)

@@ -8,9 +8,9 @@ Public Class frmMapDlRequest
     Public Sub New()
         Me.InitializeComponent()
 
-        ' fader stays Nothing unless AppFlags.vd is set; guard every fader call with that flag.
-        If AppFlags.vd Then
-            fader = New Fader(Me, 100, Fader.FadeState.FadedIn)
+        ' fader stays Nothing unless AppFlags.UseAnimations is set; guard every fader call with that flag.
+        If AppFlags.UseAnimations Then
+            fader = New Fader(Me, 100, Fader.FadeState.FadeIn)
         End If
     End Sub
 
@@ -20,8 +20,8 @@ Public Class frmMapDlRequest
         Me.Focus()
     End Sub
 
-    Private Sub fader_StatusChange(ByVal newValue As Fader.FadeState) Handles fader.StatusChange
-        If newValue = Fader.FadeState.FadedOut Then
+    Private Sub fader_StatusChange(ByVal newValue As Fader.FadeState) Handles fader.FadeFinished
+        If newValue = Fader.FadeState.FadeOut Then
             Me.Visible = False
         End If
     End Sub
@@ -32,8 +32,8 @@ Public Class frmMapDlRequest
     Public Sub StartAnimation()
         mappackDownloader.ayb()
 
-        If AppFlags.vd Then
-            fader.za(Fader.FadeState.FadedIn, True)
+        If AppFlags.UseAnimations Then
+            fader.FadeTo(Fader.FadeState.FadeIn, True)
             Me.Opacity = 0.85
 
         End If
@@ -87,8 +87,8 @@ Public Class frmMapDlRequest
 
 
     Private Sub CancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
-        If AppFlags.vd Then
-            fader.za(Fader.FadeState.FadedOut, False)
+        If AppFlags.UseAnimations Then
+            fader.FadeTo(Fader.FadeState.FadeOut, False)
         Else
             Me.Visible = False
         End If
@@ -100,7 +100,7 @@ Public Class frmMapDlRequest
         ' Disabling both buttons keeps the status update and download from being sent twice.
         ApproveButton.Enabled = False
         CancelButton.Enabled = False
-        AppState.ys().SendPlayerStatus(ServerConnection.SeatStatus.Downloading)
+        AppState.GetConnection().SendPlayerStatus(ServerConnection.SeatStatus.Downloading)
 
         mappackDownloader.oa(CRCofRequestedMappack)
 

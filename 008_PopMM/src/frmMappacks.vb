@@ -11,7 +11,7 @@ Public Class frmMappacks
 
     Public Sub Initialize()
 
-        AppState.MAPPACKS.GetRepo()
+        AppState.Downloader.Initialize()
 
     End Sub
 
@@ -63,12 +63,12 @@ Public Class frmMappacks
             If LstPacks.GetItemCheckState(intX) = CheckState.Checked Then
 
                 ' The pack is queued by its list position, not by the item itself.
-                AppState.MAPPACKS.QueueMappack(intX)
+                AppState.Downloader.QueueMappack(intX)
 
             End If
         Next
 
-        AppState.MAPPACKS.DownloadMappacks()
+        AppState.Downloader.DownloadNext()
 
         ' The list is cleared only after every ticked position has been queued; the controls
         ' disabled above stay disabled here.

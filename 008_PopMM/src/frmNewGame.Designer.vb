@@ -38,7 +38,7 @@ Partial Class frmNewGame
         Me.txtPassword.BackColor = System.Drawing.Color.Black
         Me.txtPassword.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.txtPassword.Location = New System.Drawing.Point(12, 134)
-        Me.txtPassword.Name = StringResolver.GetString(98231413)
+        Me.txtPassword.Name = StringTable.GetString(98231413)
         Me.txtPassword.Size = New System.Drawing.Size(103, 20)
         Me.txtPassword.TabIndex = 5
         Me.txtPassword.Visible = False
@@ -60,69 +60,69 @@ Partial Class frmNewGame
         Me.gPlayers.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.gPlayers.Location = New System.Drawing.Point(12, 160)
         Me.gPlayers.Moveable = False
-        Me.gPlayers.Name = StringResolver.GetString(98231367)
+        Me.gPlayers.Name = StringTable.GetString(98231367)
         Me.gPlayers.Size = New System.Drawing.Size(139, 111)
         Me.gPlayers.TabIndex = 8
         Me.gPlayers.TabStop = False
-        Me.gPlayers.Text = StringResolver.GetString(98231380)
+        Me.gPlayers.Text = StringTable.GetString(98231380)
         '
         'rPlayers4
         '
         Me.rPlayers4.AutoSize = True
         Me.rPlayers4.BackColor = System.Drawing.Color.FromArgb(CType(CType(28, Byte), Integer), CType(CType(55, Byte), Integer), CType(CType(64, Byte), Integer))
-        Me.rPlayers4.checkedImage = CType(resources.GetObject(StringResolver.GetString(98231724)), System.Drawing.Image)
-        Me.rPlayers4.Font = New System.Drawing.Font(StringResolver.GetString(98186448), 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.rPlayers4.checkedImage = CType(resources.GetObject(StringTable.GetString(98231724)), System.Drawing.Image)
+        Me.rPlayers4.Font = New System.Drawing.Font(StringTable.GetString(98186448), 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.rPlayers4.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.rPlayers4.Location = New System.Drawing.Point(19, 78)
-        Me.rPlayers4.Name = StringResolver.GetString(98231691)
+        Me.rPlayers4.Name = StringTable.GetString(98231691)
         Me.rPlayers4.Size = New System.Drawing.Size(84, 20)
         Me.rPlayers4.TabIndex = 11
-        Me.rPlayers4.Text = StringResolver.GetString(98231707)
-        Me.rPlayers4.uncheckedImage = CType(resources.GetObject(StringResolver.GetString(98231787)), System.Drawing.Image)
+        Me.rPlayers4.Text = StringTable.GetString(98231707)
+        Me.rPlayers4.uncheckedImage = CType(resources.GetObject(StringTable.GetString(98231787)), System.Drawing.Image)
         Me.rPlayers4.UseVisualStyleBackColor = False
         '
         'rPlayers3
         '
         Me.rPlayers3.AutoSize = True
-        Me.rPlayers3.checkedImage = CType(resources.GetObject(StringResolver.GetString(98231752)), System.Drawing.Image)
-        Me.rPlayers3.Font = New System.Drawing.Font(StringResolver.GetString(98186448), 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.rPlayers3.checkedImage = CType(resources.GetObject(StringTable.GetString(98231752)), System.Drawing.Image)
+        Me.rPlayers3.Font = New System.Drawing.Font(StringTable.GetString(98186448), 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.rPlayers3.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.rPlayers3.Location = New System.Drawing.Point(19, 54)
-        Me.rPlayers3.Name = StringResolver.GetString(98231591)
+        Me.rPlayers3.Name = StringTable.GetString(98231591)
         Me.rPlayers3.Size = New System.Drawing.Size(84, 20)
         Me.rPlayers3.TabIndex = 10
         Me.rPlayers3.TabStop = True
-        Me.rPlayers3.Text = StringResolver.GetString(98231607)
-        Me.rPlayers3.uncheckedImage = CType(resources.GetObject(StringResolver.GetString(98231559)), System.Drawing.Image)
+        Me.rPlayers3.Text = StringTable.GetString(98231607)
+        Me.rPlayers3.uncheckedImage = CType(resources.GetObject(StringTable.GetString(98231559)), System.Drawing.Image)
         Me.rPlayers3.UseVisualStyleBackColor = True
         '
         'rPlayers2
         '
         Me.rPlayers2.AutoSize = True
         Me.rPlayers2.Checked = True
-        Me.rPlayers2.checkedImage = CType(resources.GetObject(StringResolver.GetString(98231652)), System.Drawing.Image)
-        Me.rPlayers2.Font = New System.Drawing.Font(StringResolver.GetString(98186448), 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.rPlayers2.checkedImage = CType(resources.GetObject(StringTable.GetString(98231652)), System.Drawing.Image)
+        Me.rPlayers2.Font = New System.Drawing.Font(StringTable.GetString(98186448), 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.rPlayers2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.rPlayers2.Location = New System.Drawing.Point(19, 28)
-        Me.rPlayers2.Name = StringResolver.GetString(98231619)
+        Me.rPlayers2.Name = StringTable.GetString(98231619)
         Me.rPlayers2.Size = New System.Drawing.Size(84, 20)
         Me.rPlayers2.TabIndex = 9
         Me.rPlayers2.TabStop = True
-        Me.rPlayers2.Text = StringResolver.GetString(98231635)
-        Me.rPlayers2.uncheckedImage = CType(resources.GetObject(StringResolver.GetString(98231971)), System.Drawing.Image)
+        Me.rPlayers2.Text = StringTable.GetString(98231635)
+        Me.rPlayers2.uncheckedImage = CType(resources.GetObject(StringTable.GetString(98231971)), System.Drawing.Image)
         Me.rPlayers2.UseVisualStyleBackColor = True
         '
         'cPassworded
         '
         Me.cPassworded.AutoSize = True
-        Me.cPassworded.checkedImage = CType(resources.GetObject(StringResolver.GetString(98231936)), System.Drawing.Image)
+        Me.cPassworded.checkedImage = CType(resources.GetObject(StringTable.GetString(98231936)), System.Drawing.Image)
         Me.cPassworded.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.cPassworded.Location = New System.Drawing.Point(12, 104)
-        Me.cPassworded.Name = StringResolver.GetString(98232033)
+        Me.cPassworded.Name = StringTable.GetString(98232033)
         Me.cPassworded.Size = New System.Drawing.Size(77, 24)
         Me.cPassworded.TabIndex = 9
-        Me.cPassworded.Text = StringResolver.GetString(98232051)
-        Me.cPassworded.uncheckedImage = CType(resources.GetObject(StringResolver.GetString(98232000)), System.Drawing.Image)
+        Me.cPassworded.Text = StringTable.GetString(98232051)
+        Me.cPassworded.uncheckedImage = CType(resources.GetObject(StringTable.GetString(98232000)), System.Drawing.Image)
         Me.cPassworded.UseVisualStyleBackColor = True
         '
         'cmdCreate
@@ -137,10 +137,10 @@ Partial Class frmNewGame
         Me.cmdCreate.color8 = System.Drawing.Color.FromArgb(CType(CType(110, Byte), Integer), CType(CType(120, Byte), Integer), CType(CType(120, Byte), Integer))
         Me.cmdCreate.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.cmdCreate.Location = New System.Drawing.Point(12, 287)
-        Me.cmdCreate.Name = StringResolver.GetString(98187008)
+        Me.cmdCreate.Name = StringTable.GetString(98187008)
         Me.cmdCreate.Size = New System.Drawing.Size(103, 28)
         Me.cmdCreate.TabIndex = 10
-        Me.cmdCreate.Text = StringResolver.GetString(98187024)
+        Me.cmdCreate.Text = StringTable.GetString(98187024)
         Me.cmdCreate.UseVisualStyleBackColor = True
         '
         'cmdCloseForm
@@ -153,37 +153,37 @@ Partial Class frmNewGame
         Me.cmdCloseForm.color6 = System.Drawing.Color.FromArgb(CType(CType(142, Byte), Integer), CType(CType(151, Byte), Integer), CType(CType(157, Byte), Integer))
         Me.cmdCloseForm.color7 = System.Drawing.Color.FromArgb(CType(CType(103, Byte), Integer), CType(CType(112, Byte), Integer), CType(CType(118, Byte), Integer))
         Me.cmdCloseForm.color8 = System.Drawing.Color.FromArgb(CType(CType(110, Byte), Integer), CType(CType(120, Byte), Integer), CType(CType(120, Byte), Integer))
-        Me.cmdCloseForm.Font = New System.Drawing.Font(StringResolver.GetString(98186448), 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmdCloseForm.Font = New System.Drawing.Font(StringTable.GetString(98186448), 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmdCloseForm.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
         Me.cmdCloseForm.Location = New System.Drawing.Point(173, 6)
-        Me.cmdCloseForm.Name = StringResolver.GetString(98186285)
+        Me.cmdCloseForm.Name = StringTable.GetString(98186285)
         Me.cmdCloseForm.Size = New System.Drawing.Size(27, 22)
         Me.cmdCloseForm.TabIndex = 28
-        Me.cmdCloseForm.Text = StringResolver.GetString(98186302)
+        Me.cmdCloseForm.Text = StringTable.GetString(98186302)
         Me.cmdCloseForm.UseVisualStyleBackColor = True
         '
         'Label1
         '
         Me.Label1.AutoSize = True
         Me.Label1.BackColor = System.Drawing.Color.Transparent
-        Me.Label1.Font = New System.Drawing.Font(StringResolver.GetString(98186448), 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Font = New System.Drawing.Font(StringTable.GetString(98186448), 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.Label1.Location = New System.Drawing.Point(9, 9)
-        Me.Label1.Name = StringResolver.GetString(98187043)
+        Me.Label1.Name = StringTable.GetString(98187043)
         Me.Label1.Size = New System.Drawing.Size(85, 16)
         Me.Label1.TabIndex = 29
-        Me.Label1.Text = StringResolver.GetString(98231843)
+        Me.Label1.Text = StringTable.GetString(98231843)
         '
         'lInfo
         '
         Me.lInfo.BackColor = System.Drawing.Color.Transparent
-        Me.lInfo.Font = New System.Drawing.Font(StringResolver.GetString(98186448), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lInfo.Font = New System.Drawing.Font(StringTable.GetString(98186448), 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lInfo.ForeColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.lInfo.Location = New System.Drawing.Point(9, 36)
-        Me.lInfo.Name = StringResolver.GetString(98231859)
+        Me.lInfo.Name = StringTable.GetString(98231859)
         Me.lInfo.Size = New System.Drawing.Size(191, 65)
         Me.lInfo.TabIndex = 7
-        Me.lInfo.Text = StringResolver.GetString(98231871)
+        Me.lInfo.Text = StringTable.GetString(98231871)
         '
         'frmNewGame
         '
@@ -201,9 +201,9 @@ Partial Class frmNewGame
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = StringResolver.GetString(98232248)
+        Me.Name = StringTable.GetString(98232248)
         Me.ShowInTaskbar = False
-        Me.Text = StringResolver.GetString(98232203)
+        Me.Text = StringTable.GetString(98232203)
         Me.TopMost = True
         Me.gPlayers.ResumeLayout(False)
         Me.gPlayers.PerformLayout()

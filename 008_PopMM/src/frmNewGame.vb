@@ -80,7 +80,7 @@ Public Class frmNewGame
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
-        If AppFlags.UseAnimations Then fader = New Fader(Me, 100, Fader.FadeState.FadeOut)
+        If AppFlags.UseAnimations Then fader = New Fader(Me, 100, Fader.FadeState.FadeIn)
 
     End Sub
 
@@ -98,13 +98,13 @@ Public Class frmNewGame
         ' Text typed while the box is unchecked is ignored.
         If cPassworded.Checked Then pass = txtPassword.Text
 
-        With AppState.GetInstance()
-            .CreateGame(maxplayers, pass, False)
+        With AppState.GetConnection()
+            .ShowLobby(maxplayers, pass, False)
         End With
     End Sub
     Private Sub cancel(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCloseForm.Click
         If AppFlags.UseAnimations Then
-            fader.StartAnimation(Fader.FadeState.FadeIn, False)
+            fader.FadeTo(Fader.FadeState.FadeOut, False)
         Else
             Me.Visible = False
         End If
@@ -114,18 +114,18 @@ Public Class frmNewGame
     ''' </summary>
     Private Sub frmNewGame_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
         If AppFlags.UseAnimations Then
-            fader.StartAnimation(Fader.FadeState.FadeIn, False)
+            fader.FadeTo(Fader.FadeState.FadeOut, False)
         Else
             Me.Visible = False
         End If
     End Sub
 
     ''' <summary>
-    ''' Closing runs the FadeIn direction, so only its completion hides the form.
+    ''' Closing runs the FadeOut direction, so only its completion hides the form.
     ''' </summary>
-    Private Sub FadingDone(ByVal direction As Fader.FadeState) Handles fader.FadingCompleted
+    Private Sub FadingDone(ByVal direction As Fader.FadeState) Handles fader.FadeFinished
         If AppFlags.UseAnimations Then
-            If direction = Fader.FadeState.FadeIn Then
+            If direction = Fader.FadeState.FadeOut Then
                 Me.Visible = False
             End If
         End If
@@ -139,7 +139,7 @@ Public Class frmNewGame
     Public Sub StartAnimation()
         If AppFlags.UseAnimations Then
             'Start The animations
-            fader.StartAnimation(Fader.FadeState.FadeOut, True)
+            fader.FadeTo(Fader.FadeState.FadeIn, True)
             Me.Opacity = 0.85
         End If
         tmr = New System.Windows.Forms.Timer

@@ -12,7 +12,7 @@ Public Class frmNotify
         ' Dieser Aufruf ist für den Windows Form-Designer erforderlich.
         InitializeComponent()
 
-        Me.fader = New Fader(Me, 100, Fader.FadeState.Normal)
+        Me.fader = New Fader(Me, 100, Fader.FadeState.FadeIn)
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
 
@@ -28,7 +28,7 @@ Public Class frmNotify
 
         Me.SignInLabel.Text = UserAlertName
 
-        Me.fader.FadeTo(Fader.FadeState.Normal, True)
+        Me.fader.FadeTo(Fader.FadeState.FadeIn, True)
         Me.Opacity = 0.85
 
         tmr = New Timer
@@ -97,7 +97,7 @@ Public Class frmNotify
         End If
     End Sub
 
-    Private Sub fader_NewFader(ByVal newstate As Fader.FadeState) Handles fader.NewFader
+    Private Sub fader_NewFader(ByVal newstate As Fader.FadeState) Handles fader.FadeFinished
         If newstate = Fader.FadeState.FadeIn Then
             Me.Opacity = 0.93
         End If

@@ -1,0 +1,32 @@
+Imports MMControls
+
+''' <summary>The installed map scripts: lists the files of the scripts folder and fills lists with their names</summary>
+Public NotInheritable Class BulkLoader
+    Private ReadOnly _folder As String = AppPaths.appPath & "scripts\"
+    Private ReadOnly _names As New List(Of String)
+
+    ''' <summary>Reads the names of the installed scripts; the bar counts the files read</summary>
+    Public Sub LoadFiles(ByRef e As MMProgressBar)
+        IO.Directory.CreateDirectory(_folder)
+        Dim files As New FileEnumerator(_folder)
+        e.Value = 0
+        e.Max = files.Count()
+        _names.Clear()
+        While files.HasNext()
+            _names.Add(files.NextFile(False))
+            e.Value += 1
+        End While
+    End Sub
+
+    Public Function GetPopulator() As BulkLoader
+        Return Me
+    End Function
+
+    ''' <summary>Fills the list with the installed scripts' names</summary>
+    Public Sub PopulateList(ByVal list As ListBox)
+        list.Items.Clear()
+        For Each name As String In _names
+            list.Items.Add(name)
+        Next
+    End Sub
+End Class

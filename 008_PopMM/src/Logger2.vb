@@ -1,0 +1,8 @@
+''' <summary>Opens the program's log file</summary>
+Public Module Logger2
+    ''' <summary>Creates the log file, and its folder when missing, and makes it the program's log</summary>
+    Public Sub Open(ByVal filePath As String)
+        System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(filePath))
+        AppState.Log = New LogWriter(filePath)
+    End Sub
+End Module
