@@ -24,7 +24,7 @@ Public Class GroupRegistry
     End Sub
 
     Friend Sub RaiseGroupAdded(ByRef group As SlotGroup)
-        AppState.Log.WriteLine(StringTable.GetString(98200163) & group.GetGroupId() & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200163) & group.GetGroupId() & StringTable.GetString(98198846), _strDebugName, True)
         If group IsNot Nothing Then
             ' RaiseGroupAdded and RaiseGroupRemoved both remove the group by ID and then raise
             ' Changed.
@@ -34,7 +34,7 @@ Public Class GroupRegistry
     End Sub
 
     Friend Sub RaiseGroupRemoved(ByRef group As SlotGroup)
-        AppState.Log.WriteLine(StringTable.GetString(98200184) & group.GetGroupId() & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200184) & group.GetGroupId() & StringTable.GetString(98198846), _strDebugName, True)
         If group IsNot Nothing Then
             RemoveGroup(group.GetGroupId())
             RaiseEvent Changed()
@@ -53,17 +53,17 @@ Public Class GroupRegistry
     ''' <param name="groupId">The group ID.</param>
     ''' <returns>True if the group was found.</returns>
     Public Function RemoveGroup(ByVal groupId As Integer) As Boolean
-        AppState.Log.WriteLine(StringTable.GetString(98200149) & groupId & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200149) & groupId & StringTable.GetString(98198846), _strDebugName, True)
         ' Only the first group with this ID is cleared. The array never shrinks, and the gap is
         ' reused by GetFirstEmpty.
         For index As Integer = 0 To UBound(_clients)
             If _clients(index) IsNot Nothing AndAlso _clients(index).GetGroupId() = groupId Then
                 _clients(index) = Nothing
-                AppState.Log.WriteLine(StringTable.GetString(98200487), _strDebugName, True)
+                AppState.Log.WriteLogEvent(StringTable.GetString(98200487), _strDebugName, True)
                 Return True
             End If
         Next
-        AppState.Log.WriteLine(StringTable.GetString(98200506), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200506), _strDebugName, True)
         Return False
     End Function
 
@@ -73,27 +73,27 @@ Public Class GroupRegistry
     ''' <param name="itemId">The ID of the character.</param>
     ''' <param name="flag">Only written to the log.</param>
     Public Sub RemoveItemFromAll(ByVal itemId As Integer, ByVal flag As Boolean)
-        AppState.Log.WriteLine(StringTable.GetString(98200473) & itemId & StringTable.GetString(98199536) & flag & StringTable.GetString(98198846), String.Empty, False)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200473) & itemId & StringTable.GetString(98199536) & flag & StringTable.GetString(98198846), String.Empty, False)
         Dim clientGroup As SlotGroup
         For Each clientGroup In Me._clients
             ' And binds tighter than Or, so this reads: not visible, or visible while there is no
             ' host. Neither operator short-circuits, so GetHost is called for every non-Nothing
             ' group.
-            If clientGroup IsNot Nothing AndAlso (Not clientGroup.GetVisible() Or clientGroup.GetVisible() And AppState.Connection.GetHost() Is Nothing) Then
+            If clientGroup IsNot Nothing AndAlso (Not clientGroup.GetVisible() Or clientGroup.GetVisible() And AppState.GameMonitor.FindGameProcess() Is Nothing) Then
                 clientGroup.RemoveItem(itemId)
             End If
         Next
     End Sub
 
     Public Function FindGroup(ByVal groupId As Integer) As SlotGroup
-        AppState.Log.WriteLine(StringTable.GetString(98200567) & groupId & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200567) & groupId & StringTable.GetString(98198846), _strDebugName, True)
         Dim clientGroup As SlotGroup
         For Each clientGroup In Me._clients
             If clientGroup IsNot Nothing AndAlso clientGroup.GetGroupId() = groupId Then
                 Return clientGroup
             End If
         Next
-        AppState.Log.WriteLine(StringTable.GetString(98200516), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200516), _strDebugName, True)
         Return Nothing
     End Function
 
@@ -104,7 +104,7 @@ Public Class GroupRegistry
     ''' <param name="label">The label of the group.</param>
     ''' <param name="character">The character for the first slot.</param>
     Public Function AddGroup(ByVal slotCount As Integer, ByVal label As String, ByRef character As CharacterInfo) As SlotGroup
-        AppState.Log.WriteLine(StringTable.GetString(98200530) & slotCount & StringTable.GetString(98199536) & label & StringTable.GetString(98199536) & character.GetName() & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200530) & slotCount & StringTable.GetString(98199536) & label & StringTable.GetString(98199536) & character.GetName() & StringTable.GetString(98198846), _strDebugName, True)
 
         ' IDs start at 1 and are never reused, even after a group is removed. AddGroupWithKey does
         ' not advance this counter and does not check for an existing ID.
@@ -118,7 +118,7 @@ Public Class GroupRegistry
     ''' </summary>
     Public Function AddGroupWithKey(ByVal slotCount As Integer, ByVal label As String, ByRef character As CharacterInfo, ByVal groupId As Integer) As SlotGroup
         Dim index As Integer
-        AppState.Log.WriteLine(StringTable.GetString(98200530) & slotCount & StringTable.GetString(98199536) & label & StringTable.GetString(98199536) & character.GetName() & StringTable.GetString(98199536) & groupId & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200530) & slotCount & StringTable.GetString(98199536) & label & StringTable.GetString(98199536) & character.GetName() & StringTable.GetString(98199536) & groupId & StringTable.GetString(98198846), _strDebugName, True)
         ' Gaps left by RemoveGroup are filled before the array grows.
         index = GetFirstEmpty()
         Me._clients(index) = New SlotGroup(Me, groupId, slotCount, label, character)
@@ -130,7 +130,7 @@ Public Class GroupRegistry
     ''' </summary>
     ''' <returns>The group ID, or -1.</returns>
     Public Function FindGroupIdForItem(ByVal itemId As Integer) As Integer
-        AppState.Log.WriteLine(StringTable.GetString(98200106) & itemId & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200106) & itemId & StringTable.GetString(98198846), _strDebugName, True)
         Dim clientGroup As SlotGroup
         For Each clientGroup In Me._clients
             ' The first group in array order that holds the character wins, including a group
@@ -147,7 +147,7 @@ Public Class GroupRegistry
     ''' </summary>
     ''' <returns>The first free index.</returns>
     Private Function GetFirstEmpty() As Integer
-        AppState.Log.WriteLine(StringTable.GetString(98200356), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200356), _strDebugName, True)
         For index As Integer = 0 To UBound(_clients)
             If _clients(index) Is Nothing Then
                 Return index
@@ -163,7 +163,7 @@ Public Class GroupRegistry
     ''' Returns all groups that are set.
     ''' </summary>
     Public Function GetNonEmptyGroups() As SlotGroup()
-        AppState.Log.WriteLine(StringTable.GetString(98200376), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200376), _strDebugName, True)
         Dim temp As SlotGroup
         ' When no group is set, this stays Nothing rather than becoming an empty array, so callers
         ' must check for Nothing.

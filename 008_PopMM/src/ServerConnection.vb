@@ -62,11 +62,11 @@ Partial Public NotInheritable Class ServerConnection
     ' Login sends this hash, never the raw password.
     userIdentifier = AppPaths.HashPassword(password)
 
-    AppState.Log.NewLine(StringTable.GetString(98198566), StringTable.GetString(98198585), False)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198566), StringTable.GetString(98198585), False)
 
     mySocket = New MSWinsockLib.WinsockClass()
 
-    AppState.Log.NewLine(StringTable.GetString(98198532) & server & StringTable.GetString(98198624) & CStr(serverPort), "", False)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198532) & server & StringTable.GetString(98198624) & CStr(serverPort), "", False)
 
     ' Connect is the last step, so the server, credentials, managers and router exist before any
     ' socket event can arrive.
@@ -133,15 +133,15 @@ Partial Public NotInheritable Class ServerConnection
     End Get
   End Property
 
-  Public Sub SendHandshake()
-    AppState.Log.NewLine(StringTable.GetString(98198632) & server & StringTable.GetString(98198624) & CStr(serverPort), "", False)
-    AppState.Log.NewLine(StringTable.GetString(98198652), "", False)
+  Public Sub SendHandshake() Handles mySocket.ConnectEvent
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198632) & server & StringTable.GetString(98198624) & CStr(serverPort), "", False)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198652), "", False)
 
     Me.MMProgressBar.Value += 1
     mySocket.SendData(StringTable.GetString(98198617))
   End Sub
 
-  Public Sub Disconnect()
+  Public Sub Disconnect() Handles mySocket.CloseEvent
 
     mySocket.Close()
     AppGlobals.Forms().LoginForm().Visible = True
@@ -158,7 +158,7 @@ Partial Public NotInheritable Class ServerConnection
                                ByVal Source As String, ByVal HelpFile As String, ByVal HelpContext As String, _
                                ByRef CancelDisplay As Boolean) Handles mySocket.[Error]
 
-    AppState.Log.NewLine(StringTable.GetString(98198947) & Description, "", False)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198947) & Description, "", False)
 
     Disconnect()
     ' The status text is set after Disconnect has brought the login form back.
@@ -199,7 +199,7 @@ Partial Public NotInheritable Class ServerConnection
     loginMessage.AddArgument(username)
     loginMessage.AddArgument(userIdentifier)
     loginMessage.AddArgument(CRCofPassword)
-    AppState.Log.NewLine(StringTable.GetString(98198927) & username & StringTable.GetString(98199010) & CRCofPassword, StringTable.GetString(98198585), False)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198927) & username & StringTable.GetString(98199010) & CRCofPassword, StringTable.GetString(98198585), False)
     SendThroughSocket(loginMessage)
   End Sub
 
@@ -225,7 +225,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Private Sub processLoginResult(ByVal result As ConnectResult, ByVal Message As Packet)
-    AppState.Log.NewLine(StringTable.GetString(98198831) & CStr(result) & StringTable.GetString(98198846), "", False)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198831) & CStr(result) & StringTable.GetString(98198846), "", False)
 
     Dim reasonText As String
     Select Case result
@@ -262,11 +262,11 @@ Partial Public NotInheritable Class ServerConnection
       ' not read further.
       localUserID = Message.ReadInt()
       localRoomName = Message.ReadString()
-      AppState.Log.NewLine(StringTable.GetString(98199137), "", False)
+      AppState.Log.WriteLogEvent(StringTable.GetString(98199137), "", False)
       AppGlobals.Forms().LoginForm().GetProgressBar().Value += 1
       requestRoster()
     Else
-      AppState.Log.NewLine(StringTable.GetString(98199161) & reasonText, "", False)
+      AppState.Log.WriteLogEvent(StringTable.GetString(98199161) & reasonText, "", False)
       AppGlobals.Forms().LoginForm().GetStatusLabel().Text = reasonText
       ' Any result other than Success closes the socket and returns to the login form.
       Disconnect()
@@ -274,19 +274,19 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Private Sub requestRoster()
-    AppState.Log.NewLine(StringTable.GetString(98199114), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98199114), StringTable.GetString(98198585), True)
     Dim m As New Packet(PacketType.RosterRequest, "")
     SendThroughSocket(m)
   End Sub
 
   Private Sub processRoster(ByRef Message As Packet)
-    AppState.Log.NewLine(StringTable.GetString(98199465) & Message.ToWinsockString() & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98199465) & Message.ToWinsockString() & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
 
     Dim group As SlotGroup
     Dim i, k As Integer
     Dim outMessage As Packet
     Dim userCount As Integer = Message.ReadInt()
-    AppState.Log.NewLine(CStr(userCount) & StringTable.GetString(98199425), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(CStr(userCount) & StringTable.GetString(98199425), StringTable.GetString(98198585), True)
 
     Dim gameCount, roomCount, roomUserCount As Integer
     Dim room As ChatPanel
@@ -301,13 +301,13 @@ Partial Public NotInheritable Class ServerConnection
     Next
 
     roomCount = Message.ReadInt()
-    AppState.Log.NewLine(CStr(roomCount) & StringTable.GetString(98199438), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(CStr(roomCount) & StringTable.GetString(98199438), StringTable.GetString(98198585), True)
 
     For i = 1 To roomCount
       roomName = Message.ReadString()
       room = RoomManager.AddRoom(roomName)
       roomUserCount = Message.ReadInt()
-      AppState.Log.NewLine(StringTable.GetString(98199453) & CStr(i) & StringTable.GetString(98199529) & roomName & _
+      AppState.Log.WriteLogEvent(StringTable.GetString(98199453) & CStr(i) & StringTable.GetString(98199529) & roomName & _
         StringTable.GetString(98199536) & CStr(roomUserCount) & StringTable.GetString(98199547), StringTable.GetString(98198585), True)
       For k = 1 To roomUserCount
         room.AddUser(Message.ReadInt())
@@ -315,7 +315,7 @@ Partial Public NotInheritable Class ServerConnection
     Next
 
     gameCount = Message.ReadInt()
-    AppState.Log.NewLine(CStr(gameCount) & StringTable.GetString(98199499), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(CStr(gameCount) & StringTable.GetString(98199499), StringTable.GetString(98198585), True)
 
     ' The old registry is replaced, so tables from before the roster are dropped. Because
     ' _gameManager is WithEvents, this assignment moves the Changed handler to the new instance.
@@ -339,7 +339,7 @@ Partial Public NotInheritable Class ServerConnection
 
     AppGlobals.Forms().LoginForm().fader.FadeTo(Fader.FadeState.FadeOut, True)
     AppGlobals.Forms().MainForm().Visible = True
-    If AppFlags.UseFading Then
+    If AppFlags.UseAnimations Then
       AppGlobals.Forms().MainForm().fader.FadeTo(Fader.FadeState.FadeIn, True)
     End If
     ' Tab pages are cleared before the join reply arrives; processUserJoinedRoom then adds a page
@@ -347,18 +347,18 @@ Partial Public NotInheritable Class ServerConnection
     AppGlobals.Forms().MainForm().RemoveTabPages()
     AppGlobals.Forms().MainForm().resizeControls()
 
-    AppState.Log.NewLine(StringTable.GetString(98199510), "", False)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98199510), "", False)
     ' After the roster is loaded, the client joins this room and sends a Notice packet.
     ' RequestNewGame refuses to run while this room is the current tab.
     SendChat(StringTable.GetString(98199355))
-    AppState.Log.NewLine(StringTable.GetString(98199300), "", False)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98199300), "", False)
     outMessage = New Packet(PacketType.Notice, "")
     SendThroughSocket(outMessage)
 
   End Sub
 
   Public Sub SendChat(ByVal roomName As String)
-    AppState.Log.NewLine(StringTable.GetString(98199394) & roomName & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98199394) & roomName & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
     ' This only asks the server to join. The tab opens when the server echoes UserJoinedRoom for
     ' the local user.
     Dim m As New Packet(PacketType.JoinRoom, "")
@@ -367,7 +367,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Public Sub OpenTab(ByVal roomName As String)
-    AppState.Log.NewLine(StringTable.GetString(98199413) & roomName & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98199413) & roomName & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
     Dim room As ChatPanel = RoomManager.GetRoom(roomName, False)
     ' An unknown room name does nothing, and the current tab keeps its old value.
     If room IsNot Nothing Then
@@ -382,7 +382,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Public Sub RequestNewGame()
-    AppState.Log.NewLine(StringTable.GetString(98199369) & CurrentTab & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98199369) & CurrentTab & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
     If CurrentTab = StringTable.GetString(98199355) Then
       MsgBox(StringTable.GetString(98197667))
       Exit Sub
@@ -393,7 +393,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Private Sub processUserJoinedRoom(ByVal userID As Integer, ByVal roomName As String)
-    AppState.Log.NewLine(StringTable.GetString(98197639) & CStr(userID) & StringTable.GetString(98199536) & roomName & _
+    AppState.Log.WriteLogEvent(StringTable.GetString(98197639) & CStr(userID) & StringTable.GetString(98199536) & roomName & _
       StringTable.GetString(98198846), StringTable.GetString(98198585), True)
 
     ' The room must already exist, added by the roster or by RoomCreated. The result of GetRoom is
@@ -404,7 +404,7 @@ Partial Public NotInheritable Class ServerConnection
       UserManager.GetUser(userID).GetName() & StringTable.GetString(98197661), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
 
     If userID = localUserID Then
-      AppState.Log.NewLine(StringTable.GetString(98197705), StringTable.GetString(98198585), True)
+      AppState.Log.WriteLogEvent(StringTable.GetString(98197705), StringTable.GetString(98198585), True)
       AppGlobals.Forms().MainForm().AddTabPage(roomName)
       OpenTab(roomName)
     End If
@@ -412,7 +412,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Private Sub processUserLeftRoom(ByVal userID As Integer, ByVal roomName As String)
-    AppState.Log.NewLine(StringTable.GetString(98197718) & CStr(userID) & StringTable.GetString(98199536) & roomName & _
+    AppState.Log.WriteLogEvent(StringTable.GetString(98197718) & CStr(userID) & StringTable.GetString(98199536) & roomName & _
       StringTable.GetString(98198846), StringTable.GetString(98198585), True)
 
     ' A leave for an unknown room is tolerated. Only the text and user list updates are skipped.
@@ -434,7 +434,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Private Sub processRoomCreated(ByVal roomName As String)
-    AppState.Log.NewLine(StringTable.GetString(98197506) & roomName & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98197506) & roomName & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
     RoomManager.AddRoom(roomName)
   End Sub
 
@@ -580,11 +580,11 @@ Partial Public NotInheritable Class ServerConnection
     UserManager.SetUserInfo(userID, info)
   End Sub
 
-  Public Sub SendMoveAction(ByVal value As Long, ByVal kind As CommandKind, ByVal amount As Integer, ByVal flag As Boolean, ByVal data As String)
+  Public Sub SendMoveAction(ByVal value As Long, ByVal kind As MapSetup.MapAction, ByVal amount As Integer, ByVal flag As Boolean, ByVal data As String)
     Dim table As SlotGroup = GameManager.FindGroup(State)
     ' Requires State to name an existing table. Only the occupant of slot 0 may send moves; anyone
     ' else's call sends nothing.
-    If table.GetSlot(0).GetOccupant().GetUserId() = CurrentRoomId Then
+    If table.GetSlot(0).GetItem().GetId() = CurrentRoomId Then
       Dim m As New Packet(PacketType.MoveAction, "")
       m.AddArgument(State)
       ' Both CInt conversions throw OverflowException when value is outside the Integer range.
@@ -599,7 +599,7 @@ Partial Public NotInheritable Class ServerConnection
     End If
   End Sub
 
-  Public Sub ApplyGameCommand(ByVal value As Long, ByVal kind As CommandKind, ByVal amount As Integer, ByVal flag As Boolean, ByVal data As String)
+  Public Sub ApplyGameCommand(ByVal value As Long, ByVal kind As MapSetup.MapAction, ByVal amount As Integer, ByVal flag As Boolean, ByVal data As String)
     ' CurrentAction is set before BeginMapAction, so it already holds the kind while that call
     ' runs.
     MapSetup.CurrentAction = CType(kind, MapSetup.MapAction)
@@ -616,14 +616,14 @@ Partial Public NotInheritable Class ServerConnection
 
   Private Sub ProcessMessage(ByRef Message As Packet) Handles msgHandler.MessageReady
 
-    AppState.Log.NewLine(StringTable.GetString(98197799) & CStr(Message.HandlerID()) & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98197799) & CStr(Message.HandlerID()) & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
 
     ' VB evaluates arguments left to right, so each Message.Read call below takes the next field
     ' in the order it appears in the call. Reordering a handler's parameters or argument list
     ' changes which field lands where.
     Select Case Message.HandlerID()
       Case PacketType.Challenge
-        AppState.Log.NewLine(StringTable.GetString(98197820), StringTable.GetString(98198585), False)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98197820), StringTable.GetString(98198585), False)
         Me.MMProgressBar.Value += 1
         SendThroughSocket(Message.ReadInt())
 
@@ -704,7 +704,7 @@ Partial Public NotInheritable Class ServerConnection
         UnreadySeats(Message.ReadInt())
 
       Case PacketType.MoveAction
-        ApplyGameCommand(CLng(Message.ReadInt()), CType(Message.ReadInt(), CommandKind), Message.ReadInt(), Message.ReadInt() <> 0, Message.ReadString())
+        ApplyGameCommand(CLng(Message.ReadInt()), CType(Message.ReadInt(), MapSetup.MapAction), Message.ReadInt(), Message.ReadInt() <> 0, Message.ReadString())
 
       Case PacketType.Help
         ShowHelp()
@@ -720,7 +720,7 @@ Partial Public NotInheritable Class ServerConnection
 
       ' Unknown packet types are only logged, and their fields are left unread.
       Case Else
-        AppState.Log.NewLine(StringTable.GetString(98197782) & Message.ArgumentString() & StringTable.GetString(98197826) & _
+        AppState.Log.WriteLogEvent(StringTable.GetString(98197782) & Message.ArgumentString() & StringTable.GetString(98197826) & _
           CStr(Message.HandlerID()) & StringTable.GetString(98198846), StringTable.GetString(98198585), False)
     End Select
 
@@ -728,7 +728,7 @@ Partial Public NotInheritable Class ServerConnection
 
   Private Sub processUserDisconnected(ByVal userID As Integer)
 
-    AppState.Log.NewLine(StringTable.GetString(98197837) & CStr(userID) & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98197837) & CStr(userID) & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
 
     ' The name is read before RemoveUser, while the user can still be looked up.
     If UserManager.GetUser(userID).GetName() <> StringTable.GetString(98198176) Then
@@ -746,8 +746,8 @@ Partial Public NotInheritable Class ServerConnection
   Private Sub processUserConnected(ByVal userID As Integer, ByVal name As String, ByVal info As String, ByVal extra As String)
     ' The fourth argument from ProcessMessage is always "", so users added here have an empty
     ' extra field.
-    AppState.Log.NewLine(StringTable.GetString(98198149) & CStr(userID) & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
-    AppState.Log.NewLine(StringTable.GetString(98198169) & CStr(userID) & StringTable.GetString(98199536) & name & _
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198149) & CStr(userID) & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198169) & CStr(userID) & StringTable.GetString(98199536) & name & _
       StringTable.GetString(98199536) & info, "", False)
 
     UserManager.AddUser(userID, name, info, extra)
@@ -765,11 +765,11 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Public Sub ResumeGame()
-    AppState.Log.NewLine(StringTable.GetString(98198254), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198254), StringTable.GetString(98198585), True)
     ' Only the occupant of slot 0 of an existing current table may send StartGame.
     If State <> -1 AndAlso GameManager.FindGroup(State) IsNot Nothing Then
       Dim table As SlotGroup = GameManager.FindGroup(State)
-      If table.GetSlot(0).GetOccupant().GetUserId() = CurrentRoomId Then
+      If table.GetSlot(0).GetItem().GetId() = CurrentRoomId Then
         Dim m As New Packet(PacketType.StartGame, "")
         m.AddArgument(State)
         SendThroughSocket(m)
@@ -843,8 +843,8 @@ Partial Public NotInheritable Class ServerConnection
     ' Seat 0 is skipped, and only the first seat held by userID is updated. State must name an
     ' existing table.
     For i = 1 To table.GetSlotCount() - 1
-      If table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetOccupant().GetUserId() = userID Then
-        table.GetSlot(i).GetOccupant().SetScriptStatus(CType(status, CharacterInfo.OccupantStatus))
+      If table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetItem().GetId() = userID Then
+        table.GetSlot(i).GetItem().SetScriptStatus(CType(status, CharacterInfo.OccupantStatus))
         AppGlobals.Forms().MainForm().updateGameTab()
         Exit For
       End If
@@ -855,8 +855,8 @@ Partial Public NotInheritable Class ServerConnection
     Dim table As SlotGroup = GameManager.FindGroup(State)
     Dim i As Integer
     For i = 1 To table.GetSlotCount() - 1
-      If table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetOccupant().GetUserId() = userID Then
-        table.GetSlot(i).GetOccupant().SetMappackStatus(CType(status, CharacterInfo.OccupantStatus))
+      If table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetItem().GetId() = userID Then
+        table.GetSlot(i).GetItem().SetMappackStatus(CType(status, CharacterInfo.OccupantStatus))
         AppGlobals.Forms().MainForm().updateGameTab()
         Exit For
       End If
@@ -880,7 +880,7 @@ Partial Public NotInheritable Class ServerConnection
     TreeViewUpdater.AddGroupNode(GameManager, table)
 
     If hostID = localUserID Then
-      If AppFlags.UseFading Then
+      If AppFlags.UseAnimations Then
         AppGlobals.Forms().CreateGameForm().fader.FadeTo(Fader.FadeState.FadeOut, False)
       Else
         AppGlobals.Forms().CreateGameForm().Visible = False
@@ -992,10 +992,10 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Public Sub JoinMappack(ByVal mappackCRC As String)
-    If AppState.Mappacks.IsInstalled(mappackCRC) Then
+    If AppState.Patcher.HasEntry(mappackCRC) Then
       SendPlayerStatus(SeatStatus.Ready)
       AppGlobals.Forms().MappackDownloadForm().Visible = False
-      AppGlobals.Forms().MainForm().GetProgressLabel().Text = AppState.Mappacks.GetTitle(mappackCRC)
+      AppGlobals.Forms().MainForm().GetProgressLabel().Text = AppState.Patcher.GetEntryName(mappackCRC)
     Else
       SendPlayerStatus(SeatStatus.Missing)
       AppGlobals.Forms().MainForm().GetProgressLabel().Text = StringTable.GetString(98198491)
@@ -1009,7 +1009,7 @@ Partial Public NotInheritable Class ServerConnection
 
   Private Sub processSeatTaken(ByVal gameID As Integer, ByVal userID As Integer, ByVal seat As Integer)
     Dim table As SlotGroup
-    AppState.Log.NewLine(StringTable.GetString(98198314) & CStr(gameID) & StringTable.GetString(98198291) & CStr(userID) & _
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198314) & CStr(gameID) & StringTable.GetString(98198291) & CStr(userID) & _
       StringTable.GetString(98198373) & CStr(seat) & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
     AppState.Log.Indent(True)
 
@@ -1027,7 +1027,7 @@ Partial Public NotInheritable Class ServerConnection
         End If
         ' When the local user holds the first slot and the cards option is on, the host pushes its
         ' non-default card values to the newcomer.
-        If CurrentRoomId = table.GetFirstSlot().GetOccupant().GetUserId() Then
+        If CurrentRoomId = table.GetFirstSlot().GetItem().GetId() Then
           AppGlobals.Forms().MainForm().updateGameTab()
           If table.GetEnabled() Then
             SendCardsChanged(userID)
@@ -1045,7 +1045,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Private Sub processGameClosed(ByVal gameID As Integer)
-    AppState.Log.NewLine(StringTable.GetString(98200774) & CStr(gameID) & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98200774) & CStr(gameID) & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
     GameManager.RemoveItemFromAll(gameID, False)
     ' This check runs after RemoveItemFromAll, so FindGroup sees the registry as that call leaves
     ' it.
@@ -1063,7 +1063,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Public Sub RequestCloseGame()
-    AppState.Log.NewLine(StringTable.GetString(98200610), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98200610), StringTable.GetString(98198585), True)
     Dim m As New Packet(PacketType.LeaveGame, "")
     m.AddArgument(State)
     SendThroughSocket(m)
@@ -1077,7 +1077,7 @@ Partial Public NotInheritable Class ServerConnection
     ' before the table node is removed from the tree.
     For i = 0 To table.GetSlotCount() - 1
       If table.GetSlot(i) IsNot Nothing Then
-        table.GetSlot(i).GetOccupant().SetReady(True)
+        table.GetSlot(i).GetItem().SetReady(True)
       End If
     Next
     UserManager.Refresh()
@@ -1090,7 +1090,7 @@ Partial Public NotInheritable Class ServerConnection
       Dim i As Integer
       For i = 0 To table.GetSlotCount() - 1
         If table.GetSlot(i) IsNot Nothing Then
-          table.GetSlot(i).GetOccupant().SetReady(False)
+          table.GetSlot(i).GetItem().SetReady(False)
         End If
       Next
       ' When the unready table is the local one, a LeaveGame request follows.
@@ -1109,13 +1109,13 @@ Partial Public NotInheritable Class ServerConnection
       ' Seat 0 is not checked, so every seat from 1 up must be ready. The mappack check applies
       ' only when the table's mappack option is on. The script check applies only when the script
       ' option is both on and locked.
-      If table.GetDirty() AndAlso table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetOccupant().GetMappackStatus() <> CharacterInfo.OccupantStatus.Ready Then
+      If table.GetDirty() AndAlso table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetItem().GetMappackStatus() <> CharacterInfo.OccupantStatus.Ready Then
         MsgBox(StringTable.GetString(98200631))
         Exit Sub
       End If
       ' One seat that is not ready stops the whole start request, and no SeatsReady packet is
       ' sent.
-      If table.GetSelected() And table.GetLocked() AndAlso table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetOccupant().GetScriptStatus() <> CharacterInfo.OccupantStatus.Ready Then
+      If table.GetSelected() And table.GetLocked() AndAlso table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetItem().GetScriptStatus() <> CharacterInfo.OccupantStatus.Ready Then
         MsgBox(StringTable.GetString(98200605))
         Exit Sub
       End If
@@ -1126,7 +1126,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Private Sub OnGroupsChanged() Handles _gameManager.Changed
-    AppState.Log.NewLine(StringTable.GetString(98200651), StringTable.GetString(98198585), True)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98200651), StringTable.GetString(98198585), True)
   End Sub
 
   Public Sub RequestSync()
@@ -1140,7 +1140,7 @@ Partial Public NotInheritable Class ServerConnection
     If table.GetDirty() Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
         StringTable.GetString(98201003) & table.GetCaption() & StringTable.GetString(98197526), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
-      AppState.Mappacks.Activate(table.GetCaption())
+      AppState.Patcher.ApplyEntry(table.GetCaption())
     End If
     If table.GetEnabled() Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
@@ -1172,7 +1172,7 @@ Partial Public NotInheritable Class ServerConnection
     If table.GetDirty() Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
         StringTable.GetString(98201003) & table.GetCaption() & StringTable.GetString(98197526), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
-      AppState.Mappacks.Activate(table.GetCaption())
+      AppState.Patcher.ApplyEntry(table.GetCaption())
     End If
     If table.GetEnabled() Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _

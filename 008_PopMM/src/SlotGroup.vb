@@ -38,7 +38,7 @@ Public Class SlotGroup
     ''' <param name="character">The character for the first slot.</param>
     Public Sub New(ByRef owner As GroupRegistry, ByVal intGroup As Integer, ByVal intNumber As Integer, ByVal strLabel As String, ByRef character As CharacterInfo)
         Me._strDebugName = StringTable.GetString(98199891) & intGroup
-        AppState.Log.WriteLine(StringTable.GetString(98199902), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98199902), _strDebugName, True)
 
         Me._group = intGroup
 
@@ -195,7 +195,7 @@ Public Class SlotGroup
     ''' <returns>The index of the slot, or -1 if no slot is free.</returns>
     Public Function AddItemAt(ByRef character As CharacterInfo, ByVal index As Integer) As Integer
         Dim intCount As Integer
-        AppState.Log.WriteLine(StringTable.GetString(98200232) & character.GetName() & StringTable.GetString(98199536) & index & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200232) & character.GetName() & StringTable.GetString(98199536) & index & StringTable.GetString(98198846), _strDebugName, True)
 
         ' Slot 0 is reserved for the owner. An index of 0, a negative index, or one past the last
         ' slot falls back to a search for the first free slot. For example, with 3 slots an index
@@ -229,7 +229,7 @@ Public Class SlotGroup
             End If
 
             ' Every non-owner slot is taken.
-            AppState.Log.WriteLine(StringTable.GetString(98200300), String.Empty, False)
+            AppState.Log.WriteLogEvent(StringTable.GetString(98200300), String.Empty, False)
             Return -1
         End If
     End Function
@@ -239,7 +239,7 @@ Public Class SlotGroup
     ''' </summary>
     ''' <param name="itemId">The ID of the character.</param>
     Public Sub RemoveItem(ByVal itemId As Integer)
-        AppState.Log.WriteLine(StringTable.GetString(98200316) & itemId & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200316) & itemId & StringTable.GetString(98198846), _strDebugName, True)
         Dim intCount As Integer
         Dim intSkipped As Integer
         ' The loop does not stop at the first match. Every slot holding this ID is cleared.
@@ -270,7 +270,7 @@ Public Class SlotGroup
     ''' </summary>
     ''' <param name="itemId">The ID of the character.</param>
     Public Function ContainsItem(ByVal itemId As Integer) As Boolean
-        AppState.Log.WriteLine(StringTable.GetString(98200106) & itemId & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200106) & itemId & StringTable.GetString(98198846), _strDebugName, True)
         Dim current As Slot
         ' The owner slot is included, so this is also True for the owner's ID.
         For Each current In _slots
@@ -286,7 +286,7 @@ Public Class SlotGroup
     ''' </summary>
     ''' <param name="index">The index of the slot.</param>
     Public Function GetSlot(ByVal index As Integer) As Slot
-        AppState.Log.WriteLine(StringTable.GetString(98200126) & index & StringTable.GetString(98198846), _strDebugName, True)
+        AppState.Log.WriteLogEvent(StringTable.GetString(98200126) & index & StringTable.GetString(98198846), _strDebugName, True)
         ' The index is not checked. Anything outside 0 to GetSlotCount() - 1 throws
         ' IndexOutOfRangeException.
         Return _slots(index)
