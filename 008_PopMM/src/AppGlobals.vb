@@ -22,6 +22,12 @@ Public Module AppGlobals
             End Get
         End Property
 
+        Public ReadOnly Property CreateRoomForm() As frmCreateRoom
+            Get
+                Return My.Forms.frmCreateRoom
+            End Get
+        End Property
+
         Public ReadOnly Property CreateGameForm() As frmNewGame
             Get
                 Return My.Forms.frmNewGame

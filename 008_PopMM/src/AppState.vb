@@ -11,11 +11,17 @@ Public Module AppState
     Public Downloader As MappackDownloadController
     Public Loader As BulkLoader
     Private _connection As ServerConnection
+    ''' <summary>The chat word filter, the users whose chat is dropped, the taskbar flash and the game's watcher</summary>
+    Public ChatFilter As New MappackList
+    Public IgnoreList As New List(Of String)
+    Public Flasher As New WindowFlasher
+    Public GameMonitor As GameProcessMonitor
 
     Sub New()
         Logger2.Open(AppPaths.GetAppPath() & "\logs\PopMM.log")
         Config = New SettingsFile(AppPaths.GetAppPath() & "\PopMM.ini")
         ThemeName = Config.GetOrSetValue("PopMMSkin", "Default")
+        GameMonitor = New GameProcessMonitor()
     End Sub
 
     Public Sub Connect(ByVal connection As ServerConnection)
@@ -25,6 +31,11 @@ Public Module AppState
     Public Function GetConnection() As ServerConnection
         Return _connection
     End Function
+
+    ''' <summary>Notes a change of a game table (a seat taken or freed) in the log</summary>
+    Public Sub SetStatus(ByVal text As String)
+        Log.WriteLogEvent(text, "status", False)
+    End Sub
 
     ''' <summary>Saves the settings and ends the program</summary>
     Public Sub ExitApplication()

@@ -68,8 +68,8 @@ Public NotInheritable Class MappackDownloadController
         mMappackDL = New FileDownloader()
         If _queue(_queueIndex) IsNot Nothing Then
             mMappackDL._sourceUrl = StringTable.GetString(98196386) & _queue(_queueIndex)
-            AppGlobals.Forms().MappackListForm().__n34e2fda3f107f959826e8f10().Text = StringTable.GetString(98196365) & _queue(_queueIndex)
-            AppGlobals.Forms().MappackListForm().__nfcd6387bebde7efc7e64555c().Value = 0
+            AppGlobals.Forms().MappackListForm().MPStatus.Text = StringTable.GetString(98196365) & _queue(_queueIndex)
+            AppGlobals.Forms().MappackListForm().MPDownloadBar.Value = 0
             ' Every pack goes to the same temporary path, so each must be extracted and deleted
             ' before the next download starts.
             mMappackDL._destinationPath = AppPaths.appPath & StringTable.GetString(98196449)
@@ -96,21 +96,21 @@ Public NotInheritable Class MappackDownloadController
 
     Private Sub SetQueueMaximum(ByVal e As Long) Handles mMappackDL.StartingDownload
         ' CInt throws an OverflowException for sizes above 2,147,483,647 bytes.
-        AppGlobals.Forms().MappackListForm().__nfcd6387bebde7efc7e64555c().Maximum = CInt(e)
+        AppGlobals.Forms().MappackListForm().MPDownloadBar.Maximum = CInt(e)
     End Sub
 
     Private Sub SetQueueProgress(ByVal e As Long) Handles mMappackDL.ProgressChanged
-        AppGlobals.Forms().MappackListForm().__nfcd6387bebde7efc7e64555c().Value = CInt(e)
+        AppGlobals.Forms().MappackListForm().MPDownloadBar.Value = CInt(e)
         ' Lets the form repaint the progress bar between updates.
         Application.DoEvents()
     End Sub
 
     Private Sub SetSingleMaximum(ByVal e As Long) Handles S_MappackDL.StartingDownload
-        AppGlobals.Forms().MappackDownloadForm().__nd3d2beca7d6585eb9496cf25().Max = CInt(e)
+        AppGlobals.Forms().MappackDownloadForm().DownloadProgress.Max = CInt(e)
     End Sub
 
     Private Sub SetSingleProgress(ByVal e As Long) Handles S_MappackDL.ProgressChanged
-        AppGlobals.Forms().MappackDownloadForm().__nd3d2beca7d6585eb9496cf25().Value = CInt(e)
+        AppGlobals.Forms().MappackDownloadForm().DownloadProgress.Value = CInt(e)
         Application.DoEvents()
     End Sub
 
@@ -122,8 +122,8 @@ Public NotInheritable Class MappackDownloadController
         End If
 
         AppGlobals.Forms().MappackDownloadForm().fader.FadeTo(Fader.FadeState.FadeIn, False)
-        AppGlobals.Forms().MappackDownloadForm().__na5829bb775ede116d95aa50a().Enabled = True
-        AppGlobals.Forms().MappackDownloadForm().__n13ef03e4e4678376dcff5564().Enabled = True
+        AppGlobals.Forms().MappackDownloadForm().ApproveButton.Enabled = True
+        AppGlobals.Forms().MappackDownloadForm().CancelButton.Enabled = True
 
         Dim group As SlotGroup
 
@@ -156,11 +156,11 @@ Public NotInheritable Class MappackDownloadController
             ' Resets the index and count so the next queue starts at 1 again.
             ClearQueue()
 
-            AppGlobals.Forms().MappackListForm().__n34e2fda3f107f959826e8f10().Text = StringTable.GetString(98196466)
-            AppGlobals.Forms().MappackListForm().__ne3ee384f3218d027b9307fb1().Enabled = True
-            AppGlobals.Forms().MappackListForm().__nb591f21f070facf15354e9ff().Enabled = True
-            AppGlobals.Forms().MappackListForm().__n721affe74c687982447c5018().Enabled = True
-            AppGlobals.Forms().MappackListForm().__n6a8cacddb6406bd2c06792ac().Enabled = True
+            AppGlobals.Forms().MappackListForm().MPStatus.Text = StringTable.GetString(98196466)
+            AppGlobals.Forms().MappackListForm().LstPacks.Enabled = True
+            AppGlobals.Forms().MappackListForm().CmdDownload.Enabled = True
+            AppGlobals.Forms().MappackListForm().lnkSelectAll.Enabled = True
+            AppGlobals.Forms().MappackListForm().LnkSelectNone.Enabled = True
 
             ' Refresh the installed map packs
             AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().ProgressBar1)
@@ -230,7 +230,7 @@ Public NotInheritable Class MappackDownloadController
             _items(index).Url = url
             ' The label is added in the same step that _packCount grows, keeping the list box
             ' position and the _items index equal.
-            AppGlobals.Forms().MappackListForm().__ne3ee384f3218d027b9307fb1().Items.Add(label)
+            AppGlobals.Forms().MappackListForm().LstPacks.Items.Add(label)
             _packCount += 1
         Loop
     End Sub

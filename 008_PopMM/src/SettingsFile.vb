@@ -37,12 +37,14 @@ Public NotInheritable Class SettingsFile
             ' Input reads one delimited field at a time, so a comma ends a value just as a line
             ' end does.
             Input(fileNumber, line)
-            ' Lines without the separator are skipped. The key is the text before its first
-            ' occurrence, and the value starts one character after that position. A repeated key
-            ' keeps its last value.
-            If InStr(line, StringTable.GetString(98184448)) > 0 Then
-                StoreValue(Mid(line, 1, InStr(line, StringTable.GetString(98184448)) - 1), Mid(line, InStr(line, StringTable.GetString(98184448)) + 1))
-            End If
+            ' SaveFile ends each entry with the line separator, so a field can hold several entries.
+            ' Entries without the separator are skipped. The key is the text before its first
+            ' occurrence, and the value starts right after it. A repeated key keeps its last value.
+            For Each entry As String In Split(line, StringTable.GetString(98197526))
+                If InStr(entry, StringTable.GetString(98184448)) > 0 Then
+                    StoreValue(Mid(entry, 1, InStr(entry, StringTable.GetString(98184448)) - 1), Mid(entry, InStr(entry, StringTable.GetString(98184448)) + Len(StringTable.GetString(98184448))))
+                End If
+            Next
         End While
         FileClose(fileNumber)
     End Sub

@@ -48,11 +48,11 @@ Public NotInheritable Class SkinEditor
         ' ReadToEnd has already taken the whole text, so the reader can be closed before the
         ' tokens are walked.
         reader.Close()
-        AppGlobals.Forms.MainForm.SkinList.Items.Clear()
+        AppGlobals.Forms.MainForm.SK_Lstskins.Items.Clear()
         While tokens.HasMore
             Dim pageName As String = tokens.Next
             PageNames.Add(pageName)
-            AppGlobals.Forms.MainForm.SkinList.Items.Add(pageName)
+            AppGlobals.Forms.MainForm.SK_Lstskins.Items.Add(pageName)
         End While
     End Sub
     Public Sub ApplyTheme(ByVal skinName As String)
@@ -76,9 +76,9 @@ Public NotInheritable Class SkinEditor
         IconImage = Image.FromFile(BasePath & skinName & StringTable.GetString(98183373))
         ArrowImage = Image.FromFile(BasePath & skinName & StringTable.GetString(98183203))
         PanelImage = Image.FromFile(BasePath & skinName & StringTable.GetString(98183223))
-        AppGlobals.Forms.MainForm.LogoPicture.Image = LogoImage
-        AppGlobals.Forms.MainForm.MenuPicture.Image = MenuImage
-        AppGlobals.Forms.MainForm.HeaderPicture.Image = HeaderImage
+        AppGlobals.Forms.MainForm.GetPrimaryPicture().Image = LogoImage
+        AppGlobals.Forms.MainForm.GetSecondaryPicture().Image = MenuImage
+        AppGlobals.Forms.MainForm.GetTertiaryPicture().Image = HeaderImage
 
         ' These eight colours go to controls below and are not kept once this method returns.
         Dim formColor, labelColor, panelColor, tabTextColor, selectedTabColor, listBackColor, listTextColor As RgbColor
@@ -118,133 +118,133 @@ Public NotInheritable Class SkinEditor
         ' Color.FromArgb throws ArgumentException if any channel is outside 0 to 255, so every
         ' stored channel must lie in that range. CInt rounds half to even: 127.5 becomes 128, and
         ' 128.5 also becomes 128.
-        AppGlobals.Forms.MainForm.InfoLabel1.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.InfoLabel2.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.InfoLabel3.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.lblUsers.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.lblGames.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.lblRooms.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
         AppGlobals.Forms.MainForm.BackColor = Color.FromArgb(CInt(formColor.Red), CInt(formColor.Green), CInt(formColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs1.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs1.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs1.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs2.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs2.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs2.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.MainForm.Page1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Page2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Page3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Page4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Page5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Page6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Page7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Page8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Page9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Page10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs3.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs3.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs3.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs4.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs4.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs4.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs5.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs5.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.Tabs5.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
-        AppGlobals.Forms.MainForm.Group1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Group2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Group1.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.Group2.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.Group3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Group3.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.Group4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Group4.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.Group5.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.Group6.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.Group7.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.Group8.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
-        AppGlobals.Forms.MainForm.Group5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Group6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Group7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Group8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox11.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox12.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox13.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox1.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox2.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox3.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox4.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox5.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox6.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox7.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox9.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox8.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox10.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox11.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox12.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox13.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox1.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox2.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox3.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox4.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox5.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox6.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox7.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox9.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox8.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox10.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox11.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox12.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.StyledBox13.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.SkinList.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.SkinList.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox1.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox1.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox2.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox2.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox3.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox3.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox4.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox4.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox5.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox5.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox6.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox6.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox7.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
-        AppGlobals.Forms.MainForm.ListBox7.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button1.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Button2.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Button3.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Button4.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Button5.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Button6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Button6.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Button7.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Button8.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button9.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
-        AppGlobals.Forms.MainForm.Button10.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
-        AppGlobals.Forms.MainForm.Button10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.Tabs.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.TabGame.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabGame.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabGame.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.TabGame.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX11.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabPageEX12.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.SettingsTab.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.SettingsTab.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.SettingsTab.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.SettingsTab.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.TabRooms.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabRooms.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabRooms.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.TabRooms.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.TabMods.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabMods.TabColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.TabMods.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.TabMods.SelectedTabColor = Color.FromArgb(CInt(selectedTabColor.Red), CInt(selectedTabColor.Green), CInt(selectedTabColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox1.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox2.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox3.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox4.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox4.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox5.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox6.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox7.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox8.ForeColor = Color.FromArgb(CInt(labelColor.Red), CInt(labelColor.Green), CInt(labelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox5.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox6.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox9.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox10.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox11.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox12.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox13.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox14.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox15.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.grpMapPack.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.grpMap.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.GBGModifiers.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.grprmgengs.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox7.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox8.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox9.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox10.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox11.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox12.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox13.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox14.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox15.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.grpMap.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.grpMapPack.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.GBGModifiers.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.grprmgengs.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox7.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox8.ForeColor = Color.FromArgb(CInt(tabTextColor.Red), CInt(tabTextColor.Green), CInt(tabTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox9.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox10.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox11.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox12.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox13.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox14.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox15.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.grpMap.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.grpMapPack.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.GBGModifiers.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.grprmgengs.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox7.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.MmGroupBox8.color7 = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.SK_Lstskins.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.SK_Lstskins.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.lstlangfilter.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.lstlangfilter.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.lstMaps.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.lstMaps.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.GV_IList.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.GV_IList.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.BL_Users.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.BL_Users.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.RS_ScriptList.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.RS_ScriptList.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.lstMappacks.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.lstMappacks.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.lstUsrAlert.BackColor = Color.FromArgb(CInt(listBackColor.Red), CInt(listBackColor.Green), CInt(listBackColor.Blue))
+        AppGlobals.Forms.MainForm.lstUsrAlert.ForeColor = Color.FromArgb(CInt(listTextColor.Red), CInt(listTextColor.Green), CInt(listTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmAddLangFilter.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmAddLangFilter.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.GV_Reset.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.GV_Reset.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.GV_Change.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.GV_Change.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.BL_Add.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.BL_Add.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MP_Refresh.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.MP_Refresh.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.cR_Refresh.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.cR_Refresh.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.CR_Save.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.CR_Save.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmButton2.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmButton2.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmButton1.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmButton1.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
+        AppGlobals.Forms.MainForm.MmButton3.ForeColor = Color.FromArgb(CInt(buttonTextColor.Red), CInt(buttonTextColor.Green), CInt(buttonTextColor.Blue))
+        AppGlobals.Forms.MainForm.MmButton3.BackColor = Color.FromArgb(CInt(panelColor.Red), CInt(panelColor.Green), CInt(panelColor.Blue))
         If useBackground Then
-            AppGlobals.Forms.MainForm.BackgroundCheck.Checked = True
+            AppGlobals.Forms.MainForm.o_FormBgs.Checked = True
             ' Read only when the flag is on, so a skin with the background turned off needs no
             ' file under this name.
             backgroundImg = Image.FromFile(BasePath & skinName & StringTable.GetString(98183499))
@@ -253,7 +253,7 @@ Public NotInheritable Class SkinEditor
             ' Zoom. Windows Forms rejects any other number with InvalidEnumArgumentException.
             AppGlobals.Forms.MainForm.BackgroundImageLayout = backgroundLayout
         Else
-            AppGlobals.Forms.MainForm.BackgroundCheck.Checked = False
+            AppGlobals.Forms.MainForm.o_FormBgs.Checked = False
             AppGlobals.Forms.MainForm.BackgroundImage = Nothing
         End If
 
@@ -261,47 +261,47 @@ Public NotInheritable Class SkinEditor
         ' on Tabs1, Tabs2, Tabs3 and Tabs5 only. When tiling is off, the assignments above have
         ' already put the panel colour back on these tabs.
         If useTile Then
-            AppGlobals.Forms.MainForm.TileCheck.Checked = True
-            AppGlobals.Forms.MainForm.Tabs2.BackColor = System.Drawing.Color.Transparent
-            AppGlobals.Forms.MainForm.Tabs5.BackColor = System.Drawing.Color.Transparent
-            AppGlobals.Forms.MainForm.Tabs1.BackColor = System.Drawing.Color.Transparent
-            AppGlobals.Forms.MainForm.Tabs3.BackColor = System.Drawing.Color.Transparent
+            AppGlobals.Forms.MainForm.o_SkinBgs.Checked = True
+            AppGlobals.Forms.MainForm.TabGame.BackColor = System.Drawing.Color.Transparent
+            AppGlobals.Forms.MainForm.TabMods.BackColor = System.Drawing.Color.Transparent
+            AppGlobals.Forms.MainForm.Tabs.BackColor = System.Drawing.Color.Transparent
+            AppGlobals.Forms.MainForm.SettingsTab.BackColor = System.Drawing.Color.Transparent
             ' Read only when tiling is on. One Image instance is shared by all ten pages.
             tileImg = Image.FromFile(BasePath & skinName & StringTable.GetString(98183517))
-            AppGlobals.Forms.MainForm.Page1.BackgroundImage = tileImg
-            AppGlobals.Forms.MainForm.Page2.BackgroundImage = tileImg
-            AppGlobals.Forms.MainForm.Page4.BackgroundImage = tileImg
-            AppGlobals.Forms.MainForm.Page3.BackgroundImage = tileImg
-            AppGlobals.Forms.MainForm.Page5.BackgroundImage = tileImg
-            AppGlobals.Forms.MainForm.Page6.BackgroundImage = tileImg
-            AppGlobals.Forms.MainForm.Page7.BackgroundImage = tileImg
-            AppGlobals.Forms.MainForm.Page8.BackgroundImage = tileImg
-            AppGlobals.Forms.MainForm.Page10.BackgroundImage = tileImg
-            AppGlobals.Forms.MainForm.Page9.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX1.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX2.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX5.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX4.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX6.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX7.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX8.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX10.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX12.BackgroundImage = tileImg
+            AppGlobals.Forms.MainForm.TabPageEX11.BackgroundImage = tileImg
 
             ' Same ImageLayout mapping and range as the background layout: 0 to 4.
-            AppGlobals.Forms.MainForm.Page1.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.MainForm.Page2.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.MainForm.Page3.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.MainForm.Page4.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.MainForm.Page5.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.MainForm.Page6.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.MainForm.Page7.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.MainForm.Page8.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.MainForm.Page9.BackgroundImageLayout = tileLayout
-            AppGlobals.Forms.MainForm.Page10.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX1.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX2.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX4.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX5.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX6.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX7.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX8.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX10.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX11.BackgroundImageLayout = tileLayout
+            AppGlobals.Forms.MainForm.TabPageEX12.BackgroundImageLayout = tileLayout
         Else
-            AppGlobals.Forms.MainForm.TileCheck.Checked = False
-            AppGlobals.Forms.MainForm.Page1.BackgroundImage = Nothing
-            AppGlobals.Forms.MainForm.Page2.BackgroundImage = Nothing
-            AppGlobals.Forms.MainForm.Page4.BackgroundImage = Nothing
-            AppGlobals.Forms.MainForm.Page3.BackgroundImage = Nothing
-            AppGlobals.Forms.MainForm.Page5.BackgroundImage = Nothing
-            AppGlobals.Forms.MainForm.Page6.BackgroundImage = Nothing
-            AppGlobals.Forms.MainForm.Page7.BackgroundImage = Nothing
-            AppGlobals.Forms.MainForm.Page8.BackgroundImage = Nothing
-            AppGlobals.Forms.MainForm.Page10.BackgroundImage = Nothing
-            AppGlobals.Forms.MainForm.Page9.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.o_SkinBgs.Checked = False
+            AppGlobals.Forms.MainForm.TabPageEX1.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TabPageEX2.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TabPageEX5.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TabPageEX4.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TabPageEX6.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TabPageEX7.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TabPageEX8.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TabPageEX10.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TabPageEX12.BackgroundImage = Nothing
+            AppGlobals.Forms.MainForm.TabPageEX11.BackgroundImage = Nothing
         End If
 
 
@@ -399,13 +399,13 @@ Public NotInheritable Class SkinEditor
         Select Case channel
             Case RgbChannel.Red
                 SelectedColor.Red = value
-                ApplyColorToPreview(AppGlobals.Forms.MainForm.ColorPreview)
+                ApplyColorToPreview(AppGlobals.Forms.MainForm.Co_Prev)
             Case RgbChannel.Green
                 SelectedColor.Green = value
-                ApplyColorToPreview(AppGlobals.Forms.MainForm.ColorPreview)
+                ApplyColorToPreview(AppGlobals.Forms.MainForm.Co_Prev)
             Case RgbChannel.Blue
                 SelectedColor.Blue = value
-                ApplyColorToPreview(AppGlobals.Forms.MainForm.ColorPreview)
+                ApplyColorToPreview(AppGlobals.Forms.MainForm.Co_Prev)
         End Select
     End Sub
     ''' <summary>
@@ -463,10 +463,10 @@ Public NotInheritable Class SkinEditor
         End Select
         ' A slot number that matches no case leaves color at 0, 0, 0, because a structure local
         ' starts zeroed.
-        AppGlobals.Forms.MainForm.RedBar.Value = color.Red
-        AppGlobals.Forms.MainForm.GreenBar.Value = color.Green
-        AppGlobals.Forms.MainForm.BlueBar.Value = color.Blue
-        AppGlobals.Forms.MainForm.ColorPreview.BackColor = Drawing.Color.FromArgb(CInt(color.Red), CInt(color.Green), CInt(color.Blue))
+        AppGlobals.Forms.MainForm.TickR.Value = color.Red
+        AppGlobals.Forms.MainForm.TickG.Value = color.Green
+        AppGlobals.Forms.MainForm.TickB.Value = color.Blue
+        AppGlobals.Forms.MainForm.Co_Prev.BackColor = Drawing.Color.FromArgb(CInt(color.Red), CInt(color.Green), CInt(color.Blue))
     End Sub
     ''' <summary>
     ''' Uses whatever channel values SelectedColor holds, so all three must already be within 0 to

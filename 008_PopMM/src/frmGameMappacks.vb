@@ -112,4 +112,7 @@ Public Class frmGameMappacks
             End If
         Next
     End Sub
+    Public Function GetMapListBox() As ListBox
+        Return FGP_Maps
+    End Function
 End Class

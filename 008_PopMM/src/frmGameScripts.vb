@@ -26,4 +26,7 @@ Public Class frmGameScripts
     Private Sub sScript_Cancel(ByVal sender As Object, ByVal e As EventArgs) Handles CancelButton.Click
         Visible = False
     End Sub
+    Public Function ScriptListBox() As ListBox
+        Return lstInstalledScripts
+    End Function
 End Class

@@ -99,7 +99,7 @@ Partial Public Class frmLogin
 
         AppState.Loader = New BulkLoader
         AppState.Loader.LoadFiles(LoginProgressBar)
-        AppState.Loader.GetPopulator().PopulateList(AppGlobals.Forms().MainForm().ListBox5)
+        AppState.Loader.GetPopulator().PopulateList(AppGlobals.Forms().MainForm().RS_ScriptList)
         AppState.Loader.GetPopulator().PopulateList(AppGlobals.Forms().ScriptsForm().ScriptListBox)
 
         ' hide progress bar
