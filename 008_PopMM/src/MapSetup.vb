@@ -1,4 +1,4 @@
-Module MapSetup
+Public Module MapSetup
     Public _mapWriter As MapFileWriter
     Public _mapGenerator As MapGenerator
     Public MapIndex As Integer

@@ -126,6 +126,16 @@ Partial Public Class frmLogin
         AccountLabel.Top = UserNameLabel.Top
     End Sub
 
+    Public Function GetStatusLabel() As Label
+        Return CommentLabel
+    End Function
+    Public Function GetProgressBar() As MMControls.MMProgressBar
+        Return LoginProgressBar
+    End Function
+    Public Function GetConnectButton() As MMControls.MMButton
+        Return ConnectButton
+    End Function
+
     Public Sub enableControls(ByVal enable As Boolean)
         UserNameTextBox.Enabled = enable
         PasswordTextBox.Enabled = enable
