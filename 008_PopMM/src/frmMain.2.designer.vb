@@ -41,7 +41,7 @@ Partial Class frmMain
     Friend WithEvents MenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ListView1 As System.Windows.Forms.ListView
     Friend WithEvents Button6 As MMControls.MMButton
-    Friend WithEvents MapPreviewer1 As AxMapPreviewer.AxWPMapPreviewer
+    Friend WithEvents MapPreviewer1 As WindowsControlLibrary1.MapPreviewDotNet
     Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
     Friend WithEvents Button7 As MMControls.MMButton

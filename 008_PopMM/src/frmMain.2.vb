@@ -49,6 +49,19 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' The close button fades the window out when fading is on, and OnFadeFinished then exits;
+    ''' without a fader it exits at once.
+    ''' </summary>
+    Private Sub OnCloseClick(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCloseForm.Click
+        Me._isFadingOut = True
+        If Me.fader Is Nothing Then
+            AppState.ExitApplication()
+        Else
+            Me.fader.FadeTo(Fader.FadeState.FadeOut, True)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Handled on the form itself, so any left press on the form's own surface, not on a child
     ''' control, starts a drag.
     ''' </summary>
@@ -107,35 +120,34 @@ Partial Public Class frmMain
 
     Private Overloads Sub OnLoad(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
-        If AppFlags.UseFadeEffect Then
+        If AppFlags.UseAnimations Then
             Me.fader = New Fader(Me, 500, Fader.FadeState.FadeIn)
             MyBase.Opacity = 0
         End If
 
         MyBase.Opacity = 1
-        AppState.Network.Initialize(StringResolver.GetString(98180512), StringResolver.GetString(98180209), True)
+        AppState.Network.Initialize(StringTable.GetString(98180512), StringTable.GetString(98180209), True)
         ConfigureColumns()
 
         ' Maximising fills the working area of the form's screen instead of its full bounds.
         MyBase.MaximizedBounds = System.Windows.Forms.Screen.GetWorkingArea(Me)
         MyBase.WindowState = System.Windows.Forms.FormWindowState.Maximized
 
-        ' Each index 0 to 3 is filled in lblName, lblStatus and lblPing; the status and ping
-        ' labels are not in name order.
+        ' Each index 0 to 3 is filled in lblName, lblStatus and lblPing, one per seat.
         Me.lblName(0) = Me.GetCountLabel
         Me.lblName(1) = Me.GetSizeLabel
         Me.lblName(2) = Me.GetPathLabel
         Me.lblName(3) = Me.GetAuthorLabel
-        Me.lblStatus(0) = Me.Label5
-        Me.lblStatus(1) = Me.Label4
-        Me.lblStatus(2) = Me.Label3
-        Me.lblStatus(3) = Me.Label2
-        Me.lblPing(0) = Me.Label9
-        Me.lblPing(1) = Me.Label12
-        Me.lblPing(2) = Me.Label11
-        Me.lblPing(3) = Me.Label10
+        Me.lblStatus(0) = Me.lblStatus1
+        Me.lblStatus(1) = Me.lblStatus2
+        Me.lblStatus(2) = Me.lblStatus3
+        Me.lblStatus(3) = Me.lblStatus4
+        Me.lblPing(0) = Me.lblPing1
+        Me.lblPing(1) = Me.lblPing2
+        Me.lblPing(2) = Me.lblPing3
+        Me.lblPing(3) = Me.lblPing4
 
-        Me.closeFormPicture.Focus()
+        Me.cmdCloseForm.Focus()
 
         AppState.Session = New MainSession()
 
@@ -143,8 +155,8 @@ Partial Public Class frmMain
 
     Private Sub ConfigureColumns()
         ' Called only from OnLoad; a second call would add duplicate columns.
-        Me.GetItemList.Columns.Add(StringResolver.GetString(98182075), 100)
-        Me.GetItemList.Columns.Add(StringResolver.GetString(98172976), 50)
+        Me.GetItemList.Columns.Add(StringTable.GetString(98182075), 100)
+        Me.GetItemList.Columns.Add(StringTable.GetString(98172976), 50)
     End Sub
 
     ''' <summary>

@@ -9,20 +9,16 @@ Partial Public Class frmMain
 #End Region
 
     Sub resizeControls()
-        log.Track("frmMain-ResizeControls")
+        AppState.Log.WriteLogEvent("frmMain-ResizeControls", String.Empty, False)
 
 
         Dim hasGame As Boolean = False
 
-        If trd IsNot Nothing Then
+        If AppState.GetConnection() IsNot Nothing Then
 
-            If trd.getGameNumber <> -1 Then
+            If AppState.GetConnection().State <> -1 Then
 
-                If Not trd.GameIsCustom Then
-                    hasGame = True
-                Else
-                    hasGame = False
-                End If
+                hasGame = True
             End If
         End If
 
@@ -39,17 +35,17 @@ Partial Public Class frmMain
         GetOptionsGroup.Left = 5
 
         'left pane (bottom-left)
-        GroupBox2.Top = GetMainTabControl.Height / 2
-        GroupBox2.Height = (GetMainTabControl.Height / 2) - 90
-        GroupBox2.Left = GetOptionsGroup.Left
+        grpMap.Top = GetMainTabControl.Height / 2
+        grpMap.Height = (GetMainTabControl.Height / 2) - 90
+        grpMap.Left = GetOptionsGroup.Left
 
-        MapPreviewer1.Left = GroupBox2.Right + 5
-        MapPreviewer1.Width = GetMainTabControl.Width - GroupBox2.Width - 10
-        MapPreviewer1.Height = GetMainTabControl.Height - 10
+        MapPreviewer3d.Left = grpMap.Right + 5
+        MapPreviewer3d.Width = GetMainTabControl.Width - grpMap.Width - 10
+        MapPreviewer3d.Height = GetMainTabControl.Height - 10
 
-        pnlRooms.Top = GroupBox2.Bottom + 10
+        GetBrowseButton.Top = grpMap.Bottom + 10
 
-        Button5.Top = GetBrowseButton.Top
+        MP_Refresh.Top = GetBrowseButton.Top
 
         ' GetNavigationTree.Width is only recalculated further down, from the space left over.
         ' Here, and when GetInfoText.Width is set, the width from the previous pass or the
@@ -66,19 +62,19 @@ Partial Public Class frmMain
         GetSecondaryTree.Height = GetMainTabControl.Height - GetSecondaryTree.Top - BOTTOM_MARGIN2 - GetSearchBox.Height - 5
 
         '------
-        cmdJoin.Left = GetSecondaryTree.Left
-        cmdJoin.Top = GetSecondaryTree.Top + GetSecondaryTree.Height + 5
+        cmdNewGame.Left = GetSecondaryTree.Left
+        cmdNewGame.Top = GetSecondaryTree.Top + GetSecondaryTree.Height + 5
 
-        cmdJoin.Width = GetSecondaryTree.Width
-        cmdJoin.Height = GetSearchBox.Height
-        GetSecondButton3.Left = cmdJoin.Left
-        GetSecondButton3.Top = cmdJoin.Top
+        cmdNewGame.Width = GetSecondaryTree.Width
+        cmdNewGame.Height = GetSearchBox.Height
+        GetSecondButton3.Left = cmdNewGame.Left
+        GetSecondButton3.Top = cmdNewGame.Top
 
-        GetSecondButton3.Height = cmdJoin.Height
+        GetSecondButton3.Height = cmdNewGame.Height
 
-        ' The two buttons share cmdJoin's width, with a 5 px gap. For example, a width of 200
+        ' The two buttons share cmdNewGame's width, with a 5 px gap. For example, a width of 200
         ' gives 95 each, and the second starts 100 px right.
-        GetSecondButton3.Width = (cmdJoin.Width / 2) - 5
+        GetSecondButton3.Width = (cmdNewGame.Width / 2) - 5
         GetFirstButton.Left = GetSecondButton3.Left + GetSecondButton3.Width + 5
         GetFirstButton.Top = GetSecondButton3.Top
         GetFirstButton.Width = GetSecondButton3.Width
@@ -101,8 +97,6 @@ Partial Public Class frmMain
             GetSecondaryTabControl.Left = GetSecondaryTree.Left + GetSecondaryTree.Width + 5
             GetSecondaryTabControl.Top = 5
             GetSecondaryTabControl.Width = GetMainTabControl.Width - GetInfoText.Left - RIGHT_MARGIN - GetNavigationTree.Width - 5
-
-            GetProgressBar.Left = lblLoginInfo.Left
         End If
 
         'adjust tab top based on whether game is there or not
@@ -156,29 +150,27 @@ Partial Public Class frmMain
         GetSearchBox.Top = GetInfoText.Top + GetInfoText.Height + 5
         GetSearchBox.Width = GetInfoText.Width
 
-        Button6.Left = pnlStatus.Right + 20
-
     End Sub
 
     Sub RemoveTabPages()
-        log.Track("frmMain-RemoveTabPages")
+        AppState.Log.WriteLogEvent("frmMain-RemoveTabPages", String.Empty, False)
         GetPageTabControl.TabPages.Clear()
     End Sub
 
     Sub AddTabPage(ByVal roomName As String)
-        log.Track("frmMain-AddTabPage(" & roomName & ")")
+        AppState.Log.WriteLogEvent("frmMain-AddTabPage(" & roomName & ")", String.Empty, False)
         ' The room name is both the key and the caption. RemoveTabPage, selectTab and
         ' HandleRoomTabChanged all find the page by that name, so names must be unique.
         GetPageTabControl.TabPages.Add(roomName, roomName)
     End Sub
 
     Sub RemoveTabPage(ByVal roomName As String)
-        log.Track("frmMain-RemoveTabPage(" & roomName & ")")
+        AppState.Log.WriteLogEvent("frmMain-RemoveTabPage(" & roomName & ")", String.Empty, False)
         GetPageTabControl.TabPages.RemoveByKey(roomName)
     End Sub
 
     Sub selectTab(ByVal roomName As String)
-        log.Track("frmMain-selectTab(" & roomName & ")")
+        AppState.Log.WriteLogEvent("frmMain-selectTab(" & roomName & ")", String.Empty, False)
         Dim newTabIndex As Integer = (GetPageTabControl.TabPages.IndexOfKey(roomName))
         GetPageTabControl.SelectedIndex = newTabIndex
     End Sub
@@ -196,9 +188,9 @@ Partial Public Class frmMain
     Private Sub HandleRoomTabKeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
     End Sub
 
-    Private Sub HandleRoomTabChanged(ByVal Sender As Object, ByVal EvArgs As Dotnetrix.Controls.TabPageChangeEventArgs)
+    Private Sub HandleRoomTabChanged(ByVal Sender As Object, ByVal EvArgs As Dotnetrix.Controls.TabPageChangeEventArgs) Handles TabRooms.SelectedIndexChanging
         ' NextTab.Name is the key set in AddTabPage, which is the room name.
-        trd.selectTab(EvArgs.NextTab.Name)
+        AppState.GetConnection().OpenTab(EvArgs.NextTab.Name)
     End Sub
 
     Sub SetStateLayout(ByVal DesiredButtons As Integer)
@@ -211,42 +203,36 @@ Partial Public Class frmMain
                 Case 0
                     GetSecondButton3.Visible = False
                     GetFirstButton.Visible = False
-                    cmdJoin.Visible = True
-                    lblLoggedIn.Visible = False
-                    lblLoginInfo.Visible = False
+                    cmdNewGame.Visible = True
 
 
                 Case 1
                     GetSecondButton3.Visible = True
                     GetFirstButton.Visible = True
-                    cmdJoin.Visible = False
-                    lblLoggedIn.Visible = True
-                    lblLoginInfo.Visible = True
+                    cmdNewGame.Visible = False
 
                     GetSaveButton.Visible = True
                     GetPathGroup.Visible = True
                     GetResetButton.Visible = True
-                    lblTotals.Visible = True
+                    GV_NewVal.Visible = True
                     GetFirstCheckBox.Visible = True
-                    txtTotals.Visible = True
-                    Button3.Visible = True
-                    Button2.Visible = True
+                    GV_TxVal.Visible = True
+                    GV_Change.Visible = True
+                    GV_Reset.Visible = True
 
                 Case 2
                     GetSecondButton3.Visible = False
                     GetFirstButton.Visible = True
-                    cmdJoin.Visible = False
-                    lblLoggedIn.Visible = False
-                    lblLoginInfo.Visible = False
+                    cmdNewGame.Visible = False
 
                     GetSaveButton.Visible = False
                     GetPathGroup.Visible = False
                     GetResetButton.Visible = False
-                    lblTotals.Visible = False
+                    GV_NewVal.Visible = False
                     GetFirstCheckBox.Visible = False
-                    txtTotals.Visible = False
-                    Button3.Visible = False
-                    Button2.Visible = False
+                    GV_TxVal.Visible = False
+                    GV_Change.Visible = False
+                    GV_Reset.Visible = False
             End Select
 
             _currentLayoutState = DesiredButtons
@@ -257,19 +243,19 @@ Partial Public Class frmMain
     Sub updateGameTab()
         'so basically, if this is the current game tab, update lblStatus and 
         'lblPings
-        log.Track("frmMain-updateGameTab")
-        log.BeginSection(True)
+        AppState.Log.WriteLogEvent("frmMain-updateGameTab", String.Empty, False)
+        AppState.Log.Indent(True)
         'now we actually update it
-        If trd.getGameNumber = -1 Then
-            log.Track("No game selected", "frmMain-updateGameTab")
+        If AppState.GetConnection().State = -1 Then
+            AppState.Log.WriteLogEvent("No game selected", "frmMain-updateGameTab", False)
             Exit Sub
         End If
 
         Dim I As Integer
-        Dim cg As SlotGroup = trd.rooms.getRoom(trd.getGameNumber)
+        Dim cg As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
 
         If cg Is Nothing Then
-            log.Track("Game is nothing", "frmMain-updateGameTab")
+            AppState.Log.WriteLogEvent("Game is nothing", "frmMain-updateGameTab", False)
             Exit Sub
         End If
 
@@ -284,18 +270,18 @@ Partial Public Class frmMain
                 itm = cg.GetSlot(I)
                 If itm IsNot Nothing Then
                     u = itm.GetItem()
-                    lblName(I).Text = u.getUser
+                    lblName(I).Text = u.GetName()
 
                     ' The connection state is only shown when the room is dirty; otherwise every
                     ' occupant reads "Playing". A status outside these three keeps the previous
                     ' text. Ping is not written for occupied seats.
                     If cg.GetDirty() Then
-                        Select Case u.getStatus()
-                            Case CharacterInfo.OccupantStatus.Connected
+                        Select Case u.GetMappackStatus()
+                            Case CharacterInfo.OccupantStatus.Ready
                                 lblStatus(I).Text = "Playing"
-                            Case CharacterInfo.OccupantStatus.NotConnected
+                            Case CharacterInfo.OccupantStatus.Missing
                                 lblStatus(I).Text = "N/a"
-                            Case CharacterInfo.OccupantStatus.Dropped
+                            Case CharacterInfo.OccupantStatus.Downloading
                                 lblStatus(I).Text = "Dropped"
                         End Select
                     Else
@@ -313,7 +299,7 @@ Partial Public Class frmMain
             End If
         Next
 
-        log.EndSection(True)
+        AppState.Log.Unindent(True)
     End Sub
 
     Sub updateIfNeededStr(ByRef s1 As String, ByRef s2 As String)
@@ -328,33 +314,34 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub HandleGameTreeClick(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        ' An empty Password is taken to mean not logged in, so no room action is allowed.
-        If Password <> String.Empty Then
-            log.Track("frmMain-tvFriends_MouseDown")
+    Private Sub HandleGameTreeClick(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstGames.MouseDown
+        ' No connection means not logged in, so no room action is allowed.
+        If AppState.GetConnection() IsNot Nothing Then
+            AppState.Log.WriteLogEvent("frmMain-tvFriends_MouseDown", String.Empty, False)
 
             'what node was selected?
             Dim thisNode As TreeNode = GetSecondaryTree.GetNodeAt(e.Location)
 
             If thisNode IsNot Nothing Then
                 Dim thisRoom As SlotGroup
-                ' The tag is "User,<room>,<seat>" for a player node and "<kind>,<room>" otherwise,
-                ' in which case seat 0 is used. Val turns non-numeric parts into 0.
-                Dim spacer() As String = Split(thisNode.Tag, ",")
+                ' TreeViewUpdater tags a seat node "<user prefix><room><sep><seat>" under its group
+                ' node "<owner><sep><room>"; a group node itself stands for seat 0. Val turns
+                ' non-numeric parts into 0.
+                Dim spacer() As String = Split(thisNode.Tag, StringTable.GetString(98199828))
                 Dim thisGame As Integer = -1
                 Dim thisUsr As Integer = -1
                 Dim reconPass As String = String.Empty
 
-                If spacer(0) = "User" Then
-                    thisGame = Val(spacer(1))
-                    thisUsr = Val(spacer(2))
+                If thisNode.Parent IsNot Nothing Then
+                    thisGame = Val(Split(thisNode.Parent.Tag, StringTable.GetString(98199828))(1))
+                    thisUsr = Val(spacer(UBound(spacer)))
                 Else
                     'roomid
                     thisGame = Val(spacer(1))
                     thisUsr = 0
                 End If
 
-                thisRoom = trd.rooms.getRoom(thisGame)
+                thisRoom = AppState.GetConnection().GameManager.FindGroup(thisGame)
 
                 If thisRoom IsNot Nothing Then
 
@@ -369,13 +356,13 @@ Partial Public Class frmMain
                         If Not thisRoom.GetVisible() Then
                             'if required ask for password
 
-                            If trd.rooms.getRoom(thisGame).GetLabel() <> String.Empty Then
+                            If AppState.GetConnection().GameManager.FindGroup(thisGame).GetLabel() <> String.Empty Then
                                 ' Cancelling the prompt returns an empty string, and the join
                                 ' still goes ahead with it.
                                 reconPass = InputBox("Enter your game password", "Game password")
                             End If
 
-                            trd.joinRoom(thisGame, thisUsr, reconPass)
+                            AppState.GetConnection().SendTableSetting(thisGame, thisUsr, reconPass)
                         Else
                             'cannot do this
                             MsgBox("Cannot swap seats with a forced-mute user.")
@@ -391,19 +378,19 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ShowFloatingPanelAtButton(ByVal Sender As Object, ByVal e As EventArgs)
-        If Password <> String.Empty Then
-            log.Track("frmMain-joinButton_Click")
+    Private Sub ShowFloatingPanelAtButton(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdNewGame.Click
+        If AppState.GetConnection() IsNot Nothing Then
+            AppState.Log.WriteLogEvent("frmMain-joinButton_Click", String.Empty, False)
 
-            frmJoin.StartAnimation()
-            frmJoin.Visible = True
+            AppGlobals.Forms().CreateGameForm().StartAnimation()
+            AppGlobals.Forms().CreateGameForm().Visible = True
 
             Dim tmp As Point
 
-            ' The join panel animates towards the point just under cmdJoin.
-            tmp = BottomLeft(cmdJoin)
-            frmJoin.goalTop = tmp.Y
-            frmJoin.goalLeft = tmp.X
+            ' The new game panel animates towards the point just under cmdNewGame.
+            tmp = BottomLeft(cmdNewGame)
+            AppGlobals.Forms().CreateGameForm().goalTop = tmp.Y
+            AppGlobals.Forms().CreateGameForm().goalLeft = tmp.X
 
         Else
             MsgBox("Cannot join or change rooms when not logged in.")
@@ -412,65 +399,61 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub HandleAction1Click(ByVal Sender As Object, ByVal e As EventArgs)
-        log.Track("frmMain-cmdReconnect_Click")
-        trd.reconnect()
+        AppState.Log.WriteLogEvent("frmMain-cmdReconnect_Click", String.Empty, False)
     End Sub
 
-    Private Sub HandleAction2Click(ByVal Sender As Object, ByVal e As EventArgs)
-        log.Track("frmMain-cmdReadyOrStart_Click")
-        trd.readyOrStart()
+    Private Sub HandleAction2Click(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdLaunchGame.Click
+        AppState.Log.WriteLogEvent("frmMain-cmdReadyOrStart_Click", String.Empty, False)
+        AppState.GetConnection().RequestStartGame(AppState.GetConnection().State)
     End Sub
 
-    Private Sub ShowPopupAtButton(ByVal Sender As Object, ByVal e As EventArgs)
-        log.Track("cmdMgr_Click")
+    Private Sub ShowPopupAtButton(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdCreateRoom.Click
+        AppState.Log.WriteLogEvent("cmdMgr_Click", String.Empty, False)
 
-        frmManager.StartAnimation()
-        frmManager.Visible = True
+        AppGlobals.Forms().CreateRoomForm().StartAnimation()
+        AppGlobals.Forms().CreateRoomForm().Visible = True
 
         Dim tmp As Point
 
         tmp = BottomLeft(GetFifthButton2)
-        frmManager.goalTop = tmp.Y
+        AppGlobals.Forms().CreateRoomForm().goalTop = tmp.Y
         ' This aligns the popup's right edge with the button's right edge. For example, a button
         ' at x 400 with width 100 and a popup of 300 gives a left of 200.
-        frmManager.goalLeft = tmp.X + GetFifthButton2.Width - frmManager.Width
+        AppGlobals.Forms().CreateRoomForm().goalLeft = tmp.X + GetFifthButton2.Width - AppGlobals.Forms().CreateRoomForm().Width
 
-        frmManager.txtSearch.Focus()
+        AppGlobals.Forms().CreateRoomForm().txtRoomName.Focus()
 
 
     End Sub
 
-    Private Sub HandleRoomListClick(ByVal Sender As Object, ByVal e As MouseEventArgs)
-        log.Track("lstRegistered_DblClick")
+    Private Sub HandleRoomListClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstRooms.MouseDoubleClick
+        AppState.Log.WriteLogEvent("lstRegistered_DblClick", String.Empty, False)
 
         Dim thisItem As ListViewItem = GetItemList.GetItemAt(e.X, e.Y)
 
         If thisItem IsNot Nothing Then
-            trd.joinRoom(thisItem.Text)
+            AppState.GetConnection().SendChat(thisItem.Text)
         End If
     End Sub
 
     Private Sub HandleRefreshRoomsClick(ByVal Sender As Object, ByVal e As EventArgs)
-        trd.updatebadgedisplay()
     End Sub
 
     Private Sub HandleOptionOneChanged(ByVal Sender As Object, ByVal e As EventArgs)
         ' CheckedChanged also fires on the button being unchecked; this check makes only the newly
         ' selected type write the setting.
         If GetFourthRadioButton.Checked Then
-            Settings.setKey("MMLoginType", "GameLogin")
-            Settings.loginMode = String.Empty
+            AppState.Config.SetValue("MMLoginType", "GameLogin")
         End If
     End Sub
 
     Private Sub HandleOptionTwoChanged(ByVal Sender As Object, ByVal e As EventArgs)
-        If rdoCustom.Checked Then
-            Settings.setKey("MMLoginType", "SuperNetLogin")
-            Settings.loginMode = String.Empty
+        If chkSoftware.Checked Then
+            AppState.Config.SetValue("MMLoginType", "SuperNetLogin")
         End If
     End Sub
 
-    Private Sub HandleGameTreeRightClick(ByVal Sender As Object, ByVal e As MouseEventArgs)
+    Private Sub HandleGameTreeRightClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstUsers.MouseDown
         Dim thisNode As TreeNode = GetNavigationTree.GetNodeAt(e.X, e.Y)
 
         If e.Button = MouseButtons.Right Then
@@ -479,26 +462,26 @@ Partial Public Class frmMain
 
             If thisNode IsNot Nothing Then
                 thisUsr = Val(thisNode.Tag)
-                thisUser = trd.users.getUserById(thisUsr)
+                thisUser = AppState.GetConnection().UserManager.GetUser(thisUsr)
 
-                If Not friendList.IsFriend(thisUser.getUser) Then
+                If Not AppState.Buddies.Contains(thisUser.GetName()) Then
                     GetSecondMenuItem.Text = "Add friend"
                 Else
                     GetSecondMenuItem.Text = "Remove friend"
                 End If
 
-                myUser = trd.users.getUserById(trd.getMyUserId)
+                myUser = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().CurrentRoomId)
 
                 ' Only Admin and Moderator ranks see the admin items. The ElseIf is the exact
                 ' complement, so one branch always runs.
-                If Not (myUser.getRank = "Admin") And Not (myUser.getRank = "Moderator") Then
-                    AdminMenuItem.Visible = False
-                    AdminMenuItem.Enabled = False
+                If Not (myUser.id() = "Admin") And Not (myUser.id() = "Moderator") Then
+                    SetStatusToolStripMenuItem.Visible = False
+                    SetStatusToolStripMenuItem.Enabled = False
                     GetThirdMenuItem.Visible = False
                     GetThirdMenuItem.Enabled = False
-                ElseIf myUser.getRank = "Admin" Or myUser.getRank = "Moderator" Then
-                    AdminMenuItem.Visible = True
-                    AdminMenuItem.Enabled = True
+                ElseIf myUser.id() = "Admin" Or myUser.id() = "Moderator" Then
+                    SetStatusToolStripMenuItem.Visible = True
+                    SetStatusToolStripMenuItem.Enabled = True
                     GetThirdMenuItem.Visible = True
                     GetThirdMenuItem.Enabled = True
                 End If
@@ -506,14 +489,14 @@ Partial Public Class frmMain
 
             ' The menu opens even when no node is under the cursor. In that case the friend and
             ' admin items keep their text and visibility from the last node.
-            ContextMenu1.Show(GetNavigationTree, New Point(e.X, e.Y))
+            UserOptions.Show(GetNavigationTree, New Point(e.X, e.Y))
             ' The click point is stored for the menu handlers; _clickCount holds the Y coordinate.
             _contextMenuX = e.X
             _clickCount = e.Y
         End If
     End Sub
 
-    Private Sub HandlePlayerTreeClick(ByVal Sender As Object, ByVal e As MouseEventArgs)
+    Private Sub HandlePlayerTreeClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstUsers.MouseClick
         Dim thisNode As TreeNode = GetNavigationTree.GetNodeAt(e.X, e.Y)
 
         If thisNode IsNot Nothing Then
@@ -532,7 +515,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub HandleMaximizeClick(ByVal Sender As Object, ByVal e As EventArgs)
+    Private Sub HandleMaximizeClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdMaximize.Click
         MaximizeToggle()
     End Sub
 
@@ -548,11 +531,11 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub HandleMinimizeClick(ByVal Sender As Object, ByVal e As EventArgs)
+    Private Sub HandleMinimizeClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdMinimize.Click
         WindowState = FormWindowState.Minimized
     End Sub
 
-    Private Sub HandleTitleBarMouseDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub HandleTitleBarMouseDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseDown
         If e.Button = MouseButtons.Left Then
             _isDragging = True
             _dragStartWidth = Me.Width
@@ -562,7 +545,7 @@ Partial Public Class frmMain
             _dragStartY2 = e.Y
         End If
     End Sub
-    Private Sub HandleTitleBarMouseMove(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub HandleTitleBarMouseMove(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseMove
         If e.Button = MouseButtons.Left And _isDragging = True Then
             If WindowState <> FormWindowState.Maximized Then
                 ' This acts as a resize grip: the picture box follows the mouse and the form is
@@ -577,7 +560,7 @@ Partial Public Class frmMain
     End Sub
 
     'when released, not moving mainform
-    Private Sub HandleTitleBarMouseUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub HandleTitleBarMouseUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseUp
         ' Releasing the button ends the drag, so later moves with the button held do nothing until
         ' the next press.
         _isDragging = False
@@ -588,7 +571,5 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ShowStartupPanel(ByVal Sender As Object, ByVal e As EventArgs)
-        frmHistory.Visible = True
-        frmHistory.Initialize()
     End Sub
 End Class

@@ -1,12 +1,8 @@
 Partial Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents _tabs As Dotnetrix.Controls.TabControlEX
-    Friend WithEvents _tabPageEx1 As System.Windows.Forms.TabPage
     Friend WithEvents _usersList As System.Windows.Forms.TreeView
-    Friend WithEvents _tabPageEx2 As System.Windows.Forms.TabPage
     Friend WithEvents _roomTabs As Dotnetrix.Controls.TabControlEX
-    Friend WithEvents _tabPageEx3 As System.Windows.Forms.TabPage
     Friend WithEvents _chatInput As System.Windows.Forms.TextBox
     Friend WithEvents _roomsList As System.Windows.Forms.ListView
     Friend WithEvents _chatOutput As System.Windows.Forms.RichTextBox
@@ -29,13 +25,11 @@ Partial Class frmMain
     Friend WithEvents _nameLabel3 As System.Windows.Forms.Label
     Friend WithEvents _nameLabel2 As System.Windows.Forms.Label
     Friend WithEvents _nameLabel1 As System.Windows.Forms.Label
-    Friend WithEvents _tabPageEx5 As System.Windows.Forms.TabPage
     Friend WithEvents _mapPackGroup As MMControls.MMGroupBox
     Friend WithEvents _mapPacksList As System.Windows.Forms.ListBox
     Friend WithEvents _downloadMapPacksButton As MMControls.MMButton
     Friend WithEvents _folderBrowser As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents _logoutButton As MMControls.MMButton
-    Friend WithEvents _label4 As System.Windows.Forms.Label
     Friend WithEvents _rmgTabPage As System.Windows.Forms.TabPage
     Friend WithEvents _generateButton As MMControls.MMButton
     Friend WithEvents _randomizeSeedButton As MMControls.MMButton
@@ -44,16 +38,14 @@ Partial Class frmMain
     Friend WithEvents _modifiersGroup As MMControls.MMGroupBox
     Friend WithEvents _gameModOptionsButton As MMControls.MMButton
     Friend WithEvents _genPlayersButton As MMControls.MMButton
-    Friend WithEvents _mapPreview As Ted.PopMapViewer
+    Friend WithEvents _mapPreview As WindowsControlLibrary1.MapPreviewDotNet
     Friend WithEvents _generationProgress As MMControls.MMProgressBar
     Friend WithEvents _gmMapPackLabel As System.Windows.Forms.Label
     Friend WithEvents _gmRankedLabel As System.Windows.Forms.Label
     Friend WithEvents _gmConstsLabel As System.Windows.Forms.Label
     Friend WithEvents _gmModPackLabel As System.Windows.Forms.Label
     Friend WithEvents _settingsTabs As Dotnetrix.Controls.TabControlEX
-    Friend WithEvents _tabPageEx4 As System.Windows.Forms.TabPage
     Friend WithEvents _settingsGroup4 As MMControls.MMGroupBox
     Friend WithEvents _settingsGroup1 As MMControls.MMGroupBox
-    Friend WithEvents _tabPageEx6 As System.Windows.Forms.TabPage
 
 End Class
