@@ -11,10 +11,15 @@ Public Module AppState
     Public Downloader As MappackDownloadController
     Public Loader As BulkLoader
     Private _connection As ServerConnection
+    ''' <summary>The game's folder, with a trailing separator</summary>
+    Public installDir As String
+    ''' <summary>Gives map packs their key, the CRC32 of the file</summary>
+    Public Crc32 As New Crc32Calculator
     ''' <summary>The chat word filter, the users whose chat is dropped, the taskbar flash and the game's watcher</summary>
     Public ChatFilter As New MappackList
     Public IgnoreList As New List(Of String)
     Public Flasher As New WindowFlasher
+    Public Buddies As New BuddyList
     Public GameMonitor As GameProcessMonitor
 
     Sub New()
@@ -36,6 +41,11 @@ Public Module AppState
     Public Sub SetStatus(ByVal text As String)
         Log.WriteLogEvent(text, "status", False)
     End Sub
+
+    ''' <summary>The screen position of a control's top left corner</summary>
+    Public Function goFindFunctionPoint(ByVal control As Control) As Point
+        Return control.PointToScreen(Point.Empty)
+    End Function
 
     ''' <summary>Saves the settings and ends the program</summary>
     Public Sub ExitApplication()

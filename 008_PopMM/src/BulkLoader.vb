@@ -18,8 +18,18 @@ Public NotInheritable Class BulkLoader
         End While
     End Sub
 
+    ''' <summary>True when the script of that name is installed</summary>
+    Public Function IsInstalled(ByVal name As String) As Boolean
+        Return _names.Contains(name)
+    End Function
+
     Public Function GetPopulator() As BulkLoader
         Return Me
+    End Function
+
+    ''' <summary>The file of an installed script</summary>
+    Public Function GetScriptPath(ByVal name As String) As String
+        Return _folder & name
     End Function
 
     ''' <summary>Fills the list with the installed scripts' names</summary>

@@ -35,14 +35,14 @@ Public NotInheritable Class GameProcessMonitor
     End Function
 
     Public Sub SelectProfile(ByVal e As Integer)
-        _group = AppState.ys.gc.axf(e)
+        _group = AppState.GetConnection().GameManager.FindGroup(e)
     End Sub
 
     Public Function FindGameProcess() As Process
         Dim found As Process
         ' Which process name is searched depends on the configured executable. Any other setting
         ' returns Nothing, and the first match found is returned.
-        If AppState.xz.ue(bb.vc, bb.vd) = bb.ve Then
+        If AppState.Config.GetOrSetValue(bb.vc, bb.vd) = bb.ve Then
 
             Dim processes() As Process = Process.GetProcessesByName(bb.vf)
             For Each found In processes
@@ -50,7 +50,7 @@ Public NotInheritable Class GameProcessMonitor
             Next
         End If
 
-        If AppState.xz.ue(bb.vc, bb.vd) = bb.vd Then
+        If AppState.Config.GetOrSetValue(bb.vc, bb.vd) = bb.vd Then
             Dim processes() As Process = Process.GetProcessesByName(bb.vg)
             For Each found In processes
                 If found Is Nothing = False Then Return found
@@ -68,18 +68,18 @@ Public NotInheritable Class GameProcessMonitor
         _waitTicks += 1
         ' It gives up on the 8th tick, about 40 s after launch at 5000 ms per tick.
         If _waitTicks > 7 Then
-            AppState.ys.avz.aza(AppState.ys.gd, False).sx(bb.vh, bb.vi, RGB(132, 172, 192), 9, False, True, False)
+            AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vh, bb.vi, RGB(132, 172, 192), 9, False, True, False)
             AppState.ys.gj()
             _waitTicks = 0
             _launchTimer.Enabled = False
         Else
             If FindGameProcess() Is Nothing = False Then
-                AppState.ys.avz.aza(AppState.ys.gd, False).sx(bb.vj, bb.vi, RGB(132, 172, 192), 9, False, True, False)
+                AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vj, bb.vi, RGB(132, 172, 192), 9, False, True, False)
                 _memory.SetTargetProcess(FindGameProcess())
                 _memory.OpenProcessHandle()
 
                 Dim data As Byte()
-                If AppState.xz.ue(bb.vc, bb.vd) = bb.vd Then
+                If AppState.Config.GetOrSetValue(bb.vc, bb.vd) = bb.vd Then
                     ' One byte is read at a fixed address that depends on the executable. A failed
                     ' read leaves the buffer zeroed, so it counts as not started and polling
                     ' continues.
@@ -88,10 +88,10 @@ Public NotInheritable Class GameProcessMonitor
                     data = _memory.ReadMemory(New IntPtr(&H87D29C), 1, 0)
                 End If
                 If data(0) <> 0 Then
-                    AppState.ys.avz.aza(AppState.ys.gd, False).sx(bb.vq, bb.vi, RGB(132, 172, 192), 9, False, True, False)
+                    AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vq, bb.vi, RGB(132, 172, 192), 9, False, True, False)
                     AppState.ys.gm()
 
-                    If AppState.xz.ue(bb.vc, bb.vd) = bb.vd Then
+                    If AppState.Config.GetOrSetValue(bb.vc, bb.vd) = bb.vd Then
                         If AppFlags.vh = True Then
                             AppState.yg.ww(AppFlags.vj.we, AppFlags.vj.wf)
                         End If
@@ -129,14 +129,14 @@ Public NotInheritable Class GameProcessMonitor
     ''' Failed otherwise. PendingTarget is then cleared for the next run.
     ''' </summary>
     Private Sub UpdateSlots()
-        Dim character As CharacterInfo = AppState.ys.avy.awr(AppState.ys.awd)
+        Dim character As CharacterInfo = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().CurrentRoomId)
         If PendingTarget <> String.Empty Then
             For i As Integer = 0 To _group.GetSlotCount() - 1
                 If _group.GetSlot(i).GetItem().awp = character.awp Then
                     _group.GetSlot(i).SetStatus(Slot.SlotStatus.Completed)
-                    AppState.ys.gc(_group.GetGroupId(), i, AppState.ys.awd)
+                    AppState.GetConnection().SendScore(_group.GetGroupId(), i, AppState.GetConnection().CurrentRoomId)
                     _group.GetSlot(i).SetMarked(True)
-                    AppState.ys.avz.aza(AppState.ys.gd, False).sx(bb.vr, bb.vs, RGB(66, 102, 132), 10, False, False, False)
+                    AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vr, bb.vs, RGB(66, 102, 132), 10, False, False, False)
                 End If
             Next
         Else
@@ -144,9 +144,9 @@ Public NotInheritable Class GameProcessMonitor
                 If _group.GetSlot(i) Is Nothing = False Then
                     If _group.GetSlot(i).GetItem().awp = character.awp Then
                         _group.GetSlot(i).SetStatus(Slot.SlotStatus.Failed)
-                        AppState.ys.ge(_group.GetGroupId(), i, AppState.ys.awd)
+                        AppState.GetConnection().SendPoints(_group.GetGroupId(), i, AppState.GetConnection().CurrentRoomId)
                         _group.GetSlot(i).SetMarked(True)
-                        AppState.ys.avz.aza(AppState.ys.gd, False).sx(bb.vt, bb.vs, RGB(66, 102, 132), 10, False, False, False)
+                        AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vt, bb.vs, RGB(66, 102, 132), 10, False, False, False)
                     End If
                 End If
             Next
@@ -194,13 +194,13 @@ Public NotInheritable Class GameProcessMonitor
                 AppState.Patcher.RestoreBackups()
             End If
 
-            Dim group As SlotGroup = AppState.ys.gc.axf(GetProfileIndex())
+            Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(GetProfileIndex())
             group.SetVisible(False)
             group.SetExpanded(False)
             If group.GetOpen() = False Then
                 UpdateSlots()
             End If
-            AppState.ys.gh(AppState.ys.awd)
+            AppState.GetConnection().RequestSeatInfo(AppState.GetConnection().CurrentRoomId)
         Else
             AppState.Log.WriteLogEvent("Requested not to get memory values, set to: ", bf.vf, False)
         End If
@@ -213,9 +213,9 @@ Public NotInheritable Class GameProcessMonitor
     ''' Setting _getMemory makes the later exit run the save steps.
     ''' </summary>
     Public Sub LaunchGame(ByVal e As String)
-        AppState.Log.WriteLogEvent(AppState.xz.ue(bb.vc, bb.vd) & " running path: " & e, String.Empty, False)
-        Dim info As New ProcessStartInfo(AppState.xz.ue(bb.vc, bb.vd), e)
-        info.WorkingDirectory = AppState.xt
+        AppState.Log.WriteLogEvent(AppState.Config.GetOrSetValue(bb.vc, bb.vd) & " running path: " & e, String.Empty, False)
+        Dim info As New ProcessStartInfo(AppState.Config.GetOrSetValue(bb.vc, bb.vd), e)
+        info.WorkingDirectory = AppState.installDir
         _proc = Process.Start(info)
 
         _launchTimer.Enabled = True   'start process watchdog

@@ -30,7 +30,7 @@ Public NotInheritable Class MapGenerator
     ''' Needs FetchMapFiles first, or _levelData is Nothing.
     ''' </summary>
     Public Sub LoadMapIntoGame()
-        AppGlobals.Forms().MainForm.MapPreview.ReadMap(_levelData)
+        AppGlobals.Forms().MainForm.gMapPreview.ReadMap(_levelData)
     End Sub
 
     Public Sub WriteMapFiles()

@@ -92,7 +92,7 @@ Public NotInheritable Class MapPreviewController
         ' Add maps to map selection listbox  
         For pos = 1 To maxmaps
             ' ListBox2 is not cleared here, so items are added after any already present.
-            AppGlobals.Forms().MainForm().ListBox2.Items.Add(mapcol(pos).Name)
+            AppGlobals.Forms().MainForm().lstMaps.Items.Add(mapcol(pos).Name)
         Next
 
 
@@ -110,9 +110,9 @@ Public NotInheritable Class MapPreviewController
         myIniParse.ExtractFile(mapcol(index).ImageFile, AppPaths.appPath & StringTable.GetString(98182811))
 
         ' Add the map to the preview pane
-        AppGlobals.Forms().MainForm().MapPreviewer1.LoadModels()
+        AppGlobals.Forms().MainForm().MapPreviewer3d.LoadModels()
         ' The preview reads the map from the same path the map file was just extracted to.
-        AppGlobals.Forms().MainForm().MapPreviewer1.LoadMap(AppPaths.appPath & StringTable.GetString(98182842))
+        AppGlobals.Forms().MainForm().MapPreviewer3d.LoadMap(AppPaths.appPath & StringTable.GetString(98182842))
 
     End Sub
 

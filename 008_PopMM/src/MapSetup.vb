@@ -49,7 +49,7 @@ Public Module MapSetup
     ''' Uses the values stored by the last Script action. Without one, _mapGenerator is Nothing.
     ''' </summary>
     Public Sub RunMapGeneration()
-        _mapGenerator.GenerateMap(AppState.xv.ayv & AppState.xv.ayx(_campaignName), CByte(_wavesPerMinute), _seed)
+        _mapGenerator.GenerateMap(AppState.Loader.GetScriptPath(_campaignName), CByte(_wavesPerMinute), _seed)
         _mapGenerator.FetchMapFiles()
         _mapGenerator.LoadMapIntoGame()
         _isGenerating = False

@@ -128,7 +128,7 @@ Public NotInheritable Class MappackDownloadController
         Dim group As SlotGroup
 
         ' Refresh the installed map packs
-        AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().ProgressBar1)
+        AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().MP_RefreshPB)
         AppGlobals.Forms().MainForm().GetFileListBox.Items.Clear()
         AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
         AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Clear()
@@ -163,7 +163,7 @@ Public NotInheritable Class MappackDownloadController
             AppGlobals.Forms().MappackListForm().LnkSelectNone.Enabled = True
 
             ' Refresh the installed map packs
-            AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().ProgressBar1)
+            AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().MP_RefreshPB)
             AppGlobals.Forms().MainForm().GetFileListBox.Items.Clear()
             AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
             AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Clear()

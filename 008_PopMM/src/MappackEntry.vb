@@ -26,7 +26,7 @@ Public NotInheritable Class MappackEntry
         ' Reads again when nothing is cached, when the cached text is empty, or when
         ' UpdateDescription is True.
         If myDescription = String.Empty Or UpdateDescription Then
-            myDescription = AppState.xr.mn( _
+            myDescription = AppState.Crc32.ComputeFileCrc( _
                     myFilePath)
         End If
 

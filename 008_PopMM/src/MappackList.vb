@@ -65,7 +65,7 @@ Public NotInheritable Class MappackList
 
                 _entries(Item) = FilePath
 
-                AppGlobals.Forms().MainForm().ListBox1.Items.Add(FilePath)
+                AppGlobals.Forms().MainForm().lstlangfilter.Items.Add(FilePath)
 
                 ' With NoUpdateListbox True the list box still gets the item; only the file save
                 ' is skipped.
@@ -81,7 +81,7 @@ Public NotInheritable Class MappackList
         ' Using Length + 1 as the new upper bound grows the array by two. With Length 3 the path
         ' goes to index 4, and index 3 stays Nothing, free for the next Add.
         ReDim Preserve _entries(LastIte)
-        AppGlobals.Forms().MainForm().ListBox1.Items.Add(FilePath)
+        AppGlobals.Forms().MainForm().lstlangfilter.Items.Add(FilePath)
 
         _entries(LastIte) = FilePath
 
@@ -100,8 +100,8 @@ Public NotInheritable Class MappackList
 
                 _entries(Item) = String.Empty
 
-                AppGlobals.Forms().MainForm().ListBox1.Items.RemoveAt( _
-                    AppGlobals.Forms().MainForm().ListBox1.SelectedIndex)
+                AppGlobals.Forms().MainForm().lstlangfilter.Items.RemoveAt( _
+                    AppGlobals.Forms().MainForm().lstlangfilter.SelectedIndex)
                 Exit Sub
 
             End If
@@ -127,7 +127,7 @@ Public NotInheritable Class MappackList
             ReDim _entries(0)
             _entries(0) = pData
 
-            AppGlobals.Forms().MainForm().ListBox1.Items.Add(_entries(0))
+            AppGlobals.Forms().MainForm().lstlangfilter.Items.Add(_entries(0))
         End If
 
 
@@ -142,7 +142,7 @@ Public NotInheritable Class MappackList
                 _entries(d) = pData
 
                 Application.DoEvents()
-                AppGlobals.Forms().MainForm().ListBox1.Items.Add(_entries(d))
+                AppGlobals.Forms().MainForm().lstlangfilter.Items.Add(_entries(d))
             End If
 
         Loop

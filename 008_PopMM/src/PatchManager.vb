@@ -168,29 +168,29 @@ Partial Public NotInheritable Class PatchManager
                 Try
                     'start purge
                     For i As Integer = 1 To 16
-                        If IO.File.Exists(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh) Then
-                            AppPaths.ClearFileAttributes(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
-                            Kill(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
+                        If IO.File.Exists(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh) Then
+                            AppPaths.ClearFileAttributes(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh)
+                            Kill(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh)
                         End If
 
-                        If IO.File.Exists(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi) Then
-                            AppPaths.ClearFileAttributes(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
-                            Kill(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
+                        If IO.File.Exists(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi) Then
+                            AppPaths.ClearFileAttributes(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi)
+                            Kill(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi)
                         End If
                     Next
 
                     'end purge
 
                     For i As Integer = 1 To EntryCount
-                        _archive.ReplaceEntry(Entries(i).BackupName, AppState.xt & bb.ql & Entries(i).BackupFile)
-                        _archive.ReplaceEntry(Entries(i).PatchName, AppState.xt & bb.ql & Entries(i).PatchFile)
+                        _archive.ReplaceEntry(Entries(i).BackupName, AppState.installDir & bb.ql & Entries(i).BackupFile)
+                        _archive.ReplaceEntry(Entries(i).PatchName, AppState.installDir & bb.ql & Entries(i).PatchFile)
                         _lines.SetLine(Entries(i).FileId, Entries(i).EntryName)
                     Next
 
                     _lines.Save()
-                    AppState.ya.azd(qv.qk, 1)
-                    AppState.ya.azd(qv.ql, 1)
-                    AppState.ya.uf(String.Empty)
+                    AppState.Config.SetValue(qv.qk, 1)
+                    AppState.Config.SetValue(qv.ql, 1)
+                    AppState.Config.SaveFile(String.Empty)
 
                 Catch ex As Exception
                     ' Any failure during purge, extract or save puts back the backups of all 16
@@ -216,22 +216,22 @@ Partial Public NotInheritable Class PatchManager
 
         Try
             For i As Integer = 1 To 16
-                If IO.File.Exists(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh) Then
-                    AppPaths.ClearFileAttributes(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
-                    Kill(AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
+                If IO.File.Exists(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh) Then
+                    AppPaths.ClearFileAttributes(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh)
+                    Kill(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh)
                 End If
 
-                If IO.File.Exists(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi) Then
-                    AppPaths.ClearFileAttributes(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
-                    Kill(AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
+                If IO.File.Exists(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi) Then
+                    AppPaths.ClearFileAttributes(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi)
+                    Kill(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi)
                 End If
 
-                FileCopy(AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qh, AppState.xt & bb.qj & FileNames(i) & "." & bb.qh)
-                FileCopy(AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qi, AppState.xt & bb.qj & FileNames(i) & "." & bb.qi)
+                FileCopy(AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qh, AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh)
+                FileCopy(AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qi, AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi)
             Next
 
-            AppState.ya.azd(qv.qk, 0)
-            AppState.ya.uf(String.Empty)
+            AppState.Config.SetValue(qv.qk, 0)
+            AppState.Config.SaveFile(String.Empty)
             _lines.ResetToTemplate()
 
         Catch ex As Exception

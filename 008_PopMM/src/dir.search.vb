@@ -38,7 +38,7 @@ Public NotInheritable Class LineStore
         Dim myStringBuilder As Text.StringBuilder
 
         Try
-            myFileNumber = New System.IO.StreamReader(AppState.xt & StringTable.GetString(98195818))
+            myFileNumber = New System.IO.StreamReader(AppState.installDir & StringTable.GetString(98195818))
 
             myByte = 0
             myLastbyte = 0
@@ -116,7 +116,7 @@ Public NotInheritable Class LineStore
             Dim nIndex2 As Integer
 
             Try
-                myFileAddress = AppState.xt & StringTable.GetString(98195818)
+                myFileAddress = AppState.installDir & StringTable.GetString(98195818)
 
                 ' Delete old file
                 AppPaths.ClearFileAttributes(myFileAddress)
@@ -166,11 +166,11 @@ Public NotInheritable Class LineStore
         Dim myResult As Boolean
 
         Try
-            AppPaths.ClearFileAttributes(AppState.xt & StringTable.GetString(98196120))
+            AppPaths.ClearFileAttributes(AppState.installDir & StringTable.GetString(98196120))
 
-            FileSystem.FileCopy(AppPaths.appPath & StringTable.GetString(98196210), AppState.xt & StringTable.GetString(98196120))
-            AppState.ya.azd(StringTable.GetString(98201236), 0)
-            AppState.ya.uf(String.Empty)
+            FileSystem.FileCopy(AppPaths.appPath & StringTable.GetString(98196210), AppState.installDir & StringTable.GetString(98196120))
+            AppState.Config.SetValue(StringTable.GetString(98201236), 0)
+            AppState.Config.SaveFile(String.Empty)
             myResult = True
         Catch ex As Exception
             MsgBox(StringTable.GetString(98196185), _

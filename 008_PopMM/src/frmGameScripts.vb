@@ -11,15 +11,9 @@ Public Class frmGameScripts
     End Sub
 
     Private Sub sScripts_SelectedItem(ByVal sender As Object, ByVal e As EventArgs) Handles lstInstalledScripts.SelectedIndexChanged
-        If lstInstalledScripts.ToString IsNot Nothing Then
-            Dim elem As ScriptInfo
-            ' There is no Exit For, so when display names repeat, the last match in sInfo sets the
-            ' program name.
-            For Each elem In AppState.gameData.clientScripts.sInfo
-                If elem.ScriptName = lstInstalledScripts.SelectedItem.ToString Then
-                    sScriptSelected = elem.exeName(False)
-                End If
-            Next
+        ' The list holds the installed scripts' names, as the script loader lists them.
+        If lstInstalledScripts.SelectedItem IsNot Nothing Then
+            sScriptSelected = lstInstalledScripts.SelectedItem.ToString
         End If
     End Sub
 

@@ -30,7 +30,7 @@ Public Class frmMapDlRequest
     Public goalHeight As Single = 180
 
     Public Sub StartAnimation()
-        mappackDownloader.ayb()
+        mappackDownloader.Initialize()
 
         If AppFlags.UseAnimations Then
             fader.FadeTo(Fader.FadeState.FadeIn, True)
@@ -102,7 +102,7 @@ Public Class frmMapDlRequest
         CancelButton.Enabled = False
         AppState.GetConnection().SendPlayerStatus(ServerConnection.SeatStatus.Downloading)
 
-        mappackDownloader.oa(CRCofRequestedMappack)
+        mappackDownloader.DownloadSingle(CRCofRequestedMappack)
 
     End Sub
 

@@ -4,7 +4,7 @@ Public Class frmMappacks
     Private Sub frmMappacks_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Runs on every close path.
-        AppGlobals.MainForm.rmgViewer.Enabled = True
+        AppGlobals.Forms().MainForm.gMapPreview.Enabled = True
 
     End Sub
 #End Region

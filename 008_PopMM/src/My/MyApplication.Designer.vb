@@ -8,6 +8,13 @@ Namespace My
             Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
         End Sub
 
+        ''' <summary>The program's name</summary>
+        Public ReadOnly Property ApplicationName() As String
+            Get
+                Return Me.Info.ProductName
+            End Get
+        End Property
+
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = AppGlobals.Forms.LoginForm
         End Sub
