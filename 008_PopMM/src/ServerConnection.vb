@@ -970,7 +970,7 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Public Sub JoinTableByName(ByVal scriptCRC As String)
-    If AppState.Scripts.IsInstalled(scriptCRC) Then
+    If AppState.Loader.IsInstalled(scriptCRC) Then
       SendSeatStatus(SeatStatus.Ready)
       AppGlobals.Forms().MainForm().GetProgressLabel().Text = StringTable.GetString(98198516)
       AppGlobals.Forms().ScriptDownloadForm().Visible = False
