@@ -147,7 +147,7 @@ Public Class MapPreviewDotNet
     End Structure
 
 
-    Private Declare Sub ZeroMemory Lib "kernel32.dll" Alias "RtlZeroMemory" (ByVal Destination As Tao.Platform.Windows.Gdi.PIXELFORMATDESCRIPTOR, ByVal Length As Integer)
+    Private Declare Sub ZeroMemory Lib "kernel32.dll" Alias "RtlZeroMemory" (ByRef Destination As Tao.Platform.Windows.Gdi.PIXELFORMATDESCRIPTOR, ByVal Length As Integer)
 
 
     Private Enum GLConstants As Integer
