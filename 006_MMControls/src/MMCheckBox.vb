@@ -5,7 +5,7 @@
 Public Class MMCheckBox
     Inherits CheckBox
 
-    Private _caption As String
+    Private _caption As String = ""
 
     Public Sub New()
         MyBase.New

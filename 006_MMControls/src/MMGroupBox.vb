@@ -7,7 +7,7 @@ Imports System.Drawing.Drawing2D
 Public Class MMGroupBox
     Inherits GroupBox
 
-    Private _caption As String
+    Private _caption As String = ""
     Private _color1 As Color = Color.FromArgb(57, 74, 128)
     Private _color2 As Color = Color.FromArgb(99, 107, 115)
     Private _color3 As Color = Color.FromArgb(41, 49, 57)

@@ -5,7 +5,7 @@
 Public Class MMRadiobutton
     Inherits System.Windows.Forms.RadioButton
 
-    Private _caption As String
+    Private _caption As String = ""
 
     ''' <summary>
     ''' Text is kept in _caption and not passed to the base. Every set resizes the control to fit
