@@ -1,5 +1,5 @@
 Public NotInheritable Class MapFileWriter
-    Dim _generator As RGG
+    Dim _generator As RandomGenerator
     ''' <summary>
     ''' VB bounds are upper indexes, so these hold 192137 and 616 bytes. Both are always written
     ''' whole, whatever the generator fills.
@@ -8,7 +8,7 @@ Public NotInheritable Class MapFileWriter
     Dim _headerBuffer(615) As Byte	'header file data
 
     Public Sub New()
-        _generator = New RGG
+        _generator = New RandomGenerator
     End Sub
 
     Public Sub Generate(ByVal seed As Long)

@@ -57,6 +57,13 @@ public class RandomGenerator : IDisposable
 		Module1.gw(mrgg, seed);
 	}
 
+	// Copies the level of the last generate call (all zero before one) into buffer, up to its
+	// length or the level's 192,137 bytes.
+	public unsafe void writeToBuffer(byte[] buffer)
+	{
+		Marshal.Copy((IntPtr)mrgg->level, buffer, 0, Math.Min(buffer.Length, Module1.LevelSize));
+	}
+
 	public unsafe void setOption(int option, int value)
 	{
 		byte* generator = (byte*)mrgg;
