@@ -197,7 +197,7 @@ Partial Public Class frmMain
         Me.cmdMaximize.Anchor = AnchorStyles.Top Or AnchorStyles.Right
         Me.cmdCloseForm.Anchor = AnchorStyles.Top Or AnchorStyles.Right
         Me.cmdMinimize.BackColor = Color.Gray : Me.cmdMaximize.BackColor = Color.Gray : Me.cmdCloseForm.BackColor = Color.Gray
-        Me.picResize.SetBounds(984, 684, 16, 16)
+        Me.picResize.SetBounds(980, 680, 16, 16)
         Me.picResize.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
         Me.picResize.BackColor = Color.Gray
         Me.picResize.Cursor = Cursors.SizeNWSE
@@ -228,6 +228,7 @@ Partial Public Class frmMain
         Me.cmdNewGame.Text = "New game" : Me.cmdLaunchGame.Text = "Launch game" : Me.cmdLeaveHut.Text = "Leave game"
         Me.cmdCloseRoom.Text = "Leave room" : Me.cmdCreateRoom.Text = "Create room" : Me.cmdLogout.Text = "Log out"
         Me.cmdCloseRoom.Size = New Size(80, 24) : Me.cmdLogout.Height = 20
+        Me.cmdLaunchGame.Visible = False : Me.cmdLeaveHut.Visible = False
         Me.TabGame.Size = New Size(400, 170)
         Me.TabPageEX1.Controls.AddRange(New Control() {Me.lstGames, Me.lblGames, Me.cmdNewGame, Me.cmdLaunchGame, Me.cmdLeaveHut, Me.TabGame, _
             Me.TabRooms, Me.cmdCloseRoom, Me.txtChatOut, Me.txtChatIn, Me.lblUsers, Me.lstUsers, Me.lblRooms, Me.lstRooms, Me.cmdCreateRoom, Me.cmdLogout})
@@ -277,7 +278,7 @@ Partial Public Class frmMain
         Me.grpMapPack.Controls.Add(Me.lstMappacks) : Me.grpMap.Controls.Add(Me.lstMaps)
         Me.cmdDownloadMappacks.Text = "Download" : Me.cmdDownloadMappacks.SetBounds(5, 0, 120, 25)
         Me.MP_Refresh.Text = "Refresh" : Me.MP_Refresh.SetBounds(130, 0, 120, 25)
-        Me.MP_RefreshPB.SetBounds(5, 30, 245, 18)
+        Me.MP_RefreshPB.SetBounds(5, 605, 245, 18)
         Me.MP_RefreshPB.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left
         Me.MapPreviewer3d.Top = 5
         Me.TabPageEX5.Controls.AddRange(New Control() {Me.grpMapPack, Me.grpMap, Me.cmdDownloadMappacks, Me.MP_Refresh, Me.MP_RefreshPB, Me.MapPreviewer3d})
@@ -335,7 +336,7 @@ Partial Public Class frmMain
             optionRow += 1
         Next
         Me.cFadeInOut.Text = "Fade in and out" : Me.o_FilterChat.Text = "Filter chat" : Me.o_LowerCase.Text = "Lower case"
-        Me.o_DisplaySmileys.Text = "Display smileys" : Me.o_FlashPM.Text = "Flash on whisper"
+        Me.o_DisplaySmileys.Text = "Display smileys" : Me.o_FlashPM.Text = "Flash on whisper" : Me.MmCheckBox1.Text = String.Empty
         Me.MmGroupBox4.Controls.AddRange(New Control() {Me.cFadeInOut, Me.o_FilterChat, Me.o_LowerCase, Me.o_DisplaySmileys, Me.o_FlashPM, Me.MmCheckBox1})
         Me.MmGroupBox1.Text = "Game" : Me.MmGroupBox1.SetBounds(260, 5, 250, 175)
         Me.U_FixTextures.Text = "Fix textures" : Me.U_FixTextures.SetBounds(10, 20, 230, 20)
@@ -380,13 +381,13 @@ Partial Public Class frmMain
         Me.lblColorChange.SetBounds(595, 75, 120, 18)
         Me.CS_SetColor.Text = "Set colour" : Me.CS_SetColor.SetBounds(595, 100, 100, 25)
         Me.TabPageEX10.Controls.AddRange(New Control() {Me.MmGroupBox12, Me.lstOfColors, Me.TickR, Me.TickG, Me.TickB, Me.Co_Prev, Me.lblColorChange, Me.CS_SetColor})
-        Me.MmGroupBox6.SetBounds(5, 5, 200, 60)
+        Me.MmGroupBox6.Text = String.Empty : Me.MmGroupBox6.SetBounds(5, 5, 200, 60)
         Me.MmButton1.SetBounds(10, 22, 180, 25)
         Me.MmGroupBox6.Controls.Add(Me.MmButton1)
-        Me.MmGroupBox7.SetBounds(5, 70, 200, 60)
+        Me.MmGroupBox7.Text = String.Empty : Me.MmGroupBox7.SetBounds(5, 70, 200, 60)
         Me.MmButton2.SetBounds(10, 22, 180, 25)
         Me.MmGroupBox7.Controls.Add(Me.MmButton2)
-        Me.MmGroupBox11.SetBounds(210, 5, 200, 150)
+        Me.MmGroupBox11.Text = String.Empty : Me.MmGroupBox11.SetBounds(210, 5, 200, 150)
         Me.o_DownloadGame.Text = "Download game" : Me.o_DownloadGame.SetBounds(10, 22, 180, 25)
         Me.MmButton4.SetBounds(10, 52, 180, 25)
         Me.MmButton5.SetBounds(10, 82, 180, 25)
