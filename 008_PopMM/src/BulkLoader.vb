@@ -8,23 +8,23 @@ Public NotInheritable Class BulkLoader
     ''' <summary>Reads the names of the installed scripts; the bar counts the files read</summary>
     Public Sub LoadFiles(ByRef e As MMProgressBar)
         IO.Directory.CreateDirectory(_folder)
-        Dim files As New FileEnumerator(_folder)
+        Dim files() As String = IO.Directory.GetFiles(_folder)
         e.Value = 0
-        e.Max = files.Count()
+        e.Max = files.Length
         _names.Clear()
-        While files.HasNext()
-            _names.Add(files.NextFile(False))
+        For Each file As String In files
+            _names.Add(IO.Path.GetFileName(file))
             e.Value += 1
-        End While
+        Next
     End Sub
-
-    ''' <summary>True when the script of that name is installed</summary>
-    Public Function IsInstalled(ByVal name As String) As Boolean
-        Return _names.Contains(name)
-    End Function
 
     Public Function GetPopulator() As BulkLoader
         Return Me
+    End Function
+
+    ''' <summary>Whether a script of that name is installed</summary>
+    Public Function IsInstalled(ByVal name As String) As Boolean
+        Return _names.Contains(name)
     End Function
 
     ''' <summary>The file of an installed script</summary>
