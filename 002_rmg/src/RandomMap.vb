@@ -256,7 +256,7 @@ Public Class RandomMap
                         Loop
                         wildies = wildies + Rnd(rms.Commands(j).FromParameters(0), rms.Commands(j).ToParameters(0))
 
-                        Call Wildies(wildies, _
+                        Call Me.Wildies(wildies, _
                           Rnd(rms.Commands(j).FromParameters(2), rms.Commands(j).ToParameters(2)), _
                           Rnd(rms.Commands(j).FromParameters(3), rms.Commands(j).ToParameters(3)), _
                           Rnd(rms.Commands(j).FromParameters(4), rms.Commands(j).ToParameters(4)), _
@@ -1410,16 +1410,12 @@ donestatspois:
         Return BitConverter.ToInt32(bytes, 0)
     End Function
 
-    Private Declare Sub CopyMemoryMKS Lib "Kernel32" Alias "RtlMoveMemory" (ByVal hDest As String, ByRef hSource As Short, ByVal iBytes As Integer)
-    Private Declare Sub CopyMemoryMKI Lib "Kernel32" Alias "RtlMoveMemory" (ByVal hDest As String, ByRef hSource As Integer, ByVal iBytes As Integer)
     Private Function MKI(ByVal value As Short) As String
-        MKI = Space$(2)
-        CopyMemoryMKS(MKI, value, 2)
+        MKI = Chr(value And &HFF) & Chr((value >> 8) And &HFF)
     End Function
 
     Private Function MKI(ByVal value As Integer) As String
-        MKI = Space$(4)
-        CopyMemoryMKI(MKI, value, 4)
+        MKI = Chr(value And &HFF) & Chr((value >> 8) And &HFF) & Chr((value >> 16) And &HFF) & Chr((value >> 24) And &HFF)
     End Function
 
 End Class

@@ -1,0 +1,73 @@
+Imports System.IO
+Imports rmg
+Imports rmg.RMS
+Imports Xunit
+
+Public Class RmgTests
+
+    Private Shared ReadOnly SamplePath As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "RmgSample.txt")
+
+    Private Shared Function Generate(script As RandomMapScript, Optional stats As Boolean = False) As RandomMap
+        Dim map As New RandomMap()
+        Assert.True(map.GenerateMap(script, 4, 42, stats), map.ErrorText)
+        Return map
+    End Function
+
+    <Fact>
+    Public Sub TextScriptCompilesAndGeneratesAFourPlayerMap()
+        Dim script As New RandomMapScript()
+        Assert.True(script.LoadRMS(SamplePath), script.Errors)
+        Assert.Equal("Compiled Successfully!", script.Errors)
+        Dim map = Generate(script, True)
+        Dim header = map.GetHeaderFile()
+        Assert.Equal(192137, map.GetLevelFile().Length)
+        Assert.Equal(616, header.Length)
+        Assert.Equal(1234, BitConverter.ToInt32(header, 0))
+        Assert.Equal(5, BitConverter.ToInt32(header, 4))
+        Assert.Equal(New Byte() {4, &H82}, header.Skip(88).Take(2).ToArray())
+        Assert.Contains("Players : 4" & vbCrLf, map.Statistics)
+        Assert.Contains("Heads : 1" & vbCrLf, map.Statistics)
+        Assert.Equal(map.GetLevelFile(), Generate(script).GetLevelFile())
+    End Sub
+
+    <Fact>
+    Public Sub BinaryScriptLoadsAsTheTextItWasWrittenFrom()
+        Dim text As New RandomMapScript(SamplePath)
+        Dim binaryPath = Path.GetTempFileName()
+        Using w As New BinaryWriter(File.Create(binaryPath))
+            For Each c In text.Commands
+                w.Write(c.CommandType)
+                Array.ForEach(c.FromParameters, Sub(v) w.Write(v))
+                Array.ForEach(c.ToParameters, Sub(v) w.Write(v))
+            Next
+        End Using
+        Dim binary As New RandomMapScript()
+        Assert.True(binary.LoadRMS(binaryPath))
+        Assert.Equal(Generate(text).GetLevelFile(), Generate(binary).GetLevelFile())
+    End Sub
+
+    <Theory>
+    <InlineData("// ok" & vbLf & "xx: 1", "Line: 2 Unknown command")>
+    <InlineData("smooth 1", "Line: 1 Colon cannot be found!" & vbCrLf & "Line: 1 Wrong number of parameters! ")>
+    <InlineData("smooth: 1, 2", "Line: 1 Wrong number of parameters! ")>
+    <InlineData("smooth: rnd(5-2)", "Line: 1 Error in Rnd. Second value must be larger than the first value! ")>
+    <InlineData("smooth: rnd5", "Line: 1 Error in Rnd. Format is RND(1-100)! ")>
+    <InlineData("smooth: x", "Line: 1 Non-numeric characters on line")>
+    Public Sub BadLinesAreReportedWithTheirLineNumber(script As String, expected As String)
+        Dim errors As String = Nothing
+        Assert.False(New RandomMapScript().CompileRMS(script, errors))
+        Assert.Equal(expected, errors)
+    End Sub
+
+    <Theory>
+    <InlineData("rsgen: 5, 3, 4, 10, 10, 60, 60", "Error on command : 1 (Object:RSGen)")>
+    <InlineData("rsgen: 0, 3, 4, 10, 10, 60, 60", "Insufficient land for SOR! ")>
+    Public Sub PlacementFailuresReturnFalseWithTheirMessage(script As String, expected As String)
+        Dim rms As New RandomMapScript()
+        Assert.True(rms.CompileRMS(script, Nothing))
+        Dim map As New RandomMap()
+        Assert.False(map.GenerateMap(rms, 1, 1))
+        Assert.Equal(expected, map.ErrorText)
+        Assert.Equal(192137, map.GetLevelFile().Length)
+    End Sub
+End Class
