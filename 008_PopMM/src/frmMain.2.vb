@@ -126,7 +126,6 @@ Partial Public Class frmMain
         End If
 
         MyBase.Opacity = 1
-        AppState.Network.Initialize(StringTable.GetString(98180512), StringTable.GetString(98180209), True)
         ConfigureColumns()
 
         ' Maximising fills the working area of the form's screen instead of its full bounds.
@@ -148,8 +147,6 @@ Partial Public Class frmMain
         Me.lblPing(3) = Me.lblPing4
 
         Me.cmdCloseForm.Focus()
-
-        AppState.Session = New MainSession()
 
     End Sub
 
