@@ -1,9 +1,35 @@
+using System;
+using System.Threading;
 using System.Windows.Forms;
 using org.talbetec.dispatching;
 using Xunit;
 
+[Collection("Dispatcher")]
 public class DispatcherTests
 {
+    // The dispatcher runs its queue on a WinForms timer, so the test thread pumps messages.
+    internal static bool PumpUntil(Func<bool> done, int milliseconds = 5000)
+    {
+        var deadline = DateTime.Now.AddMilliseconds(milliseconds);
+        while (!done() && DateTime.Now < deadline) { Application.DoEvents(); Thread.Sleep(5); }
+        return done();
+    }
+
     [Fact]
-    public void Placeholder() { Assert.True(true); }
+    public void QueuedActionRunsOnTheUiThreadAndIsHeldWhileStopped()
+    {
+        Dispatcher.InitDispatcher();
+        int ranOn = 0;
+        new Thread(() => Dispatcher.invoke(() => ranOn = Thread.CurrentThread.ManagedThreadId)).Start();
+        Assert.True(PumpUntil(() => ranOn != 0));
+        Assert.Equal(Thread.CurrentThread.ManagedThreadId, ranOn);
+
+        Dispatcher.StopDispatching();
+        bool held = false;
+        Dispatcher.invoke(() => { throw new InvalidOperationException("fails"); });
+        Dispatcher.invoke(() => held = true);
+        Assert.False(PumpUntil(() => held, 300));
+        Dispatcher.StartDispatcher();
+        Assert.True(PumpUntil(() => held));
+    }
 }

@@ -1,0 +1,103 @@
+using System;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using org.talbetec.simplesock;
+using Xunit;
+using static DispatcherTests;
+
+[Collection("Dispatcher")]
+public class SimpleSockTests
+{
+    private static int FreePort()
+    {
+        var l = new TcpListener(IPAddress.Loopback, 0);
+        l.Start();
+        int port = ((IPEndPoint)l.LocalEndpoint).Port;
+        l.Stop();
+        return port;
+    }
+
+    [Fact]
+    public void StringClientAndServerExchangeText()
+    {
+        SSClient.InitDispatcher();
+        int port = FreePort();
+        var server = new SSServer();
+        var serverSide = new StringClient();
+        string serverGot = null, clientGot = null;
+        serverSide.onStringData += (s, text) => { serverGot = text; s.send("world"); };
+        server.onIncomingConnection += (s, tcp) => serverSide.accept(tcp);
+        server.listen(port);
+
+        var client = new StringClient();
+        client.onConnected += c => client.send("hello");
+        client.onStringData += (c, text) => clientGot = text;
+        client.connect("127.0.0.1", port, false);
+        try
+        {
+            Assert.True(PumpUntil(() => clientGot != null));
+            Assert.Equal("hello", serverGot);
+            Assert.Equal("world", clientGot);
+            Assert.Equal(CONNECT_STATE.CS_Connected, client.getConnectionState());
+        }
+        finally
+        {
+            client.disconnect();
+            serverSide.disconnect();
+            server.stopListening();
+        }
+    }
+
+    [Fact]
+    public void UdpClientSendsAndReceivesADatagram()
+    {
+        SSClient.InitDispatcher();
+        var receiver = new SSUdpClient();
+        var sender = new SSUdpClient();
+        string got = null, from = null;
+        receiver.onDataReceived += (s, data, ip, port) => { got = Encoding.ASCII.GetString(data); from = ip; };
+        receiver.startListening();
+        sender.sendData("127.0.0.1", receiver.getListenPort(), Encoding.ASCII.GetBytes("ping"));
+        try
+        {
+            Assert.True(PumpUntil(() => got != null));
+            Assert.Equal("ping", got);
+            Assert.Equal("127.0.0.1", from);
+        }
+        finally { receiver.stop(); sender.stop(); }
+    }
+
+    [Fact]
+    public void ErrorsFireForSendingWhileNotConnectedAndForAPortInUse()
+    {
+        SSClient.InitDispatcher();
+        SS_ERROR? sendError = null, udpError = null, tcpError = null;
+        var client = new StringClient();
+        client.onError += (s, e, m) => sendError = e;
+        client.send("lost");
+
+        // Mono lets two of its own UDP sockets share a port, so the port is held without ReuseAddress.
+        var taken = new Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp);
+        taken.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, false);
+        taken.Bind(new IPEndPoint(IPAddress.Any, 0));
+        var udp = new SSUdpClient();
+        udp.onError += (s, e, m) => udpError = e;
+        udp.startListening(((IPEndPoint)taken.LocalEndPoint).Port);
+
+        int port = FreePort();
+        var server = new SSServer();
+        server.listen(port);
+        var other = new SSServer();
+        other.onError += (s, e, m) => tcpError = e;
+        other.listen(port);
+        try
+        {
+            Assert.True(PumpUntil(() => sendError != null && udpError != null && tcpError != null));
+            Assert.Equal(SS_ERROR.SSE_SendingWhileNotConnected, sendError);
+            Assert.Equal(SS_ERROR.SSE_PortInUse, udpError);
+            Assert.Equal(SS_ERROR.SSE_ListenFailed, tcpError);
+        }
+        finally { taken.Close(); server.stopListening(); }
+    }
+}
