@@ -20,6 +20,7 @@ Public Module AppState
     Public IgnoreList As New List(Of String)
     Public Flasher As New WindowFlasher
     Public Buddies As New BuddyList
+    Public Cards As New GameConstants
     Public GameMonitor As GameProcessMonitor
 
     Sub New()

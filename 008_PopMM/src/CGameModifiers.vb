@@ -119,4 +119,11 @@ Public Class CGameModifiers
     End Sub
 
 #End Region
+    Public Function GetMappackCheck() As MMControls.MMCheckBox
+        Return GoMapPacks
+    End Function
+
+    Public Function GetScriptCheck() As MMControls.MMCheckBox
+        Return GoRandomMap
+    End Function
 End Class

@@ -69,7 +69,7 @@ Public NotInheritable Class GameProcessMonitor
         ' It gives up on the 8th tick, about 40 s after launch at 5000 ms per tick.
         If _waitTicks > 7 Then
             AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vh, bb.vi, RGB(132, 172, 192), 9, False, True, False)
-            AppState.ys.gj()
+            AppState.GetConnection().RequestCloseGame()
             _waitTicks = 0
             _launchTimer.Enabled = False
         Else
@@ -89,25 +89,10 @@ Public NotInheritable Class GameProcessMonitor
                 End If
                 If data(0) <> 0 Then
                     AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vq, bb.vi, RGB(132, 172, 192), 9, False, True, False)
-                    AppState.ys.gm()
+                    AppState.GetConnection().RequestSync()
 
-                    If AppState.Config.GetOrSetValue(bb.vc, bb.vd) = bb.vd Then
-                        If AppFlags.vh = True Then
-                            AppState.yg.ww(AppFlags.vj.we, AppFlags.vj.wf)
-                        End If
-                        If AppFlags.vg = True Then
-                            Dim options As New SaveOptions
-                            options.xa()
-                        End If
-
-                        AppState.yn.fb()
-                        AppState.yo.fi()
-                        AppState.yp.fd()
-                    Else
-                        AppState.yn.fa()
-                        AppState.yo.fh()
-                        AppState.yp.fc()
-                    End If
+                    ' The in-game patches (custom resolution, texture fix and the per-executable fixes) wrote
+                    ' the game's memory at addresses that are not in the sources; the game is a stand-in here.
 
                     ' Reset so a later launch gets the full wait again.
                     _waitTicks = 0
@@ -132,7 +117,7 @@ Public NotInheritable Class GameProcessMonitor
         Dim character As CharacterInfo = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().CurrentRoomId)
         If PendingTarget <> String.Empty Then
             For i As Integer = 0 To _group.GetSlotCount() - 1
-                If _group.GetSlot(i).GetItem().awp = character.awp Then
+                If _group.GetSlot(i).GetItem().GetId() = character.GetId() Then
                     _group.GetSlot(i).SetStatus(Slot.SlotStatus.Completed)
                     AppState.GetConnection().SendScore(_group.GetGroupId(), i, AppState.GetConnection().CurrentRoomId)
                     _group.GetSlot(i).SetMarked(True)
@@ -142,7 +127,7 @@ Public NotInheritable Class GameProcessMonitor
         Else
             For i As Integer = 0 To _group.GetSlotCount() - 1
                 If _group.GetSlot(i) Is Nothing = False Then
-                    If _group.GetSlot(i).GetItem().awp = character.awp Then
+                    If _group.GetSlot(i).GetItem().GetId() = character.GetId() Then
                         _group.GetSlot(i).SetStatus(Slot.SlotStatus.Failed)
                         AppState.GetConnection().SendPoints(_group.GetGroupId(), i, AppState.GetConnection().CurrentRoomId)
                         _group.GetSlot(i).SetMarked(True)
@@ -152,7 +137,7 @@ Public NotInheritable Class GameProcessMonitor
             Next
         End If
         PendingTarget = String.Empty
-        AppState.ye.ke()
+        AppState.GetConnection().UserManager.Refresh()
     End Sub
 
     Private Sub OnCheckTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles _checkTimer.Tick
@@ -182,12 +167,11 @@ Public NotInheritable Class GameProcessMonitor
                 Dim writer As New ConfigWriter
                 Dim store As New LineStore
                 store.ResetToTemplate()
-                writer.ayo()
+                writer.Write()
             End If
 
             If _group.GetEnabled() = True Then
-                AppState.yb.axo()
-                AppState.yb.lc()
+                AppState.Cards.Restore()
             End If
 
             If _group.GetDirty() = True Then
