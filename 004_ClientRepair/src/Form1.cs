@@ -104,7 +104,7 @@ namespace ClientRepair
             if (File.Exists(this.RootPath + @"\PopClientUpdater.exe"))
             {
                 //launch the updater
-                Interaction.Shell("\"" + RootPath + "\\PopClientUpdater.exe\" " + QuoteArgument(FileName) + " " + QuoteArgument(Repair), AppWinStyle.NormalFocus, false, -1);
+                Interaction.Shell("\"" + Path.Combine(RootPath, "PopClientUpdater.exe") + "\" " + QuoteArgument(FileName) + " " + QuoteArgument(Repair), AppWinStyle.NormalFocus, false, -1);
                 ProjectData.EndApp();
             }
             else

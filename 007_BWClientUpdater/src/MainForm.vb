@@ -57,7 +57,7 @@ Public Class MainForm
             End If
         Next i
         Label1.Text = "Updating Completed."
-        Shell(Application.StartupPath & "\PopMM.exe", AppWinStyle.NormalFocus, False)
+        Shell(Path.Combine(Application.StartupPath, "PopMM.exe"), AppWinStyle.NormalFocus, False)
         End
     End Sub
     Private Function IsInsideStartupPath(ByVal relPath As String) As Boolean

@@ -10,6 +10,17 @@ Partial Public Class Form1
         AddHandler Load, AddressOf Form1_Load
     End Sub
 
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As EventArgs)
+        sParameters = Environment.GetCommandLineArgs()
+        If sParameters.Length > 1 Then
+            UpdateURL = sParameters(1) ' address of Update.zip
+            sDownloader = New WebFileDownloader
+            sDownloader.URL = UpdateURL
+            sDownloader.Location = Application.StartupPath & "\Update.zip"
+            sDownloader.DownloadFileWithProgress()
+        End If
+    End Sub
+
     Public Sub DownloadGetsSize(ByVal iFileSize As Long) Handles sDownloader.FileDownloadSizeObtained
         DSize = iFileSize
         mDLProgress.Max = CInt(DSize)
@@ -23,7 +34,7 @@ Partial Public Class Form1
         mExtract.Checked = True
         mComplete.Checked = True
         If IO.File.Exists(Application.StartupPath & "\PopMM.exe") = True Then
-            Shell(Application.StartupPath & "\" & "PopMM.exe")
+            Shell(IO.Path.Combine(Application.StartupPath, "PopMM.exe"))
             End
         Else
             MsgBox("Client 2.x EXE not found at updater root path!")

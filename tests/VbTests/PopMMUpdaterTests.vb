@@ -1,0 +1,23 @@
+Imports System.IO
+Imports Xunit
+
+' 009 PopMMUpdater
+Public Class PopMMUpdaterTests
+    Inherits UpdaterRun
+
+    <Fact>
+    Public Sub PopMMUpdaterDownloadsAndExtractsUpdateZipThenStartsPopMM()
+        AddPopMMStandIn()
+        Assert.Equal("", Run("PopMMUpdater.exe", Updates & "Update.zip"))
+        Assert.True(File.Exists(Path.Combine(dir, "Update.zip")))
+        Assert.Equal("Extracted from Update.zip." & vbCrLf, File.ReadAllText(Path.Combine(dir, "Update", "Notes.txt")))
+        Assert.Equal(dir & Path.DirectorySeparatorChar, PopMMStartedFrom())
+    End Sub
+
+    <Fact>
+    Public Sub PopMMUpdaterWithoutPopMMShowsItsMessageAfterExtracting()
+        File.Delete(Path.Combine(dir, "PopMM.exe"))
+        Assert.Contains("Client 2.x EXE not found at updater root path!", Run("PopMMUpdater.exe", Updates & "Update.zip"))
+        Assert.True(File.Exists(Path.Combine(dir, "Update", "Notes.txt")))
+    End Sub
+End Class
