@@ -3,6 +3,7 @@ using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
+using System.Threading;
 using Xunit;
 
 // The kernel32 stand-in (stubs/Win32Native) through PopMM's own signatures (008 NativeMethods): GameProcessMonitor
@@ -27,6 +28,8 @@ public class Win32NativeTests
         {
             try
             {
+                // As GameProcessMonitor does, look only once the program runs (a handle from before its exec reads nothing).
+                SpinWait.SpinUntil(() => File.ReadAllText("/proc/" + game.Id + "/comm").Trim() == "sleep", 5000);
                 IntPtr handle = OpenProcess(0x8 | 0x10 | 0x20, 1, (uint)game.Id);
                 Assert.NotEqual(IntPtr.Zero, handle);
                 var header = new byte[4];
