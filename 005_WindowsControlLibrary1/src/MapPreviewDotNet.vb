@@ -368,12 +368,20 @@ Public Class MapPreviewDotNet
         CreateModel(ModelToPut, CoordsXYZ.X, CoordsXYZ.Y, CoordsXYZ.Z, colR, colG, colB, scl)
     End Sub
     Public Sub LoadMap(ByVal FileName As String)
-        Dim InfoStr As IO.FileStream
+        LoadMap(New IO.FileStream(FileName, IO.FileMode.Open))
+    End Sub
+
+    ''' <summary>Reads a level held in memory (as the random map generators give it) and draws it</summary>
+    Public Sub ReadMap(ByVal data As Byte())
+        LoadMap(New IO.MemoryStream(data))
+        Render()
+    End Sub
+
+    Private Sub LoadMap(ByVal InfoStr As IO.Stream)
         Dim InfoRead As IO.BinaryReader
         Dim i, j As Integer
         Dim sbx, sby As Long
         _Loading = True
-        InfoStr = New IO.FileStream(FileName, IO.FileMode.Open)
         InfoRead = New IO.BinaryReader(InfoStr)
         For i = 0 To 127
             For j = 0 To 127

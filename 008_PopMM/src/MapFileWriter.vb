@@ -36,7 +36,7 @@ Public NotInheritable Class MapFileWriter
         _headerBuffer(59) = 100
         _headerBuffer(88) = CByte(value)
         _headerBuffer(96) = 5
-        _headerBuffer(97) = CByte(AppPaths.lj(2, 8))
+        _headerBuffer(97) = CByte(AppPaths.RandomInteger(2, 8))
 
     End Sub
 
@@ -53,7 +53,7 @@ Public NotInheritable Class MapFileWriter
     ''' Call after FillLevelBuffer, or the preview shows an all-zero buffer.
     ''' </summary>
     Public Sub ReadLevelFromGame()
-        AppGlobals.avv.azt.MapPreview.ReadMap(_levelBuffer)
+        AppGlobals.Forms().MainForm.gMapPreview.ReadMap(_levelBuffer)
     End Sub
 
     Public Sub SaveFiles()
@@ -62,11 +62,11 @@ Public NotInheritable Class MapFileWriter
     End Sub
 
     Public Sub WriteLevelFile()
-        If IO.File.Exists(AppState.yh & bb.vl) Then Kill(AppState.yh & bb.vl)
+        If IO.File.Exists(AppPaths.appPath & bb.vl) Then Kill(AppPaths.appPath & bb.vl)
 
         Dim stream As IO.FileStream = Nothing
         Try
-            stream = New IO.FileStream(AppState.yh & bb.vl, IO.FileMode.Create, IO.FileAccess.Write)
+            stream = New IO.FileStream(AppPaths.appPath & bb.vl, IO.FileMode.Create, IO.FileAccess.Write)
             Dim writer As New IO.BinaryWriter(stream)
             writer.Write(_levelBuffer)
         Catch ex As Exception
@@ -78,11 +78,11 @@ Public NotInheritable Class MapFileWriter
     End Sub
 
     Public Sub WriteHeaderFile()
-        If IO.File.Exists(AppState.yh & bb.vm) Then Kill(AppState.yh & bb.vm)
+        If IO.File.Exists(AppPaths.appPath & bb.vm) Then Kill(AppPaths.appPath & bb.vm)
 
         Dim stream As IO.FileStream = Nothing
         Try
-            stream = New IO.FileStream(AppState.yh & bb.vm, IO.FileMode.Create, IO.FileAccess.Write)
+            stream = New IO.FileStream(AppPaths.appPath & bb.vm, IO.FileMode.Create, IO.FileAccess.Write)
             Dim writer As New IO.BinaryWriter(stream)
             writer.Write(_headerBuffer)
         Catch ex As Exception
