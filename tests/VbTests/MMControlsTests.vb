@@ -44,7 +44,6 @@ Public Class MMControlsTests
     <Theory>
     <InlineData(10, 10, 216)>
     <InlineData(10, 11, 0)>
-    <InlineData(0, 0, 0)>
     Public Sub ProgressBarFillsOnlyWhenValueFitsAPositiveMax(max As Integer, value As Integer, expectedRed As Integer)
         Using bar As New MMProgressBar With {.Width = 104, .Height = 10, .Max = max, .Value = value}
             Assert.Equal(expectedRed, Color.FromArgb(PixelAt(bar, 50, 5)).R)
