@@ -14,6 +14,16 @@ Public Module AppPaths
         End Get
     End Property
 
+    ''' <summary>The folder of the program's data, with a trailing separator: the program's folder</summary>
+    Public Function sDataPath() As String
+        Return appPath
+    End Function
+
+    ''' <summary>The list of the files frmFixBadFiles checks, separated by "|"; each has its MD5 in downloads\name.md5</summary>
+    Public Function LPath() As String
+        Return sDataPath() & "downloads\filelist.txt"
+    End Function
+
     ''' <summary>Clears a file's attributes (read-only and the like) so it can be replaced; a missing file is left alone</summary>
     Public Sub ClearFileAttributes(ByVal filePath As String)
         If System.IO.File.Exists(filePath) Then System.IO.File.SetAttributes(filePath, System.IO.FileAttributes.Normal)

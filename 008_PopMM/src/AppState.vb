@@ -13,8 +13,15 @@ Public Module AppState
     Private _connection As ServerConnection
     ''' <summary>The game's folder, with a trailing separator</summary>
     Public installDir As String
+    ''' <summary>True when the registry gives no game folder (see GameLocator)</summary>
+    Public installIsBasic As Boolean
+    Public RegistryStore As New RegistryStore
     ''' <summary>Gives map packs their key, the CRC32 of the file</summary>
     Public Crc32 As New Crc32Calculator
+    ''' <summary>Checks the program's files (frmFixBadFiles)</summary>
+    Public MD5 As New Md5Calculator
+    ''' <summary>The points listener (port 7589); what it receives is shown by frmPointsDat</summary>
+    Public Connection As New SocketServer
     ''' <summary>The chat word filter, the users whose chat is dropped, the taskbar flash and the game's watcher</summary>
     Public ChatFilter As New MappackList
     Public IgnoreList As New List(Of String)

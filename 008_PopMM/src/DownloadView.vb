@@ -7,7 +7,7 @@ Module DownloadView
     Public Sub StartDownload()
         ' ListView.Clear removes the columns as well as the items, which is why the handler adds
         ' the columns again. DoEvents lets the emptied list repaint before the download starts.
-        DialogMain.ListView_DLMapList.Clear()
+        AppGlobals.Forms.MainForm.lstLeagues.Clear()
         Application.DoEvents()
 
         ' Assigning the WithEvents field connects StreamDownloaded to this downloader and
@@ -27,13 +27,13 @@ Module DownloadView
 
         ' Columns are added on every load. They only stay single because StartDownload cleared the
         ' list first.
-        DialogMain.ListView_DLMapList.Columns.Add(String.Empty, 50)
-        DialogMain.ListView_DLMapList.Columns.Add(StringTable.GetString(98200391), 50)
-        DialogMain.ListView_DLMapList.Columns.Add(StringTable.GetString(98200399), 120)
-        DialogMain.ListView_DLMapList.Columns.Add(StringTable.GetString(98200408), 54)
-        DialogMain.ListView_DLMapList.Columns.Add(StringTable.GetString(98202789), 54)
-        DialogMain.ListView_DLMapList.Columns.Add(StringTable.GetString(98202799), 58)
-        DialogMain.ListView_DLMapList.Columns.Add(StringTable.GetString(98202810), 58)
+        AppGlobals.Forms.MainForm.lstLeagues.Columns.Add(String.Empty, 50)
+        AppGlobals.Forms.MainForm.lstLeagues.Columns.Add(StringTable.GetString(98200391), 50)
+        AppGlobals.Forms.MainForm.lstLeagues.Columns.Add(StringTable.GetString(98200399), 120)
+        AppGlobals.Forms.MainForm.lstLeagues.Columns.Add(StringTable.GetString(98200408), 54)
+        AppGlobals.Forms.MainForm.lstLeagues.Columns.Add(StringTable.GetString(98202789), 54)
+        AppGlobals.Forms.MainForm.lstLeagues.Columns.Add(StringTable.GetString(98202799), 58)
+        AppGlobals.Forms.MainForm.lstLeagues.Columns.Add(StringTable.GetString(98202810), 58)
 
         ' Each record is eight tokens. The loop ends when the current token is empty.
         Do Until buf.Current = String.Empty
@@ -49,7 +49,7 @@ Module DownloadView
 
             ' The icon is chosen by file type key. IndexOfKey returns -1 for an unknown type,
             ' which shows no image.
-            row = DialogMain.ListView_DLMapList.Items.Add(String.Empty, DialogMain.ListView_DLMapList.LargeImageList.Images.IndexOfKey(filetype))
+            row = AppGlobals.Forms.MainForm.lstLeagues.Items.Add(String.Empty, AppGlobals.Forms.MainForm.lstLeagues.LargeImageList.Images.IndexOfKey(filetype))
             With row
                 .SubItems.Add(mapname)
                 .SubItems.Add(mapsize)

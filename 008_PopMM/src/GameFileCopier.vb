@@ -38,7 +38,7 @@ Public NotInheritable Class GameFileCopier
         Dim count As Long
         Dim token As String
 
-        TabD.ListBox1.Items.Clear()
+        AppGlobals.Forms.MainForm.lstlangfilter.Items.Clear()
 
         Do While reader.HasMore
             ReDim Preserve FileNames(count)
@@ -87,7 +87,7 @@ Public NotInheritable Class GameFileCopier
             Exit Sub
         End If
 
-        GameDL._sourceUrl = "Content/" & Replace(FileNames(index), "\", "/")
+        GameDL._sourceUrl = "http://updates.example/Content/" & Replace(FileNames(index), "\", "/")
         GameDL._destinationPath = GetOutputPath() & FileNames(index)
         'Start The Download
         GameDL.DownloadWithProgress()
@@ -141,22 +141,22 @@ cleaninstall:
         _statusLabel.Text = "Updating Options/Finishing Up"
 
         'Write Options Menu
-        AppState.yf.wm(dn.LogLevel.BackOptions, "gamedir", "", "")
-        AppState.yf.wm(dn.LogLevel.BackOptions, "gamepath", "", "")
-        AppState.yf.wm(dn.LogLevel.BackOptions, "PZ", "drive", _drive)
-        AppState.yf.wm(dn.LogLevel.BackOptions, "PZ", "gamedir", GetOutputPath())
-        AppState.yf.wm(dn.LogLevel.BackOptions, "PZ", "gameversion", "beta")
-        AppState.yf.wm(dn.LogLevel.BackOptions, "PZ", "betaversion", Right(GetOutputPath(), Len(GetOutputPath()) - 3))
-        AppState.yf.wm(dn.LogLevel.BackOptions, "PZ", "modversion", "3")
-        AppState.yf.wm(dn.LogLevel.BackOptions, "PZ", "configversion", 9)
-        AppState.yf.wm(dn.LogLevel.BackOptions, "GPDB", "steamvalve", "http://www.gamepressdb.com/product/Project-Zomboid")
+        AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "gamedir", "", "")
+        AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "gamepath", "", "")
+        AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "PZ", "drive", _drive)
+        AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "PZ", "gamedir", GetOutputPath())
+        AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "PZ", "gameversion", "beta")
+        AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "PZ", "betaversion", Right(GetOutputPath(), Len(GetOutputPath()) - 3))
+        AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "PZ", "modversion", "3")
+        AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "PZ", "configversion", 9)
+        AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "GPDB", "steamvalve", "http://www.gamepressdb.com/product/Project-Zomboid")
         Dim locator As New GameLocator
-        If locator.vt() Then
-            AppState.xt = locator.vs()
-            AppState.yr = False
+        If locator.getValue() Then
+            AppState.installDir = locator.fullPath()
+            AppState.installIsBasic = False
         Else
-            AppState.xt = String.Empty
-            AppState.yr = True
+            AppState.installDir = String.Empty
+            AppState.installIsBasic = True
         End If
 
 

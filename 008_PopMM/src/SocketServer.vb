@@ -4,6 +4,8 @@
 Public Class SocketServer
     Private WithEvents SckPoints As MSWinsockLib.Winsock
     Private WithEvents sckPoints2 As MSWinsockLib.Winsock
+    ''' <summary>What the listener received, each arrival followed by a terminator (AppState.Connection's is shown by frmPointsDat)</summary>
+    Public ReceivedData As String
 
     Public Sub New()
         ' Errors while creating the sockets or starting to listen are skipped, so the object can

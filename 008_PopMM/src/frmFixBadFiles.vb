@@ -23,7 +23,6 @@ Public Class frmFixBadFiles
 
         s = File.OpenText(LPath())
         d = New TokenReader(s.ReadToEnd, "|")
-        AppGlobals.frmMain.tabstuff.ctlItemview.Items.Clear()
         lbState.Text = "Building list"
 
         Do While d.HasMore
@@ -56,7 +55,7 @@ Public Class frmFixBadFiles
             If Not FileMD5temp(I).Hash = FileMD5(I).Hash Then
                 FileMD5(I).IsCorrupt = True
                 TotalBad += 1L
-                lstCorruptFiles.Items.Add(FileMD5(I).FileName & " | " & FileMD5(I).Hash & " sould be " & FileMD5temp(I).Hash)
+                lstCorruptFiles.Items.Add(FileMD5(I).FileName & " | " & FileMD5temp(I).Hash & " sould be " & FileMD5(I).Hash)
             End If
         Next
     End Sub
