@@ -158,4 +158,30 @@ Partial Public Class frmMain
         Return TabPageRMG
     End Function
 
+    ' The settings page's tool buttons open the tool forms; cR_Refresh reloads the server's map list.
+    Private Sub OnFixRegistryClick(ByVal sender As Object, ByVal e As EventArgs) Handles MmButton1.Click
+        My.Forms.frmFixReg.Show()
+    End Sub
+
+    Private Sub OnVerifyFilesClick(ByVal sender As Object, ByVal e As EventArgs) Handles MmButton2.Click
+        My.Forms.frmFixBadFiles.Show()
+    End Sub
+
+    Private Sub OnDownloadGameClick(ByVal sender As Object, ByVal e As EventArgs) Handles o_DownloadGame.Click
+        My.Forms.frmDownloadGame.Init()
+        My.Forms.frmDownloadGame.Show()
+    End Sub
+
+    Private Sub OnPointsClick(ByVal sender As Object, ByVal e As EventArgs) Handles MmButton4.Click
+        My.Forms.frmPointsDat.Show()
+    End Sub
+
+    Private Sub OnCreditsClick(ByVal sender As Object, ByVal e As EventArgs) Handles MmButton5.Click
+        My.Forms.frmCredits.Show()
+    End Sub
+
+    Private Sub OnMapListRefreshClick(ByVal sender As Object, ByVal e As EventArgs) Handles cR_Refresh.Click
+        DownloadView.StartDownload()
+    End Sub
+
 End Class

@@ -310,8 +310,9 @@ Partial Public Class frmMain
         '
         ' Players page: the league list and the user lookup.
         '
-        Me.MmGroupBox5.Text = "Leagues" : Me.MmGroupBox5.SetBounds(5, 5, 300, 300)
+        Me.MmGroupBox5.Text = "Maps" : Me.MmGroupBox5.SetBounds(5, 5, 300, 300)
         Me.lstLeagues.SetBounds(10, 20, 280, 240) : Me.lstLeagues.View = View.Details
+        Me.lstLeagues.LargeImageList = New ImageList(Me._components)
         Me.cR_Refresh.Text = "Refresh" : Me.cR_Refresh.SetBounds(10, 265, 120, 25)
         Me.MmGroupBox5.Controls.AddRange(New Control() {Me.lstLeagues, Me.cR_Refresh})
         Me.MmGroupBox13.Text = "Look up a user" : Me.MmGroupBox13.SetBounds(310, 5, 300, 200)
@@ -382,15 +383,15 @@ Partial Public Class frmMain
         Me.CS_SetColor.Text = "Set colour" : Me.CS_SetColor.SetBounds(595, 100, 100, 25)
         Me.TabPageEX10.Controls.AddRange(New Control() {Me.MmGroupBox12, Me.lstOfColors, Me.TickR, Me.TickG, Me.TickB, Me.Co_Prev, Me.lblColorChange, Me.CS_SetColor})
         Me.MmGroupBox6.Text = String.Empty : Me.MmGroupBox6.SetBounds(5, 5, 200, 60)
-        Me.MmButton1.SetBounds(10, 22, 180, 25)
+        Me.MmButton1.Text = "Fix registry" : Me.MmButton1.SetBounds(10, 22, 180, 25)
         Me.MmGroupBox6.Controls.Add(Me.MmButton1)
         Me.MmGroupBox7.Text = String.Empty : Me.MmGroupBox7.SetBounds(5, 70, 200, 60)
-        Me.MmButton2.SetBounds(10, 22, 180, 25)
+        Me.MmButton2.Text = "Verify files" : Me.MmButton2.SetBounds(10, 22, 180, 25)
         Me.MmGroupBox7.Controls.Add(Me.MmButton2)
         Me.MmGroupBox11.Text = String.Empty : Me.MmGroupBox11.SetBounds(210, 5, 200, 150)
         Me.o_DownloadGame.Text = "Download game" : Me.o_DownloadGame.SetBounds(10, 22, 180, 25)
-        Me.MmButton4.SetBounds(10, 52, 180, 25)
-        Me.MmButton5.SetBounds(10, 82, 180, 25)
+        Me.MmButton4.Text = "POINTS.dat" : Me.MmButton4.SetBounds(10, 52, 180, 25)
+        Me.MmButton5.Text = "Credits" : Me.MmButton5.SetBounds(10, 82, 180, 25)
         Me.MmButton6.SetBounds(10, 112, 180, 25)
         Me.MmGroupBox11.Controls.AddRange(New Control() {Me.o_DownloadGame, Me.MmButton4, Me.MmButton5, Me.MmButton6})
         Me.TabPageEX8.Controls.AddRange(New Control() {Me.MmGroupBox6, Me.MmGroupBox7, Me.MmGroupBox11})
