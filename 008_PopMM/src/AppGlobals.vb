@@ -60,6 +60,13 @@ Public Module AppGlobals
             End Get
         End Property
 
+        ''' <summary>The pop-up that tells a table's script is missing</summary>
+        Public ReadOnly Property ScriptDownloadForm() As frmScriptDlRequest
+            Get
+                Return My.Forms.frmScriptDlRequest
+            End Get
+        End Property
+
         Public ReadOnly Property ScriptsForm() As frmGameScripts
             Get
                 Return My.Forms.frmGameScripts
