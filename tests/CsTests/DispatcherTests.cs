@@ -7,7 +7,8 @@ using Xunit;
 [Collection("Dispatcher")]
 public class DispatcherTests
 {
-    // The dispatcher runs its queue on a WinForms timer, so the test thread pumps messages.
+    // The dispatcher runs its queue on a WinForms timer, so the test thread pumps messages. Mono attaches a timer
+    // only to a thread that already has a message queue, so each test pumps once before it starts the dispatcher.
     internal static bool PumpUntil(Func<bool> done, int milliseconds = 5000)
     {
         var deadline = DateTime.Now.AddMilliseconds(milliseconds);
@@ -18,6 +19,7 @@ public class DispatcherTests
     [Fact]
     public void QueuedActionRunsOnTheUiThreadAndIsHeldWhileStopped()
     {
+        Application.DoEvents();
         Dispatcher.InitDispatcher();
         int ranOn = 0;
         new Thread(() => Dispatcher.invoke(() => ranOn = Thread.CurrentThread.ManagedThreadId)).Start();

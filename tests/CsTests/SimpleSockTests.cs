@@ -21,6 +21,7 @@ public class SimpleSockTests
     [Fact]
     public void StringClientAndServerExchangeText()
     {
+        System.Windows.Forms.Application.DoEvents();
         SSClient.InitDispatcher();
         int port = FreePort();
         var server = new SSServer();
@@ -52,6 +53,7 @@ public class SimpleSockTests
     [Fact]
     public void UdpClientSendsAndReceivesADatagram()
     {
+        System.Windows.Forms.Application.DoEvents();
         SSClient.InitDispatcher();
         var receiver = new SSUdpClient();
         var sender = new SSUdpClient();
@@ -71,6 +73,7 @@ public class SimpleSockTests
     [Fact]
     public void ErrorsFireForSendingWhileNotConnectedAndForAPortInUse()
     {
+        System.Windows.Forms.Application.DoEvents();
         SSClient.InitDispatcher();
         SS_ERROR? sendError = null, udpError = null, tcpError = null;
         var client = new StringClient();
