@@ -511,11 +511,15 @@ Public Class MapPreviewDotNet
         Gl.glEnable(Gl.GL_BLEND) 'BEGIN TRANSPERANCY
         Gl.glBlendFunc(Gl.GL_SRC_ALPHA, Gl.GL_ONE_MINUS_SRC_ALPHA)
         Gl.glMatrixMode(Gl.GL_MODELVIEW)
+        LoadModels()
+        Triangle(True)
+    End Sub
+    ''' <summary>Reads the stone and tree models from the program's folder</summary>
+    Public Sub LoadModels()
         ReadMS3D(Application.StartupPath & "\stone.txt")
         StoneModel = lastreadmodel
         ReadMS3D(Application.StartupPath & "\tree.txt")
         TreeModel = lastreadmodel
-        Triangle(True)
     End Sub
     Private Sub Triangle(Optional ByVal DoObjects As Boolean = True)
         Dim ccx, ccy, ir, ig As Single

@@ -1,5 +1,3 @@
-Imports AxMapPreviewer
-
 Public NotInheritable Class MapPreviewController
 
 #Region "Class Members"
@@ -56,7 +54,7 @@ Public NotInheritable Class MapPreviewController
         myLoadedCurrentPack = NewMapPack
 
         ' The pack's infoext.txt is extracted to the Temp folder and read whole before parsing.
-        myIniParse.Load(AppPaths.appPath & "Mappacks\" & NewMapPack)
+        myIniParse.Load(AppState.Patcher.GetBasePath() & NewMapPack)
 
         myIniParse.ExtractFile( _
                   "infoext.txt", _
@@ -90,8 +88,8 @@ Public NotInheritable Class MapPreviewController
         Loop
 
         ' Add maps to map selection listbox  
+        AppGlobals.Forms().MainForm().lstMaps.Items.Clear()
         For pos = 1 To maxmaps
-            ' ListBox2 is not cleared here, so items are added after any already present.
             AppGlobals.Forms().MainForm().lstMaps.Items.Add(mapcol(pos).Name)
         Next
 
@@ -102,11 +100,11 @@ Public NotInheritable Class MapPreviewController
     Public Sub LoadMap(ByVal index As Integer)
         ' Load the map pack
         myIniParse.Load( _
-                  AppPaths.appPath & "Mappacks\" & myLoadedCurrentPack)
+                  AppState.Patcher.GetBasePath() & myLoadedCurrentPack)
 
         ' Extract the map files
         myIniParse.ExtractFile(mapcol(index).MapFile, AppPaths.appPath & StringTable.GetString(98182842))
-        ' mapcol is 1-based, so index must be a ListBox2 position plus 1.
+        ' mapcol is 1-based, so index must be a lstMaps position plus 1.
         myIniParse.ExtractFile(mapcol(index).ImageFile, AppPaths.appPath & StringTable.GetString(98182811))
 
         ' Add the map to the preview pane

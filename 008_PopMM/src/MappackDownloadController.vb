@@ -201,6 +201,10 @@ Public NotInheritable Class MappackDownloadController
         ' Records are four tokens in order: label, name, key, URL. Reading stops at the end-marker
         ' token.
         reader = New TokenReader(listReader.ReadToEnd(), StringTable.GetString(98196426))
+        ' Each list replaces the one before, so list box positions and _items indexes stay equal.
+        _packCount = 0
+        _items = Nothing
+        AppGlobals.Forms().MappackListForm().LstPacks.Items.Clear()
 
         Do While reader.HasMore() AndAlso reader.Current() <> StringTable.GetString(98196439)
             Dim index As Integer = _packCount

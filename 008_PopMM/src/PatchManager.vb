@@ -133,7 +133,7 @@ Partial Public NotInheritable Class PatchManager
 
                 ' The reader holds the whole text, so the file can be closed right away and is not
                 ' held open while parsing.
-                reader = New TokenReader(fileReader.ReadToEnd, 1)
+                reader = New TokenReader(fileReader.ReadToEnd, vbCrLf)
                 fileReader.Close()
 
                 'count how many missions there are

@@ -572,4 +572,31 @@ Partial Public Class frmMain
 
     Private Sub ShowStartupPanel(ByVal Sender As Object, ByVal e As EventArgs)
     End Sub
+
+    ' The map-pack page: Download lists the server's packs, a pack lists its maps, a map shows in the 3D preview.
+    Private _packPreview As New MapPreviewController
+
+    Private Sub HandleDownloadMappacksClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdDownloadMappacks.Click
+        gMapPreview.Enabled = False
+        AppGlobals.Forms().MappackListForm().Initialize()
+        AppGlobals.Forms().MappackListForm().Show()
+    End Sub
+
+    Private Sub HandlePreviewCreated(ByVal Sender As Object, ByVal e As EventArgs) Handles MapPreviewer3d.HandleCreated
+        MapPreviewer3d.Initialize()
+    End Sub
+
+    Private Sub HandleMappackSelected(ByVal Sender As Object, ByVal e As EventArgs) Handles lstMappacks.SelectedIndexChanged
+        If lstMappacks.SelectedIndex >= 0 Then _packPreview.LoadMappack(CStr(lstMappacks.SelectedItem))
+    End Sub
+
+    Private Sub HandleMapSelected(ByVal Sender As Object, ByVal e As EventArgs) Handles lstMaps.SelectedIndexChanged
+        If lstMaps.SelectedIndex >= 0 Then _packPreview.LoadMap(lstMaps.SelectedIndex + 1)
+    End Sub
+
+    ' The random map's preview opens the level in the large 3D window.
+    Private Sub HandleRandomMapPreviewDoubleClick(ByVal Sender As Object, ByVal e As EventArgs) Handles gMapPreview.DoubleClick
+        My.Forms.frmRMG3D.Show()
+        My.Forms.frmRMG3D.LoadARMG()
+    End Sub
 End Class

@@ -22,12 +22,10 @@ Partial Class frmRMG3D
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmRMG3D))
         Me.MapGroupBox = New MMControls.MMGroupBox
         Me.CloseButton = New MMControls.MMButton
-        Me.MapPreviewer = New AxMapPreviewer.AxWPMapPreviewer
+        Me.MapPreviewer = New WindowsControlLibrary1.MapPreviewDotNet
         Me.MapGroupBox.SuspendLayout()
-        CType(Me.MapPreviewer, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'MapGroupBox
@@ -81,7 +79,6 @@ Partial Class frmRMG3D
         Me.MapPreviewer.Enabled = True
         Me.MapPreviewer.Location = New System.Drawing.Point(6, 28)
         Me.MapPreviewer.Name = "MapPreviewer3d"
-        Me.MapPreviewer.OcxState = CType(resources.GetObject("MapPreviewer3d.OcxState"), System.Windows.Forms.AxHost.State)
         Me.MapPreviewer.Size = New System.Drawing.Size(507, 474)
         Me.MapPreviewer.TabIndex = 32
         '
@@ -94,11 +91,10 @@ Partial Class frmRMG3D
         Me.Name = "RMG 3D Terrain"
         Me.Text = "RMG 3D Terrain"
         Me.MapGroupBox.ResumeLayout(False)
-        CType(Me.MapPreviewer, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
     Friend WithEvents MapGroupBox As MMControls.MMGroupBox
-    Friend WithEvents MapPreviewer As AxMapPreviewer.AxWPMapPreviewer
+    Friend WithEvents MapPreviewer As WindowsControlLibrary1.MapPreviewDotNet
     Friend WithEvents CloseButton As MMControls.MMButton
 End Class

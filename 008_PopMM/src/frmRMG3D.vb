@@ -31,6 +31,10 @@ Public Class frmRMG3D
 
     End Sub
 
+    Private Sub MapPreviewer_HandleCreated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MapPreviewer.HandleCreated
+        MapPreviewer.Initialize()
+    End Sub
+
     ''' <summary>
     ''' Redraws the previewer at its new anchored size.
     ''' </summary>
