@@ -49,6 +49,16 @@ Public Class MMCheckBox
         End With
     End Sub
 
+    ' The control sizes itself to its caption and picture in ResizeControl. The base's AutoSize
+    ' would size it to the base text, which stays empty, and the two would undo each other.
+    Public Overrides Property AutoSize() As Boolean
+        Get
+            Return False
+        End Get
+        Set(ByVal value As Boolean)
+        End Set
+    End Property
+
     Private Sub MMCheckBox_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' ResizeControl sets Width and Height, which raises Resize again. That pass computes the
         ' same size, so it stops there.

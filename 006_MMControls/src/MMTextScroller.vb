@@ -124,7 +124,7 @@ Public Class MMTextScroller
         End While
 
         ' if we have output whole msg, turn of timer until new data required to prevent cpu hammering
-        If allSpaces = False Then
+        If allSpaces = False AndAlso numMsg = -1 Then
             tmr.Enabled = False
         End If
 
