@@ -1,8 +1,8 @@
 Imports System.IO
 ''' <summary>
 ''' Holds the settings of one skin at a time, loaded by ApplyTheme, plus the images and colours last
-''' applied from it. SkinForm must already exist when this is constructed, because the constructor
-''' fills its SkinList.
+''' applied from it. The main form (frmMain) must already exist when this is constructed, because the
+''' constructor fills its skin list.
 ''' </summary>
 Public NotInheritable Class SkinEditor
     ''' <summary>
@@ -64,8 +64,8 @@ Public NotInheritable Class SkinEditor
         ' for one it cannot decode. Either stops this method with the earlier steps already
         ' applied. Each image keeps its file open while it is in use.
         AppGlobals.Forms.MainForm.BannerPicture.Image = Image.FromFile(BasePath & skinName & StringTable.GetString(98185069))
-        ' The main window's banner and background come from the skin regardless of the background
-        ' flag; that flag governs only SkinForm.
+        ' The banner always comes from the skin; the background flag below sets or clears this
+        ' background again.
         AppGlobals.Forms.MainForm.BackgroundImage = Image.FromFile(BasePath & skinName & StringTable.GetString(98185026))
         LogoImage = Image.FromFile(BasePath & skinName & StringTable.GetString(98185048))
         MenuImage = Image.FromFile(BasePath & skinName & StringTable.GetString(98183341))
