@@ -58,6 +58,8 @@ Public NotInheritable Class MappackList
 
         Dim Item As Integer
 
+        ' An empty list file leaves no array: its first word takes slot 0.
+        If _entries Is Nothing Then ReDim _entries(0)
         ' In Visual Basic, Nothing compares equal to String.Empty, so Nothing slots are reused
         ' too.
         For Item = 0 To UBound(_entries)
@@ -102,7 +104,7 @@ Public NotInheritable Class MappackList
 
                 AppGlobals.Forms().MainForm().lstlangfilter.Items.RemoveAt( _
                     AppGlobals.Forms().MainForm().lstlangfilter.SelectedIndex)
-                Exit Sub
+                Exit For
 
             End If
         Next

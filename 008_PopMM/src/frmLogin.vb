@@ -53,6 +53,7 @@ Partial Public Class frmLogin
         Logger2.Open(AppPaths.GetAppPath() & "\logs\login" & AppState.ThemeName & ".log")
         AppState.Images = New SkinEditor
         AppState.Images.ApplyTheme(AppState.ThemeName)
+        AppGlobals.Forms().MainForm().LoadSettings()
 
         ' fade .. kinda
         fader = New Fader(Me, 250, Fader.FadeState.FadeIn)

@@ -158,6 +158,166 @@ Partial Public Class frmMain
         Return TabPageRMG
     End Function
 
+    ' The settings page: skins and their colours, the options, the custom resolution and the chat's word lists.
+
+    ''' <summary>The option check boxes and the setting of AppState.Config each is saved under</summary>
+    Private _optionKeys As Dictionary(Of CheckBox, String)
+
+    ''' <summary>
+    ''' Puts the saved settings on the page at the start (frmLogin's Load, once the skin is applied): each option box
+    ''' sets its flag through OnOptionChanged, and the word lists fill the filter, the ignore list and the alert list.
+    ''' </summary>
+    Public Sub LoadSettings()
+        _optionKeys = New Dictionary(Of CheckBox, String) From {{cFadeInOut, "PopMMFade"}, {o_FilterChat, "PopMMFilterChat"},
+            {o_LowerCase, "PopMMLowerCase"}, {o_DisplaySmileys, "PopMMSmileys"}, {o_FlashPM, "PopMMFlashPM"},
+            {o_UserAlerts, "PopMMUserAlerts"}, {UA_BySound, "PopMMAlertBySound"}, {UA_ByPopup, "PopMMAlertByPopup"},
+            {U_FixTextures, "PopMMFixTextures"}, {U_CustomRes, "PopMMCustomRes"}}
+        For Each pair As KeyValuePair(Of CheckBox, String) In _optionKeys
+            ' Fading is on until it is turned off; the other options are off until turned on.
+            pair.Key.Checked = CBool(AppState.Config.GetOrSetValue(pair.Value, CStr(pair.Key Is cFadeInOut)))
+        Next
+        chkHardware.Checked = AppState.Config.GetOrSetValue("MMLoginType", String.Empty) = "GameLogin"
+        chkSoftware.Checked = AppState.Config.GetOrSetValue("MMLoginType", String.Empty) = "SuperNetLogin"
+        CR_Wid.Text = AppState.Config.GetOrSetValue("PopMMResWidth", String.Empty)
+        CR_Hei.Text = AppState.Config.GetOrSetValue("PopMMResHeight", String.Empty)
+        SK_Lstskins.SelectedItem = AppState.ThemeName
+        ' The filter's file is written by its first word.
+        If IO.File.Exists(AppPaths.appPath & StringTable.GetString(98195734)) Then AppState.ChatFilter.Load()
+        For Each name As String In Split(AppState.Config.GetOrSetValue("PopMMBlockList", String.Empty), "|")
+            If name <> String.Empty Then BL_Users.Items.Add(name)
+        Next
+        AppState.IgnoreList.AddRange(UserListNames(BL_Users))
+        For Each name As String In Split(AppState.Config.GetOrSetValue("PopMMAlertList", String.Empty), "|")
+            If name <> String.Empty Then lstUsrAlert.Items.Add(name)
+        Next
+    End Sub
+
+    ''' <summary>Saves a setting at once, so it is back at the next start however the program ends</summary>
+    Private Sub StoreSetting(ByVal key As String, ByVal value As String)
+        AppState.Config.SetValue(key, value)
+        AppState.Config.SaveFile(String.Empty)
+    End Sub
+
+    Private Sub OnOptionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cFadeInOut.CheckedChanged, o_FilterChat.CheckedChanged,
+            o_LowerCase.CheckedChanged, o_DisplaySmileys.CheckedChanged, o_FlashPM.CheckedChanged, o_UserAlerts.CheckedChanged,
+            UA_BySound.CheckedChanged, UA_ByPopup.CheckedChanged, U_FixTextures.CheckedChanged, U_CustomRes.CheckedChanged
+        AppFlags.UseAnimations = cFadeInOut.Checked
+        AppFlags.FilterEnabled = o_FilterChat.Checked
+        AppFlags.FilterStrict = o_LowerCase.Checked
+        AppFlags.FlashOnWhisper = o_FlashPM.Checked
+        AppFlags.NotifyBuddies = o_UserAlerts.Checked
+        AppFlags.BuddySound = UA_BySound.Checked
+        AppFlags.BuddyPopup = UA_ByPopup.Checked
+        StoreSetting(_optionKeys(DirectCast(sender, CheckBox)), CStr(DirectCast(sender, CheckBox).Checked))
+    End Sub
+
+    ''' <summary>The software and hardware engine: the page's own handlers note the choice, then it is saved</summary>
+    Private Sub OnEngineChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkSoftware.CheckedChanged, chkHardware.CheckedChanged
+        HandleOptionOneChanged(sender, e)
+        HandleOptionTwoChanged(sender, e)
+        AppState.Config.SaveFile(String.Empty)
+    End Sub
+
+    Private Sub OnCustomResolutionSave(ByVal sender As Object, ByVal e As EventArgs) Handles CR_Save.Click
+        AppState.Config.SetValue("PopMMResWidth", CR_Wid.Text)
+        StoreSetting("PopMMResHeight", CR_Hei.Text)
+    End Sub
+
+    ''' <summary>Choosing a skin applies it at once and keeps it for the next start</summary>
+    Private Sub OnSkinChosen(ByVal sender As Object, ByVal e As EventArgs) Handles SK_Lstskins.SelectedIndexChanged
+        ' LoadPages empties the list, and LoadSettings marks the skin already applied.
+        If SK_Lstskins.SelectedIndex < 0 OrElse SK_Lstskins.SelectedItem = AppState.ThemeName Then Exit Sub
+        AppState.ThemeName = SK_Lstskins.SelectedItem
+        AppState.Images.ApplyTheme(AppState.ThemeName)
+        StoreSetting("PopMMSkin", AppState.ThemeName)
+    End Sub
+
+    Private Sub OnSkinsRefreshClick(ByVal sender As Object, ByVal e As EventArgs) Handles SK_Refresh.Click
+        AppState.Images.LoadPages()
+    End Sub
+
+    Private Sub OnColorChosen(ByVal sender As Object, ByVal e As EventArgs) Handles lstOfColors.SelectedIndexChanged
+        AppState.Images.LoadColorIntoControls(Co_Prev, lstOfColors.SelectedIndex)
+    End Sub
+
+    Private Sub OnColorBarMoved(ByVal sender As Object, ByVal e As EventArgs) Handles TickR.ValueChanged, TickG.ValueChanged, TickB.ValueChanged
+        AppState.Images.SetChannel(SkinEditor.RgbChannel.Red, TickR.Value)
+        AppState.Images.SetChannel(SkinEditor.RgbChannel.Green, TickG.Value)
+        AppState.Images.SetChannel(SkinEditor.RgbChannel.Blue, TickB.Value)
+    End Sub
+
+    Private Sub OnSetColorClick(ByVal sender As Object, ByVal e As EventArgs) Handles CS_SetColor.Click
+        AppState.Images.SaveColor(lstOfColors.SelectedIndex, AppState.Images.SelectedColor.Red, AppState.Images.SelectedColor.Green, AppState.Images.SelectedColor.Blue)
+    End Sub
+
+    ''' <summary>The background boxes are saved into the skin and applied; ApplyTheme sets them to the skin's own values</summary>
+    Private Sub OnFormBackgroundsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles o_FormBgs.CheckedChanged
+        AppState.Images.SetBackgroundEnabled(If(o_FormBgs.Checked, 1, 0))
+        AppState.Images.ApplyTheme(AppState.ThemeName)
+    End Sub
+
+    Private Sub OnSkinBackgroundsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles o_SkinBgs.CheckedChanged
+        AppState.Images.SetTileEnabled(If(o_SkinBgs.Checked, 1, 0))
+        AppState.Images.ApplyTheme(AppState.ThemeName)
+    End Sub
+
+    ' The language filter: Add takes the word typed, a double click removes a word; MappackList saves its file.
+    Private Sub OnAddFilterWordClick(ByVal sender As Object, ByVal e As EventArgs) Handles MmAddLangFilter.Click
+        If lf_txword.Text <> String.Empty Then AppState.ChatFilter.Add(lf_txword.Text, False)
+        lf_txword.Clear()
+    End Sub
+
+    Private Sub OnFilterWordDoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles lstlangfilter.DoubleClick
+        If lstlangfilter.SelectedIndex >= 0 Then AppState.ChatFilter.Remove(lstlangfilter.SelectedItem)
+    End Sub
+
+    ' The block list (the chat's AppState.IgnoreList) and the alert list (AppState.Buddies): users are added by name or
+    ' from the user tree's menu, and removed by a double click or UA_Remove.
+    Private Function UserListNames(ByVal list As ListBox) As String()
+        Dim names(list.Items.Count - 1) As String
+        list.Items.CopyTo(names, 0)
+        Return names
+    End Function
+
+    Private Sub SaveUserList(ByVal list As ListBox)
+        If list Is BL_Users Then
+            AppState.IgnoreList.Clear()
+            AppState.IgnoreList.AddRange(UserListNames(BL_Users))
+        End If
+        StoreSetting(If(list Is BL_Users, "PopMMBlockList", "PopMMAlertList"), Join(UserListNames(list), "|"))
+    End Sub
+
+    Private Sub OnBlockListAddClick(ByVal sender As Object, ByVal e As EventArgs) Handles BL_Add.Click
+        If BL_Inp.Text <> String.Empty AndAlso Not BL_Users.Items.Contains(BL_Inp.Text) Then BL_Users.Items.Add(BL_Inp.Text)
+        BL_Inp.Clear()
+        SaveUserList(BL_Users)
+    End Sub
+
+    Private Sub OnBlockListDoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles BL_Users.DoubleClick
+        If BL_Users.SelectedIndex >= 0 Then BL_Users.Items.RemoveAt(BL_Users.SelectedIndex)
+        SaveUserList(BL_Users)
+    End Sub
+
+    Private Sub OnAlertRemoveClick(ByVal sender As Object, ByVal e As EventArgs) Handles UA_Remove.Click
+        If lstUsrAlert.SelectedIndex >= 0 Then lstUsrAlert.Items.RemoveAt(lstUsrAlert.SelectedIndex)
+        SaveUserList(lstUsrAlert)
+    End Sub
+
+    ''' <summary>The user tree's menu: its user joins the alert list, or leaves it when listed ("Remove friend")</summary>
+    Private Sub OnAlertUponLoginClick(ByVal sender As Object, ByVal e As EventArgs) Handles AlertUponLoginToolStripMenuItem.Click
+        Dim node As TreeNode = GetNavigationTree.GetNodeAt(_contextMenuX, _clickCount)
+        If node Is Nothing Then Exit Sub
+        If lstUsrAlert.Items.Contains(node.Text) Then lstUsrAlert.Items.Remove(node.Text) Else lstUsrAlert.Items.Add(node.Text)
+        SaveUserList(lstUsrAlert)
+    End Sub
+
+    Private Sub OnBlockUserClick(ByVal sender As Object, ByVal e As EventArgs) Handles BlockUserToolStripMenuItem.Click
+        Dim node As TreeNode = GetNavigationTree.GetNodeAt(_contextMenuX, _clickCount)
+        If node Is Nothing Then Exit Sub
+        BL_Inp.Text = node.Text
+        OnBlockListAddClick(sender, e)
+    End Sub
+
     ' The settings page's tool buttons open the tool forms; cR_Refresh reloads the server's map list.
     Private Sub OnFixRegistryClick(ByVal sender As Object, ByVal e As EventArgs) Handles MmButton1.Click
         My.Forms.frmFixReg.Show()

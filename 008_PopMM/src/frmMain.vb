@@ -375,6 +375,7 @@ Partial Public Class frmMain
         Me.o_FormBgs.Text = "Form backgrounds" : Me.o_FormBgs.SetBounds(10, 260, 180, 20)
         Me.MmGroupBox12.Controls.AddRange(New Control() {Me.SK_Lstskins, Me.SK_Refresh, Me.o_SkinBgs, Me.o_FormBgs})
         Me.lstOfColors.SetBounds(215, 10, 160, 200)
+        Me.lstOfColors.Items.AddRange([Enum].GetNames(GetType(SkinEditor.ColorSlot)))  ' in slot order: an index is a ColorSlot
         Me.TickR.SetBounds(385, 10, 200, 45) : Me.TickG.SetBounds(385, 60, 200, 45) : Me.TickB.SetBounds(385, 110, 200, 45)
         Me.TickR.Maximum = 255 : Me.TickG.Maximum = 255 : Me.TickB.Maximum = 255
         Me.TickR.TickFrequency = 16 : Me.TickG.TickFrequency = 16 : Me.TickB.TickFrequency = 16
