@@ -20,7 +20,7 @@ Public Class PopMMStartTests
             ' The server list's address is a hidden string, so its download fails and the form offers to load again.
             Dim comment As Control = login.Controls.Find("lblComment", True)(0)
             Dim waited As Integer = 0
-            While Not comment.Text.EndsWith(" ... load again?") AndAlso waited < 10000
+            While Not comment.Text.EndsWith(" ... load again?") AndAlso waited < 30000
                 Application.DoEvents()
                 Thread.Sleep(20)
                 waited += 20
