@@ -265,6 +265,16 @@ namespace LobbyServer
             }
         }
 
+        /// <summary>Stops listening and drops every client.</summary>
+        public void Stop()
+        {
+            this.listener.Stop();
+            lock (this.sync)
+            {
+                this.clients.ToList().ForEach(this.Drop);
+            }
+        }
+
         public void PingAll()
         {
             lock (this.sync)
@@ -280,10 +290,21 @@ namespace LobbyServer
 
         private void Accept()
         {
-            while (true)
+            try
             {
-                Client client = new Client(this.listener.AcceptSocket());
-                new Thread(() => this.Read(client)) { IsBackground = true }.Start();
+                while (true)
+                {
+                    Client client = new Client(this.listener.AcceptSocket());
+                    new Thread(() => this.Read(client)) { IsBackground = true }.Start();
+                }
+            }
+            catch (SocketException)
+            {
+                // Stopped.
+            }
+            catch (ObjectDisposedException)
+            {
+                // Stopped.
             }
         }
 
