@@ -76,7 +76,8 @@ Public NotInheritable Class ArchiveIndex
                 Try
                     _readStream = New System.IO.FileStream(_archivePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
                     reader = New System.IO.BinaryReader(_readStream)
-                    _readStream.Seek(offset, System.IO.SeekOrigin.Begin)
+                    ' Offsets count from 1, as Seek in ReplaceEntry takes them.
+                    _readStream.Seek(offset - 1, System.IO.SeekOrigin.Begin)
                     buffer = reader.ReadBytes(length)
                 Catch ex As Exception
                 Finally

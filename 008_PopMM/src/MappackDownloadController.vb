@@ -201,6 +201,8 @@ Public NotInheritable Class MappackDownloadController
         ' Records are four tokens in order: label, name, key, URL. Reading stops at the end-marker
         ' token.
         reader = New TokenReader(listReader.ReadToEnd(), StringTable.GetString(98196426))
+        ' Closing the answer frees its connection for the pack downloads.
+        listReader.Close()
         ' Each list replaces the one before, so list box positions and _items indexes stay equal.
         _packCount = 0
         _items = Nothing

@@ -166,14 +166,16 @@ Partial Public NotInheritable Class PatchManager
                 ' All 16 slots are purged before extracting, so slots beyond EntryCount are left
                 ' without files.
                 Try
-                    'start purge
+                    'start purge; the game's own levels are kept first, for RestoreBackups
                     For i As Integer = 1 To 16
                         If IO.File.Exists(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh) Then
+                            If Not IO.File.Exists(AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qh) Then FileCopy(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh, AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qh)
                             AppPaths.ClearFileAttributes(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh)
                             Kill(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qh)
                         End If
 
                         If IO.File.Exists(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi) Then
+                            If Not IO.File.Exists(AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qi) Then FileCopy(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi, AppPaths.appPath & bb.qk & FileNames(i) & "." & bb.qi)
                             AppPaths.ClearFileAttributes(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi)
                             Kill(AppState.installDir & bb.qj & FileNames(i) & "." & bb.qi)
                         End If
