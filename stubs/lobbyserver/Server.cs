@@ -427,7 +427,8 @@ namespace LobbyServer
                     this.JoinRoom(client, packet.ReadString());
                     break;
                 case PacketType.LeaveRoom:
-                    Room left = this.rooms.FirstOrDefault(r => r.Name == packet.ReadString());
+                    string leftName = packet.ReadString();
+                    Room left = this.rooms.FirstOrDefault(r => r.Name == leftName);
                     if (left != null && left.Members.Remove(client))
                     {
                         this.SendTo(this.clients, new Packet(PacketType.UserLeftRoom).Int(client.Id).Str(left.Name));
@@ -435,7 +436,8 @@ namespace LobbyServer
 
                     break;
                 case PacketType.RoomSay:
-                    Room room = this.rooms.FirstOrDefault(r => r.Name == packet.ReadString());
+                    string roomName = packet.ReadString();
+                    Room room = this.rooms.FirstOrDefault(r => r.Name == roomName);
                     if (room != null && room.Members.Contains(client))
                     {
                         this.SendTo(room.Members, new Packet(PacketType.RoomMessage).Int(client.Id).Str(room.Name).Str(packet.ReadString()));

@@ -160,6 +160,21 @@ Public Class LobbyTests
     End Sub
 
     <Fact>
+    Public Sub ARoomIsCreatedByJoiningItAndLeftFromItsTab()
+        Connect("alice", "pw")
+        Dim main As frmMain = AppGlobals.Forms.MainForm
+        Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(StringTable.GetString(98199355))))
+        AppState.GetConnection().SendChat("second")
+        Assert.True(Pump(Function() main.GetPageTabControl().TabPages.ContainsKey("second")))
+        Assert.Equal("second", AppState.GetConnection().CurrentTab)
+        Assert.Equal("1", main.GetItemList().Items("second").SubItems(1).Text)
+        AppState.GetConnection().RequestNewGame()
+        Assert.True(Pump(Function() Not main.GetPageTabControl().TabPages.ContainsKey("second")))
+        Assert.Equal(StringTable.GetString(98199355), AppState.GetConnection().CurrentTab)
+        Assert.Equal("0", main.GetItemList().Items("second").SubItems(1).Text)
+    End Sub
+
+    <Fact>
     Public Sub ADroppedConnectionReturnsToTheLoginForm()
         Connect("alice", "pw")
         Assert.True(Pump(Function() AppGlobals.Forms.MainForm.Visible))
