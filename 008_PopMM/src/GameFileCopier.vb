@@ -136,6 +136,11 @@ cleaninstall:
 
     End Sub
 
+    ''' <summary>A failed download ends the install with its message</summary>
+    Private Sub OnDownloadFailed(ByVal ex As Exception) Handles GameDL.ErrorOccured
+        _statusLabel.Text = ex.Message
+    End Sub
+
     Private Sub FinishInstall()
 
         _statusLabel.Text = "Updating Options/Finishing Up"

@@ -125,6 +125,12 @@ Public Class frmFixBadFiles
 
     End Sub
 
+    ''' <summary>A failed download ends the run with its message; Start tries again</summary>
+    Private Sub httpFailed(ByVal ex As Exception) Handles FileDL.ErrorOccured
+        CancelOut()
+        lbState.Text = ex.Message
+    End Sub
+
     Private Function GetMD5(ByVal FileName As String) As String
         Dim s As StreamReader
         Dim l$

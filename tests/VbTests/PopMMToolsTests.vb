@@ -88,6 +88,17 @@ Public Class PopMMToolsTests
     End Sub
 
     <Fact>
+    Public Sub VerifyFilesEndsTheRunWhenADownloadFails()
+        File.WriteAllText(Path.Combine(AppPaths.GetAppPath(), "sample.dat"), "damaged")
+        WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", 1)
+        Using form As frmFixBadFiles = OpenWith(Of frmFixBadFiles)("MmButton2")
+            Click(Part(form, "MmButton1"))
+            Assert.True(DirectCast(Part(form, "MmButton1"), Control).Enabled)
+            Assert.NotEqual("Replacing bad files", DirectCast(Part(form, "lbState"), Label).Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DownloadGameFetchesTheListedFilesIntoTheChosenFolderAndRecordsIt()
         Dim folder As String = NewFolder() & "/"
         Using form As frmDownloadGame = OpenWith(Of frmDownloadGame)("o_DownloadGame"), closer As Timer = ClosingDialogs()
@@ -154,6 +165,17 @@ Public Class PopMMToolsTests
         ' program makes it on its UI thread).
         Dim main As frmMain = AppGlobals.Forms.MainForm
         AppState.Connection.StopListening()
+        ' The port is the program's own: another PopMM (or test run) on this machine may hold it for a while.
+        Pump(Function()
+                 Try
+                     Dim probe As New TcpListener(IPAddress.Any, 7589)
+                     probe.Start()
+                     probe.Stop()
+                     Return True
+                 Catch ex As SocketException
+                     Return False
+                 End Try
+             End Function, 120)
         AppState.Connection = New SocketServer()
         Using client As New TcpClient("127.0.0.1", 7589)
             client.GetStream().Write(Text.Encoding.ASCII.GetBytes("points 12"), 0, 9)
