@@ -1,4 +1,4 @@
-Imports AppState
+Imports PopMM.AppState
 
 Partial Public Class frmMain
     Inherits Form
