@@ -115,15 +115,6 @@ Public Class PopMMToolsTests
         Assert.Equal(folder & "PZCheckUpdate", Registry.GetValue(RegistryStore.KeyName(dn.LogLevel.BackOptions, "PZ"), "gamedir", Nothing))
     End Sub
 
-    ' Answers the map list's (hidden) address with a file.
-    Private Class FileAnswer
-        Implements IWebRequestCreate
-        Public Shared ReadOnly List As String = Path.GetTempFileName()
-        Public Function Create(ByVal uri As Uri) As WebRequest Implements IWebRequestCreate.Create
-            Return WebRequest.Create(New Uri(List))
-        End Function
-    End Class
-
     Private Class QueueContext
         Inherits Threading.SynchronizationContext
         Private ReadOnly _posted As New Concurrent.ConcurrentQueue(Of Action)
@@ -141,8 +132,6 @@ Public Class PopMMToolsTests
 
     <Fact>
     Public Sub MapListFillsTheMainFormsListView()
-        File.WriteAllText(FileAnswer.List, String.Join(StringTable.GetString(98200447), {"map", "Two Isles", "128", "4", "info", "2026-12-15", "20:00", "x", ""}))
-        WebRequest.RegisterPrefix(StringTable.GetString(98200331), New FileAnswer)
         Dim list As ListView = DirectCast(Part(AppGlobals.Forms.MainForm, "lstLeagues"), ListView)
         ' Mono's WinForms context posts to the thread that made the first control, which needn't be this test's, so
         ' the download reports through a context that this thread runs.
@@ -155,6 +144,7 @@ Public Class PopMMToolsTests
             Threading.SynchronizationContext.SetSynchronizationContext(context)
         End Try
         Pump(Function() queue.RunPosted() AndAlso list.Items.Count > 0)
+        Assert.Equal(2, list.Items.Count)
         Assert.Equal(7, list.Columns.Count)
         Assert.Equal({"", "Two Isles", "128", "4", "info", "2026-12-15", "20:00"}, list.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))
     End Sub
