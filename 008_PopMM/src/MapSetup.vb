@@ -18,6 +18,9 @@ Public Module MapSetup
     ''' and locks the group for a later RunMapGeneration.
     ''' </summary>
     Public Sub BeginMapAction(ByVal seed As Long, ByVal action As MapAction, ByVal wavesPerMinute As Integer, ByVal getUnitCount As Boolean, ByVal campaign As String)
+        IsMapReady = False
+        AppGlobals.Forms().MainForm.tedProgressGen.Max = 1
+        AppGlobals.Forms().MainForm.tedProgressGen.Value = 0
         If action = MapAction.Path Then	 'path
             Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
             group.SetLocked(False)
@@ -28,6 +31,8 @@ Public Module MapSetup
             _mapWriter.FillLevelBuffer()
             _mapWriter.WriteHeader(wavesPerMinute)
             _mapWriter.ReadLevelFromGame()
+            _mapWriter.SaveFiles()
+            MapGenerated()
 
         ElseIf action = MapAction.Script Then	'script
             Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
@@ -52,7 +57,15 @@ Public Module MapSetup
         _mapGenerator.GenerateMap(AppState.Loader.GetScriptPath(_campaignName), CByte(_wavesPerMinute), _seed)
         _mapGenerator.FetchMapFiles()
         _mapGenerator.LoadMapIntoGame()
+        _mapGenerator.WriteMapFiles()
         _isGenerating = False
+        MapGenerated()
+    End Sub
+
+    ''' <summary>The level and header files are written for the game; the tab's bar shows it done.</summary>
+    Private Sub MapGenerated()
+        IsMapReady = True
+        AppGlobals.Forms().MainForm.tedProgressGen.Value = 1
     End Sub
 
     Public Enum MapAction

@@ -344,4 +344,43 @@ Partial Public Class frmMain
         DownloadView.StartDownload()
     End Sub
 
+    ' The random map tab: seed, players, symmetry and engine; the host's Generate reaches every seat through the lobby.
+    Private _rmgPlayers As Integer = 2
+
+    Private Sub OnRandomizeSeedClick(ByVal sender As Object, ByVal e As EventArgs) Handles gRandomizeSeed.Click
+        txSeed.Text = CStr(AppPaths.RandomInteger(0, Integer.MaxValue - 1))
+    End Sub
+
+    Private Sub OnGenPlayersClick(ByVal sender As Object, ByVal e As EventArgs) Handles gGenPlayers.Click
+        _rmgPlayers = If(_rmgPlayers >= 4, 2, _rmgPlayers + 1)
+        gGenPlayers.Text = "Players: " & _rmgPlayers
+    End Sub
+
+    Private Sub OnGenerateClick(ByVal sender As Object, ByVal e As EventArgs) Handles gGenerate.Click
+        Dim seed As Integer
+        If Not Integer.TryParse(txSeed.Text, seed) OrElse seed < 0 Then
+            OnRandomizeSeedClick(sender, e)
+            seed = CInt(txSeed.Text)
+        End If
+        ' The script engine needs the table's script: the script chooser sets it.
+        If GTedEngine.Checked AndAlso String.IsNullOrEmpty(MapSetup.CurrentMapName) Then
+            AppGlobals.Forms().ScriptsForm().Show()
+            Exit Sub
+        End If
+        AppState.GetConnection().SendMoveAction(seed, If(GTedEngine.Checked, MapSetup.MapAction.Script, MapSetup.MapAction.Path), _
+            _rmgPlayers, gMapSymmetrical.Checked, MapSetup.CurrentMapName)
+    End Sub
+
+    ' The scripts page: Refresh rereads the installed scripts, the second button downloads the server's.
+    Private Sub OnScriptsRefreshClick(ByVal sender As Object, ByVal e As EventArgs) Handles RMS_Refresh.Click
+        AppState.Loader.LoadFiles(CS_Progress)
+        AppState.Loader.PopulateList(RS_ScriptList)
+        AppState.Loader.PopulateList(AppGlobals.Forms().ScriptsForm().ScriptListBox)
+    End Sub
+
+    Private Sub OnScriptsDownloadClick(ByVal sender As Object, ByVal e As EventArgs) Handles MmButton3.Click
+        My.Forms.frmRMGScripts.Initialize()
+        My.Forms.frmRMGScripts.Show()
+    End Sub
+
 End Class

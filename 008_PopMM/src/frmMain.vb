@@ -252,7 +252,7 @@ Partial Public Class frmMain
         Me.TabPageGen.Controls.Add(Me.GBGModifiers)
         Me.txSeed.SetBounds(5, 8, 90, 20)
         Me.gRandomizeSeed.Text = "Random seed" : Me.gRandomizeSeed.SetBounds(100, 6, 90, 24)
-        Me.gGenPlayers.Text = "Players" : Me.gGenPlayers.SetBounds(5, 35, 90, 24)
+        Me.gGenPlayers.Text = "Players: 2" : Me.gGenPlayers.SetBounds(5, 35, 90, 24)
         Me.gMapSymmetrical.Text = "Symmetrical" : Me.gMapSymmetrical.SetBounds(100, 38, 100, 20)
         Me.grprmgengs.Text = "Engine" : Me.grprmgengs.SetBounds(5, 62, 190, 45)
         Me.GTedEngine.Text = "Script" : Me.GTedEngine.SetBounds(5, 18, 80, 20) : Me.GTedEngine.Checked = True
@@ -292,7 +292,7 @@ Partial Public Class frmMain
         Me.MmGroupBox8.Text = "Map scripts" : Me.MmGroupBox8.SetBounds(5, 5, 300, 300)
         Me.RS_ScriptList.SetBounds(10, 20, 280, 200)
         Me.RMS_Refresh.Text = "Refresh" : Me.RMS_Refresh.SetBounds(10, 225, 135, 25)
-        Me.MmButton3.SetBounds(155, 225, 135, 25)
+        Me.MmButton3.Text = "Download" : Me.MmButton3.SetBounds(155, 225, 135, 25)
         Me.CS_Progress.SetBounds(10, 260, 280, 18)
         Me.MmGroupBox8.Controls.AddRange(New Control() {Me.RS_ScriptList, Me.RMS_Refresh, Me.MmButton3, Me.CS_Progress})
         Me.TabPageEX12.Controls.Add(Me.MmGroupBox8)
