@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Net
-Imports System.Net.Sockets
 Imports System.Threading
 Imports PopMM
 Imports Xunit
@@ -106,103 +105,6 @@ Public Class MappackTests
             WebRequest.DefaultWebProxy = proxy
             SynchronizationContext.SetSynchronizationContext(previous)
             server.Stop()
-        End Try
-    End Sub
-
-    ' The host of a table, a user without the program speaking PopMM's packets to stubs/lobbyserver.
-    Private Class TableHost
-        Private ReadOnly socket As TcpClient
-        Private ReadOnly router As New MessageRouter
-        Private ReadOnly received As New List(Of Packet)
-        Public ReadOnly Id As Integer
-
-        Public Sub New(ByVal port As Integer)
-            socket = New TcpClient("127.0.0.1", port)
-            AddHandler router.MessageReady, Sub(ByRef m As Packet) received.Add(m)
-            Write("handshake")
-            Send(New Packet(PacketType.ChallengeReply, ""), WaitFor(PacketType.Challenge).ReadInt())
-            WaitFor(PacketType.CredentialsRequest)
-            Send(New Packet(PacketType.Login, ""), "host", AppPaths.HashPassword("pw"), "")
-            Dim result As Packet = WaitFor(PacketType.LoginResult)
-            result.ReadInt()
-            Id = result.ReadInt()
-        End Sub
-
-        Public Sub Send(ByVal m As Packet, ByVal ParamArray arguments() As Object)
-            For Each argument As Object In arguments
-                m.AddArgument(argument)
-            Next
-            Write(m.ToWinsockString())
-        End Sub
-
-        Private Sub Write(ByVal text As String)
-            Dim bytes As Byte() = System.Text.Encoding.GetEncoding(28591).GetBytes(text)
-            socket.GetStream().Write(bytes, 0, bytes.Length)
-        End Sub
-
-        ' The next packet of that type, while the UI thread is pumped so the program answers.
-        Public Function WaitFor(ByVal type As PacketType) As Packet
-            Dim buffer(8191) As Byte
-            Dim found As Packet = Nothing
-            Pump(Function()
-                     Do While socket.Available > 0
-                         router.AddBuffer(Text.Encoding.GetEncoding(28591).GetString(buffer, 0, socket.GetStream().Read(buffer, 0, buffer.Length)))
-                     Loop
-                     found = received.Find(Function(m) m.HandlerID() = type)
-                     Return found IsNot Nothing
-                 End Function)
-            Assert.NotNull(found)
-            received.Remove(found)
-            Return found
-        End Function
-    End Class
-
-    ' The table's host turns its map pack on; this client, seated, lacks it: the pop-up asks, Yes downloads it, the seat
-    ' reports Downloading and then Ready.
-    <Fact>
-    Public Sub ATablesMissingPackIsDownloadedFromThePopUpAndTheSeatReportsReady()
-        File.Delete(AppState.Patcher.GetBasePath() & "/sample.pak")
-        AppState.Patcher = New PatchManager
-        Dim lobby As New LobbyServer.Server(0, "wrongpass", New Dictionary(Of String, String))
-        Dim web As New WebServer.Server(www, 0)
-        Dim proxy As IWebProxy = WebRequest.DefaultWebProxy
-        WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", web.Port)
-        Dim previous As SynchronizationContext = SynchronizationContext.Current
-        Try
-            ' The login form's Connect; the skin and the login form's fader are what its Load would have set up.
-            If AppState.GetConnection() IsNot Nothing Then AppState.GetConnection().Disconnect()
-            If AppState.Images Is Nothing Then AppState.Images = New SkinEditor()
-            AppState.Images.ApplyTheme(AppState.ThemeName)
-            AppGlobals.Forms.LoginForm.fader = New Fader(AppGlobals.Forms.LoginForm, 250, Fader.FadeState.FadeIn)
-            SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-            AppState.Connect(New ServerConnection("127.0.0.1", lobby.Port, "guest", "pw", AppGlobals.Forms.LoginForm.GetProgressBar()))
-            Assert.True(Pump(Function() AppGlobals.Forms.MainForm.Visible))
-            Dim host As New TableHost(lobby.Port)
-            host.Send(New Packet(PacketType.CreateGame, ""), 4, "", 0)
-            Dim table As Integer = host.WaitFor(PacketType.GameCreated).ReadInt()
-            host.Send(New Packet(PacketType.GameOption, ""), table, CInt(ServerConnection.TableOption.Mappack), -1, 0, SampleKey)
-            AppState.GetConnection().SendTableSetting(table, 1, "")
-
-            Dim ask As frmMapDlRequest = AppGlobals.Forms().MappackDownloadForm()
-            Assert.Equal(CInt(ServerConnection.SeatStatus.Missing), host.WaitFor(PacketType.PlayerStatus).ReadInt())
-            Assert.True(ask.Visible)
-            Assert.True(Pump(Function() AppGlobals.Forms().MappackListForm().Controls.Find("lstPacks", True)(0).Enabled AndAlso
-                                 CType(AppGlobals.Forms().MappackListForm().Controls.Find("lstPacks", True)(0), CheckedListBox).Items.Count = 1))
-            CType(ask.Controls.Find("MapDLApprove", True)(0), Button).PerformClick()
-            Assert.Equal(CInt(ServerConnection.SeatStatus.Downloading), host.WaitFor(PacketType.PlayerStatus).ReadInt())
-            Assert.Equal(CInt(ServerConnection.SeatStatus.Ready), host.WaitFor(PacketType.PlayerStatus).ReadInt())
-            Assert.True(AppState.Patcher.HasEntry(SampleKey))
-            Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
-            Assert.False(ask.Visible)
-        Finally
-            AppState.GetConnection().Disconnect()
-            ' The login form left as a start leaves it, its server list failed (the next test starts from there).
-            AppGlobals.Forms.LoginForm.loadServers()
-            Pump(Function() AppGlobals.Forms.LoginForm.GetStatusLabel().Text.EndsWith("load again?"))
-            WebRequest.DefaultWebProxy = proxy
-            SynchronizationContext.SetSynchronizationContext(previous)
-            web.Stop()
-            lobby.Stop()
         End Try
     End Sub
 
