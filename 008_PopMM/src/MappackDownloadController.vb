@@ -121,7 +121,8 @@ Public NotInheritable Class MappackDownloadController
             Kill(AppPaths.appPath & StringTable.GetString(98196449))
         End If
 
-        AppGlobals.Forms().MappackDownloadForm().fader.FadeTo(Fader.FadeState.FadeIn, False)
+        ' The form has a fader only with animations on.
+        If AppFlags.UseAnimations Then AppGlobals.Forms().MappackDownloadForm().fader.FadeTo(Fader.FadeState.FadeIn, False)
         AppGlobals.Forms().MappackDownloadForm().ApproveButton.Enabled = True
         AppGlobals.Forms().MappackDownloadForm().CancelButton.Enabled = True
 
