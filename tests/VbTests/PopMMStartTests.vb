@@ -12,6 +12,8 @@ Public Class PopMMStartTests
         AppState.Config.LoadFile(settingsPath)
 
         Dim login As frmLogin = AppGlobals.Forms.LoginForm
+        ' A lobby test on this thread may have loaded the login form already: the start loads a new one.
+        If login.IsHandleCreated Then login.Dispose() : login = AppGlobals.Forms.LoginForm
         login.Show()
         Try
             Assert.Equal("tester", login.Controls.Find("txtUserName", True)(0).Text)
