@@ -320,6 +320,8 @@ Partial Public NotInheritable Class ServerConnection
     ' The old registry is replaced, so tables from before the roster are dropped. Because
     ' _gameManager is WithEvents, this assignment moves the Changed handler to the new instance.
     _gameManager = New GroupRegistry()
+    AppGlobals.Forms().MainForm().GetSecondaryTree().Nodes.Clear()
+    AppGlobals.Forms().MainForm().SetStateLayout(0)
 
     For i = 1 To gameCount
       ' The four values of a table header are read left to right: an int, a string, the id of the

@@ -407,6 +407,27 @@ Partial Public Class frmMain
         AppState.GetConnection().RequestStartGame(AppState.GetConnection().State)
     End Sub
 
+    ' The host (layout 1) closes the table (CloseGame); a seated player leaves it (LeaveGame).
+    Private Sub HandleLeaveGameClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdLeaveHut.Click
+        If _currentLayoutState = 1 Then AppState.GetConnection().RequestLeaveRoom() Else AppState.GetConnection().RequestCloseGame()
+    End Sub
+
+    Private Sub HandleGameOptionsClick(ByVal Sender As Object, ByVal e As EventArgs) Handles mmGmOpts.Click
+        Dim tmp As Point = BottomLeft(mmGmOpts)
+        AppGlobals.Forms().GameOptionsForm().StartAnimation()
+        AppGlobals.Forms().GameOptionsForm().Visible = True
+        AppGlobals.Forms().GameOptionsForm().goalTop = tmp.Y
+        AppGlobals.Forms().GameOptionsForm().goalLeft = tmp.X
+    End Sub
+
+    Private Sub HandleKickUserClick(ByVal Sender As Object, ByVal e As EventArgs) Handles KickUserToolStripMenuItem.Click
+        Dim thisNode As TreeNode = GetNavigationTree.GetNodeAt(_contextMenuX, _clickCount)
+        If thisNode Is Nothing Then Exit Sub
+        My.Forms.frmKickUsr.nUserID = Val(thisNode.Tag)
+        My.Forms.frmKickUsr.nUserName = thisNode.Text
+        My.Forms.frmKickUsr.Show()
+    End Sub
+
     Private Sub ShowPopupAtButton(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdCreateRoom.Click
         AppState.Log.WriteLogEvent("cmdMgr_Click", String.Empty, False)
 
