@@ -26,11 +26,11 @@ Public Class PopMMToolsTests
     End Sub
 
     ' A control or component of a form (the designer declares them Friend).
-    Private Shared Function Part(ByVal owner As Object, ByVal name As String) As Object
+    Friend Shared Function Part(ByVal owner As Object, ByVal name As String) As Object
         Return owner.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(owner)
     End Function
 
-    Private Shared Sub Click(ByVal c As Control)
+    Friend Shared Sub Click(ByVal c As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
@@ -49,7 +49,7 @@ Public Class PopMMToolsTests
     End Sub
 
     ' Closes the modal dialogs a job opens (folder browser, MsgBox), as a user would.
-    Private Shared Function ClosingDialogs() As Timer
+    Friend Shared Function ClosingDialogs() As Timer
         Dim closer As New Timer With {.Interval = 200, .Enabled = True}
         AddHandler closer.Tick, Sub() Array.ForEach(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray(), Sub(f) f.Close())
         Return closer
@@ -166,7 +166,11 @@ Public Class PopMMToolsTests
                      Return False
                  End Try
              End Function, 120)
+        ' The socket raises its events on the thread that made it under a WinForms context, as the program's UI thread.
+        Dim previous As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         AppState.Connection = New SocketServer()
+        Threading.SynchronizationContext.SetSynchronizationContext(previous)
         Using client As New TcpClient("127.0.0.1", 7589)
             client.GetStream().Write(Text.Encoding.ASCII.GetBytes("points 12"), 0, 9)
             Pump(Function() client.Available > 0)

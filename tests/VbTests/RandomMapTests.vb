@@ -1,21 +1,39 @@
 Imports System.IO
 Imports System.Net
+Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Threading
 Imports PopMM
 Imports Xunit
 
-' PopMM's random maps (issue 10): the map scripts come from stubs/webserver's sample data into the installed scripts.
-' (The generation jobs, which need a table on stubs/lobbyserver, are not here yet: see the rmg helper's report.)
+' PopMM's random maps (issue 10) as the random map tab starts them: the host of a table on stubs/lobbyserver clicks
+' Generate, the MoveAction goes through the lobby to every seat, each seat generates the map (002 rmg for a script,
+' 010's generator for the other engine), previews it and writes its level and header files for the game. The map
+' scripts come from stubs/webserver's sample data.
 Public Class RandomMapTests
+    Implements IDisposable
 
+    Private ReadOnly server As New LobbyServer.Server(0, "wrongpass", New Dictionary(Of String, String))
+    Private ReadOnly previous As SynchronizationContext = SynchronizationContext.Current
     Private ReadOnly root As String = AppDomain.CurrentDomain.BaseDirectory
 
     Public Sub New()
         Do Until File.Exists(Path.Combine(root, "PopMM.sln"))
             root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
         Loop
-        If AppState.Loader Is Nothing Then AppState.Loader = New BulkLoader ' the login form's Load makes it
+        For Each f As String In Directory.GetFiles(Path.Combine(root, "008_PopMM", "src", "skin"))
+            File.Copy(f, AppPaths.GetAppPath() & Path.GetFileName(f), True)
+        Next
+        ' The sample script installed, as the script download leaves it.
+        If AppState.Loader Is Nothing Then AppState.Loader = New BulkLoader
+        AppState.Loader.LoadFiles(New MMControls.MMProgressBar())
+        File.Copy(SampleScript(), AppState.Loader.GetScriptPath("Island.txt"), True)
+        AppState.Loader.LoadFiles(New MMControls.MMProgressBar())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        server.Stop()
+        SynchronizationContext.SetSynchronizationContext(previous)
     End Sub
 
     ' The forms are this thread's.
@@ -52,6 +70,113 @@ Public Class RandomMapTests
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
     End Sub
 
+    ' The program's start (the login form), then what its Connect button does with the stand-in's address: Alice logs
+    ' in; she opens a table for two as frmNewGame's Create does.
+    Private Sub HostTable()
+        If AppState.GetConnection() IsNot Nothing Then AppState.GetConnection().Disconnect() ' an earlier test's
+        Dim login As frmLogin = AppGlobals.Forms.LoginForm
+        login.Show()
+        Pump(Function() login.GetStatusLabel().Text <> "Connected to servers.")
+        login.GetConnectButton().Enabled = False
+        login.enableControls(False)
+        UseThisThread()
+        AppState.Connect(New ServerConnection("127.0.0.1", server.Port, "alice", "pw", login.GetProgressBar()))
+        Assert.True(Pump(Function() main.Visible))
+        AppGlobals.Forms.CreateGameForm.Show()
+        Field(Of RadioButton)(AppGlobals.Forms.CreateGameForm, "rPlayers2").Checked = True
+        Click(Field(Of Button)(AppGlobals.Forms.CreateGameForm, "cmdCreate"))
+        Assert.True(Pump(Function() AppState.GetConnection().State <> -1))
+    End Sub
+
+    ' The players button counts round 2, 3, 4.
+    Private Sub Players(ByVal count As Integer)
+        Dim button As Button = Field(Of Button)(main, "gGenPlayers")
+        Do Until button.Text = "Players: " & count
+            Click(button)
+        Loop
+    End Sub
+
+    Private Function Generate(ByVal seed As String, ByVal scriptEngine As Boolean) As Byte()()
+        For Each f As String In New String() {AppPaths.appPath & bb.vl, AppPaths.appPath & bb.vm}
+            If File.Exists(f) Then File.Delete(f)
+        Next
+        MapSetup.CurrentMapName = "Island.txt"
+        Field(Of TextBox)(main, "txSeed").Text = seed
+        Field(Of RadioButton)(main, If(scriptEngine, "GTedEngine", "gMadManEngine")).Checked = True
+        Click(main.GetSaveButton())
+        Assert.True(Pump(Function() File.Exists(AppPaths.appPath & bb.vm) AndAlso MapSetup.IsMapReady))
+        Return New Byte()() {File.ReadAllBytes(AppPaths.appPath & bb.vl), File.ReadAllBytes(AppPaths.appPath & bb.vm)}
+    End Function
+
+    <Fact>
+    Public Sub ScriptEngineGeneratesTheTablesScriptPreviewsItAndWritesTheFiles()
+        HostTable()
+        Players(2)
+        Click(main.GetResetButton())
+        Dim files As Byte()() = Generate(Field(Of TextBox)(main, "txSeed").Text, True)
+        Assert.Equal(192137, files(0).Length)
+        Assert.Equal(616, files(1).Length)
+        Assert.Equal(2, files(1)(88))
+        ' The same map as 002 rmg makes of the script with that seed and two players.
+        Dim script As New rmg.RMS.RandomMapScript(SampleScript())
+        Dim map As New rmg.RandomMap()
+        map.GenerateMap(script, 2, CInt(Field(Of TextBox)(main, "txSeed").Text))
+        Assert.Equal(map.GetLevelFile(), files(0))
+        Assert.StartsWith("Polygons: ", Field(Of Control)(main, "gMapPreview").Text)
+    End Sub
+
+    <Fact>
+    Public Sub PathEngineGeneratesFromTheSeedWithTheChosenPlayersAndWritesTheFiles()
+        HostTable()
+        Players(3)
+        Dim files As Byte()() = Generate("1234", False)
+        Assert.Equal(3, files(1)(88))
+        Dim sites As Integer
+        For i As Integer = 81987 To files(0).Length - 55 Step 55
+            If files(0)(i) = 7 Then sites += 1
+        Next
+        Assert.Equal(3, sites)
+    End Sub
+
+    ' Each seat makes the same files from the same MoveAction: a second generation from the same seed gives them again.
+    <Fact>
+    Public Sub TheSameSeedGivesTheSameLevelWithEitherEngineAndAnotherSeedAnother()
+        HostTable()
+        Dim first As Byte()() = Generate("77", True)
+        Assert.Equal(first, Generate("77", True))
+        Assert.NotEqual(first(0), Generate("78", True)(0))
+        Dim path As Byte()() = Generate("77", False)
+        Assert.Equal(path(0), Generate("77", False)(0))
+        Assert.NotEqual(path(0), Generate("78", False)(0))
+    End Sub
+
+    ' A seat at the table: the host's Generate reaches it through the lobby; a MoveAction naming a script the program
+    ' lacks makes it report the script missing and ask for the download.
+    <Fact>
+    Public Sub TheHostsMapCommandReachesEverySeatAndASeatWithoutTheScriptIsAskedToDownloadIt()
+        HostTable()
+        Dim bob As New Peer(server.Port, "bob")
+        bob.Send(Frame(PacketType.GameSetting, AppState.GetConnection().State, 1, ""))
+        bob.WaitFor(PacketType.SeatTaken)
+        Generate("4321", True)
+        Dim move As Packet = bob.WaitFor(PacketType.MoveAction)
+        Assert.Equal(4321, move.ReadInt())
+        Assert.Equal(CInt(MapSetup.MapAction.Script), move.ReadInt())
+        Assert.Equal(2, move.ReadInt())
+        Assert.Equal(0, move.ReadInt())
+        Assert.Equal("Island.txt", move.ReadString())
+        Assert.Equal(CInt(ServerConnection.SeatStatus.Ready), bob.WaitFor(PacketType.SeatStatus).ReadInt())
+
+        bob.Send(Frame(PacketType.MoveAction, AppState.GetConnection().State, 5, CInt(MapSetup.MapAction.Script), 2, 0, "Missing.txt"))
+        Dim status As Packet = bob.WaitFor(PacketType.SeatStatus)
+        Assert.Equal(CInt(ServerConnection.SeatStatus.Missing), status.ReadInt())
+        Assert.True(AppGlobals.Forms.ScriptDownloadForm.Visible)
+        Assert.Equal("Missing.txt", AppGlobals.Forms.ScriptDownloadForm.CRCofRequestedScript)
+        Assert.False(MapSetup.IsMapReady)
+        AppGlobals.Forms.ScriptDownloadForm.Visible = False
+    End Sub
+
+    ' frmRMGScripts, opened from the scripts page, lists the server's scripts and downloads the ticked ones.
     <Fact>
     Public Sub ScriptsFormDownloadsTheTickedServerScriptsIntoTheScriptList()
         UseThisThread()
@@ -77,4 +202,50 @@ Public Class RandomMapTests
         End Try
     End Sub
 
+    Private Shared Function Frame(ByVal type As PacketType, ByVal ParamArray values() As Object) As String
+        Dim m As New Packet(type, "")
+        For Each value As Object In values
+            If TypeOf value Is String Then m.AddArgument(CStr(value)) Else m.AddArgument(CInt(value))
+        Next
+        Return m.ToWinsockString()
+    End Function
+
+    ' Bob without the program: logs in through the handshake and the challenge.
+    Private Class Peer
+        Private ReadOnly socket As TcpClient
+        Private ReadOnly router As New MessageRouter
+        Private ReadOnly received As New List(Of Packet)
+
+        Public Sub New(ByVal port As Integer, ByVal name As String)
+            socket = New TcpClient("127.0.0.1", port)
+            AddHandler router.MessageReady, Sub(ByRef m As Packet) received.Add(m)
+            Send("handshake")
+            Send(Frame(PacketType.ChallengeReply, WaitFor(PacketType.Challenge).ReadInt()))
+            WaitFor(PacketType.CredentialsRequest)
+            Send(Frame(PacketType.Login, name, AppPaths.HashPassword("pw"), ""))
+            WaitFor(PacketType.LoginResult)
+        End Sub
+
+        Public Sub Send(ByVal text As String)
+            Dim bytes As Byte() = System.Text.Encoding.GetEncoding(28591).GetBytes(text)
+            socket.GetStream().Write(bytes, 0, bytes.Length)
+        End Sub
+
+        ' The next packet of that type; the UI thread is pumped meanwhile, so the program answers.
+        Public Function WaitFor(ByVal type As PacketType) As Packet
+            Dim buffer(8191) As Byte
+            Dim found As Packet = Nothing
+            Pump(Function()
+                     Do While socket.Available > 0
+                         Dim count As Integer = socket.GetStream().Read(buffer, 0, buffer.Length)
+                         router.AddBuffer(System.Text.Encoding.GetEncoding(28591).GetString(buffer, 0, count))
+                     Loop
+                     found = received.Find(Function(m) m.HandlerID() = type)
+                     Return found IsNot Nothing
+                 End Function)
+            Assert.NotNull(found)
+            received.Remove(found)
+            Return found
+        End Function
+    End Class
 End Class
