@@ -29,7 +29,7 @@ Public Class LobbyTests
         server.Stop()
     End Sub
 
-    Private Shared Function Pump(ByVal condition As Func(Of Boolean)) As Boolean
+    Friend Shared Function Pump(ByVal condition As Func(Of Boolean)) As Boolean
         Dim deadline As Date = Date.Now.AddSeconds(10)
         Do Until condition() OrElse Date.Now > deadline
             Application.DoEvents()
@@ -57,7 +57,7 @@ Public Class LobbyTests
     End Function
 
     ' A user without the program: logs in through the handshake and the challenge, then joins the default room.
-    Private Class Peer
+    Friend Class Peer
         Private ReadOnly socket As TcpClient
         Private ReadOnly router As New MessageRouter
         Public ReadOnly Received As New List(Of Packet)

@@ -155,7 +155,7 @@ Public Class RandomMapTests
     <Fact>
     Public Sub TheHostsMapCommandReachesEverySeatAndASeatWithoutTheScriptIsAskedToDownloadIt()
         HostTable()
-        Dim bob As New Peer(server.Port, "bob")
+        Dim bob As New LobbyTests.Peer(server.Port, "bob")
         bob.Send(Frame(PacketType.GameSetting, AppState.GetConnection().State, 1, ""))
         bob.WaitFor(PacketType.SeatTaken)
         Generate("4321", True)
@@ -209,43 +209,4 @@ Public Class RandomMapTests
         Next
         Return m.ToWinsockString()
     End Function
-
-    ' Bob without the program: logs in through the handshake and the challenge.
-    Private Class Peer
-        Private ReadOnly socket As TcpClient
-        Private ReadOnly router As New MessageRouter
-        Private ReadOnly received As New List(Of Packet)
-
-        Public Sub New(ByVal port As Integer, ByVal name As String)
-            socket = New TcpClient("127.0.0.1", port)
-            AddHandler router.MessageReady, Sub(ByRef m As Packet) received.Add(m)
-            Send("handshake")
-            Send(Frame(PacketType.ChallengeReply, WaitFor(PacketType.Challenge).ReadInt()))
-            WaitFor(PacketType.CredentialsRequest)
-            Send(Frame(PacketType.Login, name, AppPaths.HashPassword("pw"), ""))
-            WaitFor(PacketType.LoginResult)
-        End Sub
-
-        Public Sub Send(ByVal text As String)
-            Dim bytes As Byte() = System.Text.Encoding.GetEncoding(28591).GetBytes(text)
-            socket.GetStream().Write(bytes, 0, bytes.Length)
-        End Sub
-
-        ' The next packet of that type; the UI thread is pumped meanwhile, so the program answers.
-        Public Function WaitFor(ByVal type As PacketType) As Packet
-            Dim buffer(8191) As Byte
-            Dim found As Packet = Nothing
-            Pump(Function()
-                     Do While socket.Available > 0
-                         Dim count As Integer = socket.GetStream().Read(buffer, 0, buffer.Length)
-                         router.AddBuffer(System.Text.Encoding.GetEncoding(28591).GetString(buffer, 0, count))
-                     Loop
-                     found = received.Find(Function(m) m.HandlerID() = type)
-                     Return found IsNot Nothing
-                 End Function)
-            Assert.NotNull(found)
-            received.Remove(found)
-            Return found
-        End Function
-    End Class
 End Class
