@@ -39,6 +39,7 @@ Public Module AppState
 
     Public Sub Connect(ByVal connection As ServerConnection)
         _connection = connection
+        AddHandler connection.StateChanged, AddressOf AppGlobals.Forms().MainForm().resizeControls
     End Sub
 
     Public Function GetConnection() As ServerConnection

@@ -185,7 +185,15 @@ Partial Public Class frmMain
         GetInfoText.SelectionStart = Len(GetInfoText.Text)
         GetInfoText.ScrollToCaret()
     End Sub
-    Private Sub HandleRoomTabKeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub HandleRoomTabKeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtChatIn.KeyDown
+        If e.KeyCode <> Keys.Enter OrElse GetSearchBox.Text = String.Empty Then Exit Sub
+        e.SuppressKeyPress = True
+        If GetSearchBox.Text.StartsWith("/w ") Then
+            AppState.GetConnection().ShowPlayerInfo(_editingId, GetSearchBox.Text.Substring(3))
+        Else
+            AppState.GetConnection().RequestOpenChannel(GetSearchBox.Text)
+        End If
+        GetSearchBox.Text = String.Empty
     End Sub
 
     Private Sub HandleRoomTabChanged(ByVal Sender As Object, ByVal EvArgs As Dotnetrix.Controls.TabPageChangeEventArgs) Handles TabRooms.SelectedIndexChanging
@@ -458,6 +466,14 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub HandleRefreshRoomsClick(ByVal Sender As Object, ByVal e As EventArgs)
+    End Sub
+
+    Private Sub HandleLeaveRoomClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdCloseRoom.Click
+        AppState.GetConnection().RequestNewGame()
+    End Sub
+
+    Private Sub HandleLogoutClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdLogout.Click
+        AppState.GetConnection().Disconnect()
     End Sub
 
     Private Sub HandleOptionOneChanged(ByVal Sender As Object, ByVal e As EventArgs)

@@ -52,6 +52,11 @@ Public Class LobbyTests
         AppState.Connect(New ServerConnection("127.0.0.1", server.Port, user, password, login.GetProgressBar()))
     End Sub
 
+    ' A user's click or key on a control: the control's own event, which the form handles.
+    Private Shared Sub Raise(ByVal control As Control, ByVal handler As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {e})
+    End Sub
+
     Private Shared Function ChatText() As String
         Return AppGlobals.Forms.MainForm.GetInfoText().Text
     End Function
@@ -140,12 +145,17 @@ Public Class LobbyTests
         Dim bob As New Peer(server.Port, "bob")
         Assert.True(Pump(Function() AppGlobals.Forms.MainForm.nodeC.Nodes.ContainsKey(CStr(bob.Id))))
 
-        AppState.GetConnection().RequestOpenChannel("hello bob")
+        Dim main As frmMain = AppGlobals.Forms.MainForm
+        main.GetSearchBox().Text = "hello bob"
+        Raise(main.GetSearchBox(), "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Dim said As Packet = bob.WaitFor(PacketType.RoomMessage)
         Assert.Equal(AppState.GetConnection().CurrentRoomId, said.ReadInt())
         Assert.Equal(room, said.ReadString())
         Assert.Equal("hello bob", said.ReadString())
-        AppState.GetConnection().ShowPlayerInfo(bob.Id, "psst")
+        Dim node As Rectangle = main.nodeC.Nodes(CStr(bob.Id)).Bounds
+        Raise(main.GetNavigationTree(), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, node.X + 2, node.Y + 2, 0))
+        main.GetSearchBox().Text &= "psst"
+        Raise(main.GetSearchBox(), "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Dim whispered As Packet = bob.WaitFor(PacketType.WhisperReceived)
         Assert.Equal(AppState.GetConnection().CurrentRoomId, whispered.ReadInt())
         Assert.Equal("psst", whispered.ReadString())
@@ -168,7 +178,7 @@ Public Class LobbyTests
         Assert.True(Pump(Function() main.GetPageTabControl().TabPages.ContainsKey("second")))
         Assert.Equal("second", AppState.GetConnection().CurrentTab)
         Assert.Equal("1", main.GetItemList().Items("second").SubItems(1).Text)
-        AppState.GetConnection().RequestNewGame()
+        Raise(main.GetFourthButton3(), "OnClick", EventArgs.Empty)
         Assert.True(Pump(Function() Not main.GetPageTabControl().TabPages.ContainsKey("second")))
         Assert.Equal(StringTable.GetString(98199355), AppState.GetConnection().CurrentTab)
         Assert.Equal("0", main.GetItemList().Items("second").SubItems(1).Text)
