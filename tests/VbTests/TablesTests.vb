@@ -1,0 +1,197 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports PopMM
+Imports Xunit
+
+' PopMM's game tables (issue 8) through the main form's own controls against stubs/lobbyserver, logged in as the login
+' form's Connect button does (the socket's events pumped on this thread, as LobbyTests do); the other players are
+' LobbyTests' peers speaking PopMM's packets.
+Public Class TablesTests
+    Implements IDisposable
+
+    ' "ann" has the rank the user menu offers Kick to, "root" the rank token the kick's send checks.
+    Private ReadOnly server As New LobbyServer.Server(0, "wrongpass", New Dictionary(Of String, String) From {{"ann", "Admin"}, {"root", StringTable.GetString(98199031)}})
+
+    Public Sub New()
+        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(root, "PopMM.sln"))
+            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        For Each f As String In Directory.GetFiles(Path.Combine(root, "008_PopMM", "src", "skin"))
+            File.Copy(f, AppPaths.GetAppPath() & Path.GetFileName(f), True)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If AppState.GetConnection() IsNot Nothing Then AppState.GetConnection().Disconnect()
+        server.Stop()
+    End Sub
+
+    Private Shared Function Pump(ByVal condition As Func(Of Boolean)) As Boolean
+        Return LobbyTests.Pump(condition)
+    End Function
+
+    ' The login form's Connect with the stand-in's address; the main form once the default room is joined.
+    Private Function LogIn(ByVal user As String) As frmMain
+        If AppState.GetConnection() IsNot Nothing Then AppState.GetConnection().Disconnect() ' an earlier test's
+        Dim loginForm As frmLogin = AppGlobals.Forms.LoginForm
+        loginForm.Show()
+        Pump(Function() loginForm.GetStatusLabel().Text <> "Connected to servers.")
+        loginForm.GetConnectButton().Enabled = False
+        loginForm.enableControls(False)
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        AppState.Connect(New ServerConnection("127.0.0.1", server.Port, user, "pw", loginForm.GetProgressBar()))
+        Dim main As frmMain = AppGlobals.Forms.MainForm
+        Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(StringTable.GetString(98199355))))
+        Return main
+    End Function
+
+    Private Shared Function Part(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Return CType(PopMMToolsTests.Part(owner, name), T)
+    End Function
+
+    ' A mouse press on a tree node, as the user makes it.
+    Private Shared Sub Press(ByVal tree As TreeView, ByVal node As TreeNode, ByVal button As MouseButtons)
+        Dim at As New Point(node.Bounds.X + 2, node.Bounds.Y + node.Bounds.Height \ 2)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {New MouseEventArgs(button, 1, at.X, at.Y, 0)})
+    End Sub
+
+    ' Answers the modal dialogs (InputBox, MsgBox) that open meanwhile; the list gets each one's title.
+    Private Shared Function Answering(ByVal text As String, ByVal seen As List(Of String)) As Windows.Forms.Timer
+        Dim answer As New Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+        AddHandler answer.Tick, Sub()
+                                    For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray()
+                                        seen.Add(dialog.Text)
+                                        For Each box As TextBox In dialog.Controls.OfType(Of TextBox)()
+                                            box.Text = text
+                                        Next
+                                        dialog.DialogResult = DialogResult.OK
+                                    Next
+                                End Sub
+        Return answer
+    End Function
+
+    Private Shared Function Packet(ByVal type As PacketType, ParamArray values As Object()) As String
+        Dim m As New Packet(type, "")
+        For Each value As Object In values
+            m.AddArgument(value)
+        Next
+        Return m.ToWinsockString()
+    End Function
+
+    ' A password makes the table private for everyone; the host gets the launch button instead of New game.
+    <Fact>
+    Public Sub NewGameShowsTheTableToEveryoneAndTheHostsButtons()
+        Dim form As frmMain = LogIn("alice")
+        Dim bob As New LobbyTests.Peer(server.Port, "bob")
+        PopMMToolsTests.Click(Part(Of Control)(form, "cmdNewGame"))
+        Dim newGame As frmNewGame = AppGlobals.Forms.CreateGameForm
+        Assert.True(newGame.Visible)
+        Part(Of RadioButton)(newGame, "rPlayers2").Checked = True
+        Part(Of CheckBox)(newGame, "cPassworded").Checked = True
+        Part(Of TextBox)(newGame, "txtPassword").Text = "secret"
+        PopMMToolsTests.Click(Part(Of Control)(newGame, "cmdCreate"))
+        Dim created As Packet = bob.WaitFor(PacketType.GameCreated)
+        created.ReadInt()
+        Assert.Equal(2, created.ReadInt())
+        Assert.True(created.ReadBool())
+        Assert.True(Pump(Function() form.GetSecondaryTree().Nodes.Count = 1))
+        Assert.Equal("alice", form.GetSecondaryTree().Nodes(0).Text)
+        Assert.Equal(1, form.GetSecondaryTree().Nodes(0).Nodes.Count)
+        Assert.True(form.GetSecondButton3().Visible)
+        Assert.False(Part(Of Control)(form, "cmdNewGame").Visible)
+    End Sub
+
+    ' Bob's private table: clicking its empty seat asks for the password and seats alice for everyone; she leaves,
+    ' bob closes it.
+    <Fact>
+    Public Sub AnEmptySeatIsTakenWithThePasswordThenLeftAndTheTableClosed()
+        Dim form As frmMain = LogIn("alice")
+        Dim bob As New LobbyTests.Peer(server.Port, "bob")
+        bob.Send(Packet(PacketType.CreateGame, 2, "secret", 1))
+        Dim tableId As Integer = bob.WaitFor(PacketType.GameCreated).ReadInt()
+        Dim tree As TreeView = form.GetSecondaryTree()
+        Assert.True(Pump(Function() tree.Nodes.Count = 1))
+        Dim asked As New List(Of String)
+        Using Answering("secret", asked)
+            Press(tree, tree.Nodes(0).Nodes(0), MouseButtons.Left)
+        End Using
+        Assert.Equal({"Game password"}, asked)
+        Assert.Equal(tableId, bob.WaitFor(PacketType.SeatTaken).ReadInt())
+        Assert.True(Pump(Function() tree.Nodes(0).Nodes(0).Text = "alice"))
+        Assert.True(form.GetFirstButton().Visible)
+        Assert.False(form.GetSecondButton3().Visible)
+
+        PopMMToolsTests.Click(form.GetFirstButton())
+        bob.WaitFor(PacketType.GameClosed)
+        Assert.True(Pump(Function() tree.Nodes(0).Nodes(0).Text = StringTable.GetString(98199836)))
+        Assert.True(Part(Of Control)(form, "cmdNewGame").Visible)
+        bob.Send(Packet(PacketType.CloseGame, tableId))
+        Assert.True(Pump(Function() tree.Nodes.Count = 0))
+    End Sub
+
+    ' The host's options (CGameModifiers from the Options button, a script from frmGameScripts) reach the seated player
+    ' and are applied on the host: constants on, the script the host lacks shown as missing and reported to the table.
+    <Fact>
+    Public Sub TableOptionsReachTheSeatsAndAMissingScriptIsShown()
+        Dim form As frmMain = LogIn("alice")
+        Dim bob As New LobbyTests.Peer(server.Port, "bob")
+        PopMMToolsTests.Click(Part(Of Control)(form, "cmdNewGame"))
+        Part(Of CheckBox)(AppGlobals.Forms.CreateGameForm, "cPassworded").Checked = False
+        PopMMToolsTests.Click(Part(Of Control)(AppGlobals.Forms.CreateGameForm, "cmdCreate"))
+        bob.Send(Packet(PacketType.GameSetting, bob.WaitFor(PacketType.GameCreated).ReadInt(), 1, ""))
+        bob.WaitFor(PacketType.SeatTaken)
+        PopMMToolsTests.Click(Part(Of Control)(form, "mmGmOpts"))
+        Dim options As CGameModifiers = AppGlobals.Forms.GameOptionsForm
+        Assert.True(options.Visible)
+        Part(Of CheckBox)(options, "GoCConst").Checked = True
+        Dim cards As Packet = bob.WaitFor(PacketType.GameOption)
+        Assert.Equal(CInt(ServerConnection.TableOption.Cards), cards.ReadInt())
+        Assert.NotEqual(0, cards.ReadInt())
+        Assert.True(Pump(Function() form.GetRemainingLabel().Text = StringTable.GetString(98198454)))
+
+        Dim scripts As frmGameScripts = AppGlobals.Forms.ScriptsForm
+        scripts.ScriptListBox().SelectedIndex = scripts.ScriptListBox().Items.Add("NoSuchScript")
+        PopMMToolsTests.Click(Part(Of Control)(scripts, "ApproveButton"))
+        Dim script As Packet = bob.WaitFor(PacketType.GameOption)
+        Assert.Equal(CInt(ServerConnection.TableOption.Script), script.ReadInt())
+        script.ReadInt() : script.ReadInt()
+        Assert.Equal("NoSuchScript", script.ReadString())
+        Assert.Equal(CInt(ServerConnection.SeatStatus.Missing), bob.WaitFor(PacketType.SeatStatus).ReadInt())
+        Assert.True(AppGlobals.Forms.ScriptDownloadForm.Visible)
+        Assert.Equal("NoSuchScript", AppGlobals.Forms.ScriptDownloadForm.CRCofRequestedScript)
+        AppGlobals.Forms.ScriptDownloadForm.Visible = False
+        scripts.ScriptListBox().Items.Remove("NoSuchScript")
+    End Sub
+
+    ' The user menu offers Kick to an "Admin", whose send is refused (the send checks the rank tokens); the user with
+    ' the token's rank, for whom the menu hides it, kicks through frmKickUsr as the menu opens it.
+    <Fact>
+    Public Sub KickIsRefusedWithoutTheRankTokenAndDropsTheUserWithIt()
+        Dim bob As New LobbyTests.Peer(server.Port, "bob")
+        Dim form As frmMain = LogIn("ann")
+        Assert.True(Pump(Function() form.nodeC.Nodes.ContainsKey(CStr(bob.Id))))
+        Press(form.GetNavigationTree(), form.nodeC.Nodes(CStr(bob.Id)), MouseButtons.Right)
+        Assert.True(form.GetThirdMenuItem().Enabled)
+        form.GetThirdMenuItem().PerformClick()
+        Dim kick As frmKickUsr = Application.OpenForms.OfType(Of frmKickUsr)().Last()
+        Assert.True(kick.Visible)
+        Assert.Equal(bob.Id, kick.nUserID)
+        Part(Of TextBox)(kick, "TimeTextBox").Text = "60"
+        Dim refused As New List(Of String)
+        Using Answering("", refused)
+            PopMMToolsTests.Click(Part(Of Control)(kick, "KickButton"))
+        End Using
+        Assert.Single(refused)
+
+        form = LogIn("root")
+        Press(form.GetNavigationTree(), form.nodeC.Nodes(CStr(bob.Id)), MouseButtons.Right)
+        Assert.False(form.GetThirdMenuItem().Enabled)
+        kick.nUserID = bob.Id
+        kick.nUserName = "bob"
+        kick.Show()
+        PopMMToolsTests.Click(Part(Of Control)(kick, "KickButton"))
+        Assert.Equal("Kicked by root: ", bob.WaitFor(PacketType.Notice).ReadString())
+    End Sub
+End Class
