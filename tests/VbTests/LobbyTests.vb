@@ -30,7 +30,7 @@ Public Class LobbyTests
     End Sub
 
     Friend Shared Function Pump(ByVal condition As Func(Of Boolean)) As Boolean
-        Dim deadline As Date = Date.Now.AddSeconds(10)
+        Dim deadline As Date = Date.Now.AddSeconds(15)
         Do Until condition() OrElse Date.Now > deadline
             Application.DoEvents()
             Thread.Sleep(20)
@@ -41,7 +41,7 @@ Public Class LobbyTests
     ' The program's start (the login form, shown; its server list fails to load: its address is hidden), then what
     ' the Connect button does with the stand-in's address. The forms are this thread's, and the socket raises its
     ' events through this thread's WinForms context, run by Pump.
-    Private Sub Connect(ByVal user As String, ByVal password As String)
+    Friend Shared Sub Connect(ByVal port As Integer, ByVal user As String, ByVal password As String)
         If AppState.GetConnection() IsNot Nothing Then AppState.GetConnection().Disconnect() ' an earlier test's
         Dim login As frmLogin = AppGlobals.Forms.LoginForm
         login.Show()
@@ -49,7 +49,7 @@ Public Class LobbyTests
         login.GetConnectButton().Enabled = False
         login.enableControls(False)
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        AppState.Connect(New ServerConnection("127.0.0.1", server.Port, user, password, login.GetProgressBar()))
+        AppState.Connect(New ServerConnection("127.0.0.1", port, user, password, login.GetProgressBar()))
     End Sub
 
     ' A user's click or key on a control: the control's own event, which the form handles.
@@ -72,7 +72,7 @@ Public Class LobbyTests
             AddHandler router.MessageReady, Sub(ByRef m As Packet) Received.Add(m)
             Send("handshake")
             Dim challenge As Integer = WaitFor(PacketType.Challenge).ReadInt()
-            Send(Reply(PacketType.ChallengeReply, challenge))
+            Send(Frame(PacketType.ChallengeReply, challenge))
             WaitFor(PacketType.CredentialsRequest)
             Dim login As New Packet(PacketType.Login, "")
             login.AddArgument(name) : login.AddArgument(AppPaths.HashPassword("pw")) : login.AddArgument("")
@@ -88,9 +88,11 @@ Public Class LobbyTests
 
         Public Property Id As Integer
 
-        Public Shared Function Reply(ByVal type As PacketType, ByVal value As Integer) As String
+        Public Shared Function Frame(ByVal type As PacketType, ByVal ParamArray values() As Object) As String
             Dim m As New Packet(type, "")
-            m.AddArgument(value)
+            For Each value As Object In values
+                If TypeOf value Is String Then m.AddArgument(CStr(value)) Else m.AddArgument(CInt(value))
+            Next
             Return m.ToWinsockString()
         End Function
 
@@ -119,7 +121,7 @@ Public Class LobbyTests
 
     <Fact>
     Public Sub LogInShowsTheMainFormInTheDefaultRoom()
-        Connect("alice", "pw")
+        Connect(server.Port, "alice", "pw")
         Dim main As frmMain = AppGlobals.Forms.MainForm
         Dim room As String = StringTable.GetString(98199355)
         Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(room)))
@@ -130,7 +132,7 @@ Public Class LobbyTests
 
     <Fact>
     Public Sub RefusedLoginShowsItsResultOnTheLoginForm()
-        Connect("bob", "wrongpass")
+        Connect(server.Port, "bob", "wrongpass")
         Pump(Function() AppGlobals.Forms.LoginForm.GetStatusLabel().Text = StringTable.GetString(98199252))
         Assert.Equal(StringTable.GetString(98199252), AppGlobals.Forms.LoginForm.GetStatusLabel().Text)
         Assert.True(AppGlobals.Forms.LoginForm.GetConnectButton().Enabled)
@@ -139,7 +141,7 @@ Public Class LobbyTests
 
     <Fact>
     Public Sub RoomChatAndWhispersReachTheOtherUser()
-        Connect("alice", "pw")
+        Connect(server.Port, "alice", "pw")
         Dim room As String = StringTable.GetString(98199355)
         Assert.True(Pump(Function() AppGlobals.Forms.MainForm.Visible AndAlso AppGlobals.Forms.MainForm.GetPageTabControl().TabPages.ContainsKey(room)))
         Dim bob As New Peer(server.Port, "bob")
@@ -171,7 +173,7 @@ Public Class LobbyTests
 
     <Fact>
     Public Sub ARoomIsCreatedByJoiningItAndLeftFromItsTab()
-        Connect("alice", "pw")
+        Connect(server.Port, "alice", "pw")
         Dim main As frmMain = AppGlobals.Forms.MainForm
         Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(StringTable.GetString(98199355))))
         AppState.GetConnection().SendChat("second")
@@ -186,7 +188,7 @@ Public Class LobbyTests
 
     <Fact>
     Public Sub ADroppedConnectionReturnsToTheLoginForm()
-        Connect("alice", "pw")
+        Connect(server.Port, "alice", "pw")
         Assert.True(Pump(Function() AppGlobals.Forms.MainForm.Visible))
         server.Stop()
         Pump(Function() Not AppGlobals.Forms.MainForm.Visible AndAlso AppGlobals.Forms.LoginForm.Visible)

@@ -60,15 +60,6 @@ Public Class MappackTests
         Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
     End Sub
 
-    Private Shared Function Pump(ByVal condition As Func(Of Boolean)) As Boolean
-        Dim deadline As Date = Date.Now.AddSeconds(15)
-        Do Until condition() OrElse Date.Now > deadline
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Return condition()
-    End Function
-
     ' The server's pack list and packs through stubs/webserver, as http_proxy points them there.
     <Fact>
     Public Sub DownloadListsTheServersPacksNotInstalledAndDownloadsTheTickedOnesIntoTheInstalledList()
@@ -87,12 +78,12 @@ Public Class MappackTests
             AppGlobals.Forms().MainForm().Show()
             AppGlobals.Forms().MainForm().GetMainTabControl().SelectedTab = CType(AppGlobals.Forms().MainForm().GetBrowseButton().Parent, TabPage)
             CType(AppGlobals.Forms().MainForm().GetBrowseButton(), Button).PerformClick()
-            Assert.True(Pump(Function() list.Items.Count = 1))
+            Assert.True(LobbyTests.Pump(Function() list.Items.Count = 1))
             Assert.Equal("Sample Island", list.Items(0))
 
             list.SetItemChecked(0, True)
             download.PerformClick()
-            Assert.True(Pump(Function() download.Enabled))
+            Assert.True(LobbyTests.Pump(Function() download.Enabled))
             Assert.Equal(StringTable.GetString(98196466), CType(packs.Controls.Find("StatusStrip1", True)(0), StatusStrip).Items("MPStatus").Text)
             Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
             Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
@@ -105,6 +96,42 @@ Public Class MappackTests
             WebRequest.DefaultWebProxy = proxy
             SynchronizationContext.SetSynchronizationContext(previous)
             server.Stop()
+        End Try
+    End Sub
+
+    ' A table's host (a plain lobby peer) turns its map pack on; this client, seated, lacks it: the pop-up asks, Yes
+    ' downloads it, and the seat reports Downloading and then Ready.
+    <Fact>
+    Public Sub ATablesMissingPackIsDownloadedFromThePopUpAndTheSeatReportsReady()
+        File.Delete(AppState.Patcher.GetBasePath() & "/sample.pak")
+        AppState.Patcher = New PatchManager
+        Dim lobby As New LobbyServer.Server(0, "wrongpass", New Dictionary(Of String, String))
+        Dim web As New WebServer.Server(www, 0)
+        Dim proxy As IWebProxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", web.Port)
+        Try
+            LobbyTests.Connect(lobby.Port, "guest", "pw")
+            Assert.True(LobbyTests.Pump(Function() AppGlobals.Forms.MainForm.Visible))
+            Dim host As New LobbyTests.Peer(lobby.Port, "host")
+            host.Send(LobbyTests.Peer.Frame(PacketType.CreateGame, 4, "", 0))
+            Dim table As Integer = host.WaitFor(PacketType.GameCreated).ReadInt()
+            host.Send(LobbyTests.Peer.Frame(PacketType.GameOption, table, CInt(ServerConnection.TableOption.Mappack), -1, 0, SampleKey))
+            AppState.GetConnection().SendTableSetting(table, 1, "")
+
+            Dim ask As frmMapDlRequest = AppGlobals.Forms().MappackDownloadForm()
+            Assert.Equal(CInt(ServerConnection.SeatStatus.Missing), host.WaitFor(PacketType.PlayerStatus).ReadInt())
+            Assert.True(ask.Visible)
+            CType(ask.Controls.Find("MapDLApprove", True)(0), Button).PerformClick()
+            Assert.Equal(CInt(ServerConnection.SeatStatus.Downloading), host.WaitFor(PacketType.PlayerStatus).ReadInt())
+            Assert.Equal(CInt(ServerConnection.SeatStatus.Ready), host.WaitFor(PacketType.PlayerStatus).ReadInt())
+            Assert.True(AppState.Patcher.HasEntry(SampleKey))
+            Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
+            Assert.False(ask.Visible)
+        Finally
+            AppState.GetConnection().Disconnect()
+            WebRequest.DefaultWebProxy = proxy
+            web.Stop()
+            lobby.Stop()
         End Try
     End Sub
 

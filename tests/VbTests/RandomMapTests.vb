@@ -45,15 +45,6 @@ Public Class RandomMapTests
         Return Path.Combine(root, "stubs", "webserver", "www", "updates.example", "scripts", "Island.txt")
     End Function
 
-    Private Shared Function Pump(ByVal condition As Func(Of Boolean)) As Boolean
-        Dim deadline As Date = Date.Now.AddSeconds(10)
-        Do Until condition() OrElse Date.Now > deadline
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Return condition()
-    End Function
-
     ' A control of a form by its field's name (the forms keep them Friend).
     Private Shared Function Field(Of T)(ByVal form As Object, ByVal name As String) As T
         Return CType(form.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(form, Nothing), T)
@@ -73,19 +64,12 @@ Public Class RandomMapTests
     ' The program's start (the login form), then what its Connect button does with the stand-in's address: Alice logs
     ' in; she opens a table for two as frmNewGame's Create does.
     Private Sub HostTable()
-        If AppState.GetConnection() IsNot Nothing Then AppState.GetConnection().Disconnect() ' an earlier test's
-        Dim login As frmLogin = AppGlobals.Forms.LoginForm
-        login.Show()
-        Pump(Function() login.GetStatusLabel().Text <> "Connected to servers.")
-        login.GetConnectButton().Enabled = False
-        login.enableControls(False)
-        UseThisThread()
-        AppState.Connect(New ServerConnection("127.0.0.1", server.Port, "alice", "pw", login.GetProgressBar()))
-        Assert.True(Pump(Function() main.Visible))
+        LobbyTests.Connect(server.Port, "alice", "pw")
+        Assert.True(LobbyTests.Pump(Function() main.Visible))
         AppGlobals.Forms.CreateGameForm.Show()
         Field(Of RadioButton)(AppGlobals.Forms.CreateGameForm, "rPlayers2").Checked = True
         Click(Field(Of Button)(AppGlobals.Forms.CreateGameForm, "cmdCreate"))
-        Assert.True(Pump(Function() AppState.GetConnection().State <> -1))
+        Assert.True(LobbyTests.Pump(Function() AppState.GetConnection().State <> -1))
     End Sub
 
     ' The players button counts round 2, 3, 4.
@@ -104,7 +88,7 @@ Public Class RandomMapTests
         Field(Of TextBox)(main, "txSeed").Text = seed
         Field(Of RadioButton)(main, If(scriptEngine, "GTedEngine", "gMadManEngine")).Checked = True
         Click(main.GetSaveButton())
-        Assert.True(Pump(Function() File.Exists(AppPaths.appPath & bb.vm) AndAlso MapSetup.IsMapReady))
+        Assert.True(LobbyTests.Pump(Function() File.Exists(AppPaths.appPath & bb.vm) AndAlso MapSetup.IsMapReady))
         Return New Byte()() {File.ReadAllBytes(AppPaths.appPath & bb.vl), File.ReadAllBytes(AppPaths.appPath & bb.vm)}
     End Function
 
@@ -156,7 +140,7 @@ Public Class RandomMapTests
     Public Sub TheHostsMapCommandReachesEverySeatAndASeatWithoutTheScriptIsAskedToDownloadIt()
         HostTable()
         Dim bob As New LobbyTests.Peer(server.Port, "bob")
-        bob.Send(Frame(PacketType.GameSetting, AppState.GetConnection().State, 1, ""))
+        bob.Send(LobbyTests.Peer.Frame(PacketType.GameSetting, AppState.GetConnection().State, 1, ""))
         bob.WaitFor(PacketType.SeatTaken)
         Generate("4321", True)
         Dim move As Packet = bob.WaitFor(PacketType.MoveAction)
@@ -167,7 +151,7 @@ Public Class RandomMapTests
         Assert.Equal("Island.txt", move.ReadString())
         Assert.Equal(CInt(ServerConnection.SeatStatus.Ready), bob.WaitFor(PacketType.SeatStatus).ReadInt())
 
-        bob.Send(Frame(PacketType.MoveAction, AppState.GetConnection().State, 5, CInt(MapSetup.MapAction.Script), 2, 0, "Missing.txt"))
+        bob.Send(LobbyTests.Peer.Frame(PacketType.MoveAction, AppState.GetConnection().State, 5, CInt(MapSetup.MapAction.Script), 2, 0, "Missing.txt"))
         Dim status As Packet = bob.WaitFor(PacketType.SeatStatus)
         Assert.Equal(CInt(ServerConnection.SeatStatus.Missing), status.ReadInt())
         Assert.True(AppGlobals.Forms.ScriptDownloadForm.Visible)
@@ -188,7 +172,7 @@ Public Class RandomMapTests
             Click(Field(Of Button)(main, "MmButton3"))
             Dim form As frmRMGScripts = Application.OpenForms.OfType(Of frmRMGScripts)().Single()
             Dim list As CheckedListBox = Field(Of CheckedListBox)(form, "ScriptList")
-            Assert.True(Pump(Function() list.Items.Count > 0))
+            Assert.True(LobbyTests.Pump(Function() list.Items.Count > 0))
             Assert.Equal("Island.txt", list.Items(0))
             list.SetItemChecked(0, True)
             Click(Field(Of Button)(form, "DownloadButton"))
@@ -202,11 +186,4 @@ Public Class RandomMapTests
         End Try
     End Sub
 
-    Private Shared Function Frame(ByVal type As PacketType, ByVal ParamArray values() As Object) As String
-        Dim m As New Packet(type, "")
-        For Each value As Object In values
-            If TypeOf value Is String Then m.AddArgument(CStr(value)) Else m.AddArgument(CInt(value))
-        Next
-        Return m.ToWinsockString()
-    End Function
 End Class
