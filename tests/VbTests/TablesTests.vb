@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Threading
 Imports PopMM
 Imports Xunit
 
@@ -12,9 +11,9 @@ Public Class TablesTests
 
     ' "ann" has the rank the user menu offers Kick to, "root" the rank token the kick's send checks.
     Private ReadOnly server As New LobbyServer.Server(0, "wrongpass", New Dictionary(Of String, String) From {{"ann", "Admin"}, {"root", StringTable.GetString(98199031)}})
+    Private ReadOnly root As String = AppDomain.CurrentDomain.BaseDirectory
 
     Public Sub New()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(root, "PopMM.sln"))
             root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
         Loop
@@ -34,14 +33,7 @@ Public Class TablesTests
 
     ' The login form's Connect with the stand-in's address; the main form once the default room is joined.
     Private Function LogIn(ByVal user As String) As frmMain
-        If AppState.GetConnection() IsNot Nothing Then AppState.GetConnection().Disconnect() ' an earlier test's
-        Dim loginForm As frmLogin = AppGlobals.Forms.LoginForm
-        loginForm.Show()
-        Pump(Function() loginForm.GetStatusLabel().Text <> "Connected to servers.")
-        loginForm.GetConnectButton().Enabled = False
-        loginForm.enableControls(False)
-        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        AppState.Connect(New ServerConnection("127.0.0.1", server.Port, user, "pw", loginForm.GetProgressBar()))
+        LobbyTests.Connect(server.Port, user, "pw")
         Dim main As frmMain = AppGlobals.Forms.MainForm
         Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(StringTable.GetString(98199355))))
         Return main
@@ -70,14 +62,6 @@ Public Class TablesTests
                                     Next
                                 End Sub
         Return answer
-    End Function
-
-    Private Shared Function Packet(ByVal type As PacketType, ParamArray values As Object()) As String
-        Dim m As New Packet(type, "")
-        For Each value As Object In values
-            m.AddArgument(value)
-        Next
-        Return m.ToWinsockString()
     End Function
 
     ' A password makes the table private for everyone; the host gets the launch button instead of New game.
@@ -109,7 +93,7 @@ Public Class TablesTests
     Public Sub AnEmptySeatIsTakenWithThePasswordThenLeftAndTheTableClosed()
         Dim form As frmMain = LogIn("alice")
         Dim bob As New LobbyTests.Peer(server.Port, "bob")
-        bob.Send(Packet(PacketType.CreateGame, 2, "secret", 1))
+        bob.Send(LobbyTests.Peer.Frame(PacketType.CreateGame, 2, "secret", 1))
         Dim tableId As Integer = bob.WaitFor(PacketType.GameCreated).ReadInt()
         Dim tree As TreeView = form.GetSecondaryTree()
         Assert.True(Pump(Function() tree.Nodes.Count = 1))
@@ -127,7 +111,7 @@ Public Class TablesTests
         bob.WaitFor(PacketType.GameClosed)
         Assert.True(Pump(Function() tree.Nodes(0).Nodes(0).Text = StringTable.GetString(98199836)))
         Assert.True(Part(Of Control)(form, "cmdNewGame").Visible)
-        bob.Send(Packet(PacketType.CloseGame, tableId))
+        bob.Send(LobbyTests.Peer.Frame(PacketType.CloseGame, tableId))
         Assert.True(Pump(Function() tree.Nodes.Count = 0))
     End Sub
 
@@ -140,7 +124,7 @@ Public Class TablesTests
         PopMMToolsTests.Click(Part(Of Control)(form, "cmdNewGame"))
         Part(Of CheckBox)(AppGlobals.Forms.CreateGameForm, "cPassworded").Checked = False
         PopMMToolsTests.Click(Part(Of Control)(AppGlobals.Forms.CreateGameForm, "cmdCreate"))
-        bob.Send(Packet(PacketType.GameSetting, bob.WaitFor(PacketType.GameCreated).ReadInt(), 1, ""))
+        bob.Send(LobbyTests.Peer.Frame(PacketType.GameSetting, bob.WaitFor(PacketType.GameCreated).ReadInt(), 1, ""))
         bob.WaitFor(PacketType.SeatTaken)
         PopMMToolsTests.Click(Part(Of Control)(form, "mmGmOpts"))
         Dim options As CGameModifiers = AppGlobals.Forms.GameOptionsForm
@@ -163,6 +147,7 @@ Public Class TablesTests
         Assert.Equal("NoSuchScript", AppGlobals.Forms.ScriptDownloadForm.CRCofRequestedScript)
         AppGlobals.Forms.ScriptDownloadForm.Visible = False
         scripts.ScriptListBox().Items.Remove("NoSuchScript")
+        Part(Of CheckBox)(options, "GoCConst").Checked = False ' the options form keeps its boxes for the next table
     End Sub
 
     ' The user menu offers Kick to an "Admin", whose send is refused (the send checks the rank tokens); the user with
@@ -193,5 +178,49 @@ Public Class TablesTests
         kick.Show()
         PopMMToolsTests.Click(Part(Of Control)(kick, "KickButton"))
         Assert.Equal("Kicked by root: ", bob.WaitFor(PacketType.Notice).ReadString())
+    End Sub
+
+    ' The host's launch button starts the table's game on every seat: the changed constant is stored for the game, the
+    ' game (the stand-in in build/bin/game, the folder Fix registry records) is launched with its command line and
+    ' watched (its started byte read through kernel32); once it is closed the constant is restored, the seat's result
+    ' kept and the seat reported to the table.
+    <Fact>
+    Public Sub LaunchStartsAndWatchesTheGameAndItsExitRestoresTheConstants()
+        Dim game As String = Path.Combine(root, "build", "bin", "game")
+        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", game & Path.PathSeparator & searchPath) ' Mono finds the relative game path there, not in the working folder
+        AppState.installDir = game & Path.DirectorySeparatorChar
+        Try
+            Dim form As frmMain = LogIn("alice")
+            Dim bob As New LobbyTests.Peer(server.Port, "bob")
+            PopMMToolsTests.Click(Part(Of Control)(form, "cmdNewGame"))
+            Part(Of CheckBox)(AppGlobals.Forms.CreateGameForm, "cPassworded").Checked = False
+            PopMMToolsTests.Click(Part(Of Control)(AppGlobals.Forms.CreateGameForm, "cmdCreate"))
+            bob.Send(LobbyTests.Peer.Frame(PacketType.GameSetting, bob.WaitFor(PacketType.GameCreated).ReadInt(), 1, ""))
+            bob.WaitFor(PacketType.SeatTaken)
+            Part(Of CheckBox)(AppGlobals.Forms.GameOptionsForm, "GoCConst").Checked = True
+            bob.WaitFor(PacketType.GameOption)
+            Dim table As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
+            Assert.True(Pump(Function() table.GetEnabled()))
+            AppState.Cards.SetValue(5, AppState.Cards.Defaults(5) + 7) ' the host's edit of a constant
+
+            PopMMToolsTests.Click(form.GetSecondButton3())
+            bob.WaitFor(PacketType.GameStarted)
+            Assert.True(Pump(Function() AppState.GameMonitor.IsLaunched()))
+            Assert.Equal(CStr(AppState.Cards.Defaults(5) + 7), AppState.Config.GetOrSetValue("Constant5", ""))
+            Dim running As Process = AppState.GameMonitor.FindGameProcess()
+            Assert.NotNull(running)
+            Assert.True(Pump(Function() form.GetInfoText().Text.Contains(bb.vq)))
+
+            running.Kill()
+            Assert.True(Pump(Function() Not AppState.GameMonitor.IsMonitoring()))
+            Assert.Equal(CStr(AppState.Cards.Defaults(5)), AppState.Config.GetOrSetValue("Constant5", ""))
+            Assert.Equal(Slot.SlotStatus.Failed, table.GetSlot(0).GetStatus())
+            Assert.Equal(AppState.GetConnection().CurrentRoomId, bob.WaitFor(PacketType.UserAway).ReadInt())
+            Part(Of CheckBox)(AppGlobals.Forms.GameOptionsForm, "GoCConst").Checked = False
+        Finally
+            Environment.SetEnvironmentVariable("PATH", searchPath)
+            If AppState.GameMonitor.FindGameProcess() IsNot Nothing Then AppState.GameMonitor.FindGameProcess().Kill() ' after a failure
+        End Try
     End Sub
 End Class
