@@ -35,6 +35,10 @@ Public Module AppState
         Config = New SettingsFile(AppPaths.GetAppPath() & "\PopMM.ini")
         ThemeName = Config.GetOrSetValue("PopMMSkin", "Default")
         GameMonitor = New GameProcessMonitor()
+        ' The game's folder as "Fix registry" or the game download last recorded it (they set it again).
+        Dim locator As New GameLocator
+        installIsBasic = Not locator.getValue()
+        If locator.getValue() Then installDir = locator.fullPath()
     End Sub
 
     Public Sub Connect(ByVal connection As ServerConnection)
