@@ -509,14 +509,14 @@ Partial Public Class frmMain
 
                 myUser = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().CurrentRoomId)
 
-                ' Only Admin and Moderator ranks see the admin items. The ElseIf is the exact
-                ' complement, so one branch always runs.
-                If Not (myUser.id() = "Admin") And Not (myUser.id() = "Moderator") Then
+                ' Only Admin and Moderator ranks (the ranks the kick's send checks) see the admin items. The
+                ' ElseIf is the exact complement, so one branch always runs.
+                If Not (myUser.id() = StringTable.GetString(98199031)) And Not (myUser.id() = StringTable.GetString(98198979)) Then
                     SetStatusToolStripMenuItem.Visible = False
                     SetStatusToolStripMenuItem.Enabled = False
                     GetThirdMenuItem.Visible = False
                     GetThirdMenuItem.Enabled = False
-                ElseIf myUser.id() = "Admin" Or myUser.id() = "Moderator" Then
+                ElseIf myUser.id() = StringTable.GetString(98199031) Or myUser.id() = StringTable.GetString(98198979) Then
                     SetStatusToolStripMenuItem.Visible = True
                     SetStatusToolStripMenuItem.Enabled = True
                     GetThirdMenuItem.Visible = True

@@ -9,8 +9,8 @@ Imports Xunit
 Public Class TablesTests
     Implements IDisposable
 
-    ' "ann" has the rank the user menu offers Kick to, "root" the rank token the kick's send checks.
-    Private ReadOnly server As New LobbyServer.Server(0, "wrongpass", New Dictionary(Of String, String) From {{"ann", "Admin"}, {"root", StringTable.GetString(98199031)}})
+    ' "root" has the admin's rank (a hidden string: its token under the stand-in).
+    Private ReadOnly server As New LobbyServer.Server(0, "wrongpass", New Dictionary(Of String, String) From {{"root", StringTable.GetString(98199031)}})
     Private ReadOnly root As String = AppDomain.CurrentDomain.BaseDirectory
 
     Public Sub New()
@@ -150,32 +150,23 @@ Public Class TablesTests
         Part(Of CheckBox)(options, "GoCConst").Checked = False ' the options form keeps its boxes for the next table
     End Sub
 
-    ' The user menu offers Kick to an "Admin", whose send is refused (the send checks the rank tokens); the user with
-    ' the token's rank, for whom the menu hides it, kicks through frmKickUsr as the menu opens it.
+    ' The user menu offers Kick to the admin and moderator ranks only (tokens under the stand-in): "ann" has none;
+    ' "root" has the admin's, and the kick sent from frmKickUsr drops the user.
     <Fact>
-    Public Sub KickIsRefusedWithoutTheRankTokenAndDropsTheUserWithIt()
+    Public Sub KickIsOfferedToAnAdminOnlyAndDropsTheUser()
         Dim bob As New LobbyTests.Peer(server.Port, "bob")
         Dim form As frmMain = LogIn("ann")
         Assert.True(Pump(Function() form.nodeC.Nodes.ContainsKey(CStr(bob.Id))))
         Press(form.GetNavigationTree(), form.nodeC.Nodes(CStr(bob.Id)), MouseButtons.Right)
-        Assert.True(form.GetThirdMenuItem().Enabled)
-        form.GetThirdMenuItem().PerformClick()
-        Dim kick As frmKickUsr = Application.OpenForms.OfType(Of frmKickUsr)().Last()
-        Assert.True(kick.Visible)
-        Assert.Equal(bob.Id, kick.nUserID)
-        Part(Of TextBox)(kick, "TimeTextBox").Text = "60"
-        Dim refused As New List(Of String)
-        Using Answering("", refused)
-            PopMMToolsTests.Click(Part(Of Control)(kick, "KickButton"))
-        End Using
-        Assert.Single(refused)
+        Assert.False(form.GetThirdMenuItem().Enabled)
 
         form = LogIn("root")
         Press(form.GetNavigationTree(), form.nodeC.Nodes(CStr(bob.Id)), MouseButtons.Right)
-        Assert.False(form.GetThirdMenuItem().Enabled)
-        kick.nUserID = bob.Id
-        kick.nUserName = "bob"
-        kick.Show()
+        Assert.True(form.GetThirdMenuItem().Enabled)
+        form.GetThirdMenuItem().PerformClick()
+        Dim kick As frmKickUsr = Application.OpenForms.OfType(Of frmKickUsr)().Last()
+        Assert.Equal(bob.Id, kick.nUserID)
+        Part(Of TextBox)(kick, "TimeTextBox").Text = "60"
         PopMMToolsTests.Click(Part(Of Control)(kick, "KickButton"))
         Assert.Equal("Kicked by root: ", bob.WaitFor(PacketType.Notice).ReadString())
     End Sub
