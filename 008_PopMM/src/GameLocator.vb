@@ -13,8 +13,9 @@ Public Class GameLocator
         Return Not String.IsNullOrEmpty(_path) AndAlso IO.Directory.Exists(_path)
     End Function
 
-    ''' <summary>The game's folder as recorded, with its trailing separator</summary>
+    ''' <summary>The game's folder as recorded, ending in this system's separator (under Mono no process starts in a
+    ''' folder whose name ends in the recorded "\")</summary>
     Public Function fullPath() As String
-        Return _path
+        Return _path.TrimEnd("\"c) & IO.Path.DirectorySeparatorChar
     End Function
 End Class

@@ -70,7 +70,7 @@ Public Class PopMMToolsTests
             Assert.False(form.Visible)
         End Using
         Assert.Equal(game & "\", Registry.GetValue(RegistryStore.KeyName(dn.LogLevel.Registry, "w1"), "Path", Nothing))
-        Assert.Equal(game & "\", AppState.installDir)
+        Assert.Equal(game & Path.DirectorySeparatorChar, AppState.installDir)
         Assert.False(AppState.installIsBasic)
     End Sub
 
