@@ -72,6 +72,7 @@ Public Class PopMMToolsTests
         Assert.Equal(game & "\", Registry.GetValue(RegistryStore.KeyName(dn.LogLevel.Registry, "w1"), "Path", Nothing))
         Assert.Equal(game & Path.DirectorySeparatorChar, AppState.installDir)
         Assert.False(AppState.installIsBasic)
+        Directory.Delete(game) ' the recorded folder is gone, so the program's next start finds no game there
     End Sub
 
     <Fact>
