@@ -188,7 +188,7 @@ Partial Public Class frmMain
     Private Sub HandleRoomTabKeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtChatIn.KeyDown
         If e.KeyCode <> Keys.Enter OrElse GetSearchBox.Text = String.Empty Then Exit Sub
         e.SuppressKeyPress = True
-        If GetSearchBox.Text.StartsWith("/w ") Then
+        If GetSearchBox.Text.StartsWith("/w ") AndAlso _editingId > 0 Then
             AppState.GetConnection().ShowPlayerInfo(_editingId, GetSearchBox.Text.Substring(3))
         Else
             AppState.GetConnection().RequestOpenChannel(GetSearchBox.Text)
