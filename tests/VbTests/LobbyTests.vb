@@ -13,14 +13,8 @@ Public Class LobbyTests
 
     ' What the program's start finds beside it: the default skin (beside its folder) and its folders.
     Public Sub New()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(root, "PopMM.sln"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        For Each f As String In Directory.GetFiles(Path.Combine(root, "008_PopMM", "src", "skin"))
-            File.Copy(f, AppPaths.GetAppPath() & Path.GetFileName(f), True)
-        Next
-        For Each d As String In Directory.GetDirectories(Path.Combine(root, "build", "bin"))
+        CopySkins()
+        For Each d As String In Directory.GetDirectories(Path.Combine(Checkout.Root(), "build", "bin"))
             Directory.CreateDirectory(Path.Combine(AppPaths.GetAppPath(), Path.GetFileName(d)))
         Next
     End Sub

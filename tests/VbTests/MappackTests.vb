@@ -14,11 +14,7 @@ Public Class MappackTests
     Private ReadOnly game As String = Path.Combine(Path.GetTempPath(), "maps-game-" & Guid.NewGuid().ToString("N")) & "\"
 
     Public Sub New()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(root, "PopMM.sln"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        www = Path.Combine(root, "stubs", "webserver", "www")
+        www = Path.Combine(Checkout.Root(), "stubs", "webserver", "www")
         Call New Logger().ExtractArchive(Path.Combine(www, "hidden", "98196386sample.zip"), AppPaths.appPath)
         AppState.Patcher = New PatchManager
         AppState.Patcher.SyncFiles(New MMControls.MMProgressBar())

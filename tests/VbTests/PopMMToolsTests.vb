@@ -13,11 +13,7 @@ Public Class PopMMToolsTests
     Private ReadOnly server As WebServer.Server
 
     Public Sub New()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(root, "PopMM.sln"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        server = New WebServer.Server(Path.Combine(root, "stubs", "webserver", "www"), 0)
+        server = New WebServer.Server(Path.Combine(Checkout.Root(), "stubs", "webserver", "www"), 0)
         WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", server.Port)
     End Sub
 

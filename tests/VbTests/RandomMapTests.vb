@@ -15,15 +15,10 @@ Public Class RandomMapTests
 
     Private ReadOnly server As New LobbyServer.Server(0, "wrongpass", New Dictionary(Of String, String))
     Private ReadOnly previous As SynchronizationContext = SynchronizationContext.Current
-    Private ReadOnly root As String = AppDomain.CurrentDomain.BaseDirectory
+    Private ReadOnly root As String = Checkout.Root()
 
     Public Sub New()
-        Do Until File.Exists(Path.Combine(root, "PopMM.sln"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        For Each f As String In Directory.GetFiles(Path.Combine(root, "008_PopMM", "src", "skin"))
-            File.Copy(f, AppPaths.GetAppPath() & Path.GetFileName(f), True)
-        Next
+        CopySkins()
         ' The sample script installed, as the script download leaves it.
         If AppState.Loader Is Nothing Then AppState.Loader = New BulkLoader
         AppState.Loader.LoadFiles(New MMControls.MMProgressBar())

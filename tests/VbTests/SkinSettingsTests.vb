@@ -9,7 +9,6 @@ Public Class SkinSettingsTests
     Implements IDisposable
 
     Private ReadOnly main As frmMain = AppGlobals.Forms.MainForm
-    Private ReadOnly skinFiles As String() = Directory.GetFiles(Path.Combine(Root(), "008_PopMM", "src", "skin"))
     Private ReadOnly iniPath As String = Path.Combine(AppPaths.GetAppPath(), "PopMM.ini")
 
     Public Sub New()
@@ -24,20 +23,6 @@ Public Class SkinSettingsTests
         CopySkins()
         Part(Of ListBox)("SK_Lstskins").SelectedItem = "Default"
         AppState.Images.ApplyTheme("Default")
-    End Sub
-
-    Private Shared Function Root() As String
-        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(folder, "PopMM.sln"))
-            folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        Return folder
-    End Function
-
-    Private Sub CopySkins()
-        For Each f As String In skinFiles
-            File.Copy(f, AppPaths.GetAppPath() & Path.GetFileName(f), True)
-        Next
     End Sub
 
     ' A control of the main form (declared Friend).

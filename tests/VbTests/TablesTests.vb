@@ -11,15 +11,10 @@ Public Class TablesTests
 
     ' "root" has the admin's rank (a hidden string: its token under the stand-in).
     Private ReadOnly server As New LobbyServer.Server(0, "wrongpass", New Dictionary(Of String, String) From {{"root", StringTable.GetString(98199031)}})
-    Private ReadOnly root As String = AppDomain.CurrentDomain.BaseDirectory
+    Private ReadOnly root As String = Checkout.Root()
 
     Public Sub New()
-        Do Until File.Exists(Path.Combine(root, "PopMM.sln"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        For Each f As String In Directory.GetFiles(Path.Combine(root, "008_PopMM", "src", "skin"))
-            File.Copy(f, AppPaths.GetAppPath() & Path.GetFileName(f), True)
-        Next
+        CopySkins()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -37,6 +32,17 @@ Public Class TablesTests
         Dim main As frmMain = AppGlobals.Forms.MainForm
         Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(StringTable.GetString(98199355))))
         Return main
+    End Function
+
+    ' The host opens a public table from New game; bob, a peer, takes its free seat.
+    Private Function HostTableForBob(ByVal form As frmMain) As LobbyTests.Peer
+        Dim bob As New LobbyTests.Peer(server.Port, "bob")
+        PopMMToolsTests.Click(Part(Of Control)(form, "cmdNewGame"))
+        Part(Of CheckBox)(AppGlobals.Forms.CreateGameForm, "cPassworded").Checked = False
+        PopMMToolsTests.Click(Part(Of Control)(AppGlobals.Forms.CreateGameForm, "cmdCreate"))
+        bob.Send(LobbyTests.Peer.Frame(PacketType.GameSetting, bob.WaitFor(PacketType.GameCreated).ReadInt(), 1, ""))
+        bob.WaitFor(PacketType.SeatTaken)
+        Return bob
     End Function
 
     Private Shared Function Part(Of T)(ByVal owner As Object, ByVal name As String) As T
@@ -120,12 +126,7 @@ Public Class TablesTests
     <Fact>
     Public Sub TableOptionsReachTheSeatsAndAMissingScriptIsShown()
         Dim form As frmMain = LogIn("alice")
-        Dim bob As New LobbyTests.Peer(server.Port, "bob")
-        PopMMToolsTests.Click(Part(Of Control)(form, "cmdNewGame"))
-        Part(Of CheckBox)(AppGlobals.Forms.CreateGameForm, "cPassworded").Checked = False
-        PopMMToolsTests.Click(Part(Of Control)(AppGlobals.Forms.CreateGameForm, "cmdCreate"))
-        bob.Send(LobbyTests.Peer.Frame(PacketType.GameSetting, bob.WaitFor(PacketType.GameCreated).ReadInt(), 1, ""))
-        bob.WaitFor(PacketType.SeatTaken)
+        Dim bob As LobbyTests.Peer = HostTableForBob(form)
         PopMMToolsTests.Click(Part(Of Control)(form, "mmGmOpts"))
         Dim options As CGameModifiers = AppGlobals.Forms.GameOptionsForm
         Assert.True(options.Visible)
@@ -183,12 +184,7 @@ Public Class TablesTests
         AppState.installDir = game & Path.DirectorySeparatorChar
         Try
             Dim form As frmMain = LogIn("alice")
-            Dim bob As New LobbyTests.Peer(server.Port, "bob")
-            PopMMToolsTests.Click(Part(Of Control)(form, "cmdNewGame"))
-            Part(Of CheckBox)(AppGlobals.Forms.CreateGameForm, "cPassworded").Checked = False
-            PopMMToolsTests.Click(Part(Of Control)(AppGlobals.Forms.CreateGameForm, "cmdCreate"))
-            bob.Send(LobbyTests.Peer.Frame(PacketType.GameSetting, bob.WaitFor(PacketType.GameCreated).ReadInt(), 1, ""))
-            bob.WaitFor(PacketType.SeatTaken)
+            Dim bob As LobbyTests.Peer = HostTableForBob(form)
             Part(Of CheckBox)(AppGlobals.Forms.GameOptionsForm, "GoCConst").Checked = True
             bob.WaitFor(PacketType.GameOption)
             Dim table As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)

@@ -15,10 +15,7 @@ Public MustInherit Class UpdaterRun
     Private ReadOnly server As WebServer.Server
 
     Public Sub New()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(root, "PopMM.sln"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
+        Dim root As String = Checkout.Root()
         Directory.CreateDirectory(dir)
         For Each f As String In Directory.GetFiles(Path.Combine(root, "build", "bin"))
             File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
