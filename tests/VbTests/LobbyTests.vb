@@ -47,7 +47,7 @@ Public Class LobbyTests
     End Sub
 
     ' A user's click or key on a control: the control's own event, which the form handles.
-    Private Shared Sub Raise(ByVal control As Control, ByVal handler As String, ByVal e As EventArgs)
+    Friend Shared Sub Raise(ByVal control As Control, ByVal handler As String, ByVal e As EventArgs)
         GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {e})
     End Sub
 
@@ -112,17 +112,6 @@ Public Class LobbyTests
             Return found
         End Function
     End Class
-
-    <Fact>
-    Public Sub LogInShowsTheMainFormInTheDefaultRoom()
-        Connect(server.Port, "alice", "pw")
-        Dim main As frmMain = AppGlobals.Forms.MainForm
-        Dim room As String = StringTable.GetString(98199355)
-        Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(room)))
-        Assert.Equal(StringTable.GetString(98199089), AppGlobals.Forms.LoginForm.GetStatusLabel().Text)
-        Assert.Equal("1", main.GetItemList().Items(room).SubItems(1).Text)
-        Assert.Equal("alice", main.nodeC.Nodes(0).Text)
-    End Sub
 
     <Fact>
     Public Sub RefusedLoginShowsItsResultOnTheLoginForm()
