@@ -428,6 +428,20 @@ Partial Public Class frmMain
         AppGlobals.Forms().GameOptionsForm().goalLeft = tmp.X
     End Sub
 
+    ' The Values page: choosing a constant shows its value; the host's Change sets the typed value, Reset the default,
+    ' and either sends it to the table (the seats take it as CardsChanged).
+    Private Sub HandleConstantSelected(ByVal Sender As Object, ByVal e As EventArgs) Handles GV_IList.SelectedIndexChanged
+        AppState.Cards.SelectedIndex = GV_IList.SelectedIndex
+        GV_OldVal.Text = CStr(AppState.Cards.Values(AppState.Cards.SelectedIndex))
+    End Sub
+
+    Private Sub HandleConstantChangeClick(ByVal Sender As Object, ByVal e As EventArgs) Handles GV_Change.Click, GV_Reset.Click
+        Dim index As Integer = AppState.Cards.SelectedIndex
+        AppState.Cards.SetValue(index, If(Sender Is GV_Reset, AppState.Cards.Defaults(index), CLng(Val(GV_TxVal.Text))))
+        GV_OldVal.Text = CStr(AppState.Cards.Values(index))
+        AppState.GetConnection().SendTurnCards()
+    End Sub
+
     Private Sub HandleKickUserClick(ByVal Sender As Object, ByVal e As EventArgs) Handles KickUserToolStripMenuItem.Click
         Dim thisNode As TreeNode = GetNavigationTree.GetNodeAt(_contextMenuX, _clickCount)
         If thisNode Is Nothing Then Exit Sub

@@ -264,6 +264,7 @@ Partial Public Class frmMain
         Me.TabPageRMG.Controls.AddRange(New Control() {Me.txSeed, Me.gRandomizeSeed, Me.gGenPlayers, Me.gMapSymmetrical, Me.grprmgengs, _
             Me.gGenerate, Me.tedProgressGen, Me.gMapPreview})
         Me.GV_CList.SetBounds(5, 5, 130, 130) : Me.GV_IList.SetBounds(140, 5, 110, 130)
+        For i As Integer = 0 To 254 : Me.GV_IList.Items.Add(i) : Next ' the constants by index: the sources name none
         Me.GV_OldVal.SetBounds(255, 5, 130, 18) : Me.GV_NewVal.SetBounds(255, 25, 130, 18)
         Me.GV_TxVal.SetBounds(255, 47, 130, 20)
         Me.GV_Change.Text = "Change" : Me.GV_Change.SetBounds(255, 72, 62, 24)

@@ -172,10 +172,10 @@ Public Class TablesTests
         Assert.Equal("Kicked by root: ", bob.WaitFor(PacketType.Notice).ReadString())
     End Sub
 
-    ' The host's launch button starts the table's game on every seat: the changed constant is stored for the game, the
-    ' game (the stand-in in build/bin/game, the folder Fix registry records) is launched with its command line and
-    ' watched (its started byte read through kernel32); once it is closed the constant is restored, the seat's result
-    ' kept and the seat reported to the table.
+    ' The host's launch button starts the table's game on every seat: the constant changed on the Values page reaches the
+    ' seat and is stored for the game, the game (the stand-in in build/bin/game, the folder Fix registry records) is
+    ' launched with its command line and watched (its started byte read through kernel32); once it is closed the
+    ' constant is restored, the seat's result kept and the seat reported to the table; Reset sends the default.
     <Fact>
     Public Sub LaunchStartsAndWatchesTheGameAndItsExitRestoresTheConstants()
         Dim game As String = Path.Combine(root, "build", "bin", "game")
@@ -189,7 +189,11 @@ Public Class TablesTests
             bob.WaitFor(PacketType.GameOption)
             Dim table As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
             Assert.True(Pump(Function() table.GetEnabled()))
-            AppState.Cards.SetValue(5, AppState.Cards.Defaults(5) + 7) ' the host's edit of a constant
+            Part(Of ListBox)(form, "GV_IList").SelectedIndex = 5
+            Part(Of TextBox)(form, "GV_TxVal").Text = CStr(AppState.Cards.Defaults(5) + 7)
+            PopMMToolsTests.Click(Part(Of Control)(form, "GV_Change"))
+            Dim cards As Packet = bob.WaitFor(PacketType.CardsChanged)
+            Assert.Equal({AppState.GetConnection().State, 5, CInt(AppState.Cards.Defaults(5)) + 7}, {cards.ReadInt(), cards.ReadInt(), cards.ReadInt()})
 
             PopMMToolsTests.Click(form.GetSecondButton3())
             bob.WaitFor(PacketType.GameStarted)
@@ -204,6 +208,10 @@ Public Class TablesTests
             Assert.Equal(CStr(AppState.Cards.Defaults(5)), AppState.Config.GetOrSetValue("Constant5", ""))
             Assert.Equal(Slot.SlotStatus.Failed, table.GetSlot(0).GetStatus())
             Assert.Equal(AppState.GetConnection().CurrentRoomId, bob.WaitFor(PacketType.UserAway).ReadInt())
+            PopMMToolsTests.Click(Part(Of Control)(form, "GV_Reset"))
+            cards = bob.WaitFor(PacketType.CardsChanged)
+            cards.ReadInt()
+            Assert.Equal({5, CInt(AppState.Cards.Defaults(5))}, {cards.ReadInt(), cards.ReadInt()})
             Part(Of CheckBox)(AppGlobals.Forms.GameOptionsForm, "GoCConst").Checked = False
         Finally
             Environment.SetEnvironmentVariable("PATH", searchPath)
