@@ -167,6 +167,7 @@ Public NotInheritable Class GameProcessMonitor
                 Dim writer As New ConfigWriter
                 Dim store As New LineStore
                 store.ResetToTemplate()
+                writer.FileName = StringTable.GetString(98197975)
                 writer.Write()
             End If
 

@@ -175,7 +175,8 @@ Public Class TablesTests
     ' The host's launch button starts the table's game on every seat: the constant changed on the Values page reaches the
     ' seat and is stored for the game, the game (the stand-in in build/bin/game, the folder Fix registry records) is
     ' launched with its command line and watched (its started byte read through kernel32); once it is closed the
-    ' constant is restored, the seat's result kept and the seat reported to the table; Reset sends the default.
+    ' constant and (random map on) the game's configuration file are put back, the seat's result kept and the seat
+    ' reported to the table; Reset sends the default.
     <Fact>
     Public Sub LaunchStartsAndWatchesTheGameAndItsExitRestoresTheConstants()
         Dim game As String = Path.Combine(root, "build", "bin", "game")
@@ -187,8 +188,10 @@ Public Class TablesTests
             Dim bob As LobbyTests.Peer = HostTableForBob(form)
             Part(Of CheckBox)(AppGlobals.Forms.GameOptionsForm, "GoCConst").Checked = True
             bob.WaitFor(PacketType.GameOption)
+            Part(Of CheckBox)(AppGlobals.Forms.GameOptionsForm, "GoRandomMap").Checked = True
+            bob.WaitFor(PacketType.GameOption)
             Dim table As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
-            Assert.True(Pump(Function() table.GetEnabled()))
+            Assert.True(Pump(Function() table.GetEnabled() AndAlso table.GetSelected()))
             Part(Of ListBox)(form, "GV_IList").SelectedIndex = 5
             Part(Of TextBox)(form, "GV_TxVal").Text = CStr(AppState.Cards.Defaults(5) + 7)
             PopMMToolsTests.Click(Part(Of Control)(form, "GV_Change"))
@@ -196,7 +199,7 @@ Public Class TablesTests
             Assert.Equal({AppState.GetConnection().State, 5, CInt(AppState.Cards.Defaults(5)) + 7}, {cards.ReadInt(), cards.ReadInt(), cards.ReadInt()})
 
             PopMMToolsTests.Click(form.GetSecondButton3())
-            bob.WaitFor(PacketType.GameStarted)
+            bob.WaitFor(PacketType.GameStartedWithMap)
             Assert.True(Pump(Function() AppState.GameMonitor.IsLaunched()))
             Assert.Equal(CStr(AppState.Cards.Defaults(5) + 7), AppState.Config.GetOrSetValue("Constant5", ""))
             Dim running As Process = AppState.GameMonitor.FindGameProcess()
@@ -213,6 +216,7 @@ Public Class TablesTests
             cards.ReadInt()
             Assert.Equal({5, CInt(AppState.Cards.Defaults(5))}, {cards.ReadInt(), cards.ReadInt()})
             Part(Of CheckBox)(AppGlobals.Forms.GameOptionsForm, "GoCConst").Checked = False
+            Part(Of CheckBox)(AppGlobals.Forms.GameOptionsForm, "GoRandomMap").Checked = False
         Finally
             Environment.SetEnvironmentVariable("PATH", searchPath)
             If AppState.GameMonitor.FindGameProcess() IsNot Nothing Then AppState.GameMonitor.FindGameProcess().Kill() ' after a failure
