@@ -633,8 +633,8 @@ Partial Public Class frmMain
         AppGlobals.Forms().MappackListForm().Show()
     End Sub
 
-    Private Sub HandlePreviewCreated(ByVal Sender As Object, ByVal e As EventArgs) Handles MapPreviewer3d.HandleCreated
-        MapPreviewer3d.Initialize()
+    Private Sub HandlePreviewCreated(ByVal Sender As Object, ByVal e As EventArgs) Handles MapPreviewer3d.HandleCreated, gMapPreview.HandleCreated
+        CType(Sender, WindowsControlLibrary1.MapPreviewDotNet).Initialize()
     End Sub
 
     Private Sub HandleMappackSelected(ByVal Sender As Object, ByVal e As EventArgs) Handles lstMappacks.SelectedIndexChanged
