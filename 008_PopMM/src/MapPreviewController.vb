@@ -111,6 +111,7 @@ Public NotInheritable Class MapPreviewController
         AppGlobals.Forms().MainForm().MapPreviewer3d.LoadModels()
         ' The preview reads the map from the same path the map file was just extracted to.
         AppGlobals.Forms().MainForm().MapPreviewer3d.LoadMap(AppPaths.appPath & StringTable.GetString(98182842))
+        AppGlobals.Forms().MainForm().MapPreviewer3d.Render()
 
     End Sub
 

@@ -15,8 +15,9 @@ Public Class frmRMG3D
     ''' directory separator.
     ''' </summary>
     Public Sub LoadARMG()
-        MapPreviewer.LoadMap(AppPaths.appPath & "3dworld.arm3")
+        MapPreviewer.LoadMap(AppPaths.appPath & bb.vl)
         MapPreviewer.LoadModels()
+        MapPreviewer.Render()
 
     End Sub
 

@@ -137,7 +137,7 @@ Public Class MappackTests
         script.CompileRMS("Island: 1, 2, 0, 12, 20, 20, 100, 100" & vbLf & "RSGen: 0, 3, 4, 20, 20, 100, 100", Nothing)
         Dim map As New rmg.RandomMap()
         map.GenerateMap(script, 2, 7)
-        File.WriteAllBytes(AppPaths.appPath & "3dworld.arm3", map.GetLevelFile())
+        File.WriteAllBytes(AppPaths.appPath & bb.vl, map.GetLevelFile()) ' the level the random map tab writes
         Dim window As New frmRMG3D()
         Dim preview As WindowsControlLibrary1.MapPreviewDotNet = CType(window.Controls.Find("MapPreviewer3d", True)(0), WindowsControlLibrary1.MapPreviewDotNet)
         Try
@@ -145,9 +145,10 @@ Public Class MappackTests
             window.LoadARMG()
             Assert.True(preview.Map2.Cast(Of Integer)().Max() > 0)
             Assert.Contains(preview.Unit, Function(u) u.UnitID = 7)
+            Assert.True(preview.Poly > 1)
         Finally
             window.Close()
-            File.Delete(AppPaths.appPath & "3dworld.arm3")
+            File.Delete(AppPaths.appPath & bb.vl)
         End Try
     End Sub
 
