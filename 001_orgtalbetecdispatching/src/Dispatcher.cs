@@ -68,8 +68,12 @@ namespace org.talbetec.dispatching {
         /// Sends all queued orders to be executed.
         /// </summary>
         private static void timer_Tick(Object sender, EventArgs e) {
-            while (tasks.Count > 0) {
-                Task order = tasks.Dequeue();
+            while (true) {
+                Task order;
+                lock (tasks) {
+                    if (tasks.Count == 0) return;
+                    order = tasks.Dequeue();
+                }
                 if (order != null) {
                     Action method = order.getMethod();
                     if (method != null) {
@@ -113,7 +117,9 @@ namespace org.talbetec.dispatching {
                 throw new System.Exception("Dispatcher has not been initialized! Call the " +
                     "initDispatcher function (once) when starting the application...");
             }
-            tasks.Enqueue(order);
+            lock (tasks) {
+                tasks.Enqueue(order);
+            }
         }
 
     }

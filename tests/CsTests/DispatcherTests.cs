@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
 using org.talbetec.dispatching;
@@ -33,5 +34,20 @@ public class DispatcherTests
         Assert.False(PumpUntil(() => held, 300));
         Dispatcher.StartDispatcher();
         Assert.True(PumpUntil(() => held));
+    }
+
+    [Fact]
+    public void ActionsInvokedFromSeveralThreadsAtOnceAllRun()
+    {
+        Application.DoEvents();
+        Dispatcher.InitDispatcher();
+        int ran = 0;
+        var workers = System.Threading.Tasks.Task.WhenAll(Enumerable.Range(0, 4).Select(t => System.Threading.Tasks.Task.Run(() =>
+        {
+            for (int i = 0; i < 20000; i++) Dispatcher.invoke(() => ran++);
+        })));
+        PumpUntil(() => workers.IsCompleted && ran == 80000, 10000);
+        workers.Wait();
+        Assert.Equal(80000, ran);
     }
 }
