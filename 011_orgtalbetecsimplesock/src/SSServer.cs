@@ -97,8 +97,8 @@ namespace org.talbetec.simplesock
             {
                 if (listener != null)
                 {
-                    listener.Stop();
                     state = SSS_State.SSS_NotListening;
+                    listener.Stop();
                     Dispatcher.invoke(() => { if (onStoppedListening != null) onStoppedListening(this); } );
                 }
             }

@@ -1,7 +1,11 @@
 using System;
+using System.CodeDom.Compiler;
+using System.Diagnostics;
+using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
+using Microsoft.CSharp;
 using org.talbetec.simplesock;
 using Xunit;
 using static DispatcherTests;
@@ -47,6 +51,22 @@ public class SimpleSockTests
             client.disconnect();
             serverSide.disconnect();
             server.stopListening();
+        }
+    }
+
+    [Fact]
+    public void StoppingWhileAnAcceptIsPendingDoesNotEndTheProgram()
+    {
+        // Stopping completes the pending accept on a pool thread, where an exception ends a program (the test host
+        // swallows it): a program of its own, beside the libraries, starts and stops 200 servers.
+        string exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StopListening.exe");
+        string source = "class S { static void Main() { org.talbetec.simplesock.SSClient.InitDispatcher(); for (int i = 0; i < 200; i++) { var s = new org.talbetec.simplesock.SSServer(); s.listen(" + FreePort() + "); s.stopListening(); } System.Threading.Thread.Sleep(500); } }";
+        var options = new CompilerParameters(new[] { typeof(SSServer).Assembly.Location }) { GenerateExecutable = true, OutputAssembly = exe };
+        Assert.Empty(new CSharpCodeProvider().CompileAssemblyFromSource(options, source).Errors);
+        using (var p = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\"") { UseShellExecute = false }))
+        {
+            Assert.True(p.WaitForExit(30000));
+            Assert.Equal(0, p.ExitCode);
         }
     }
 
