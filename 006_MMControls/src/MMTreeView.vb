@@ -37,7 +37,6 @@ Public Class MMTreeView
 
     End Sub
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        MsgBox("paint")
         Dim myGraphic As Graphics = e.Graphics
         ' Uses the same three-fill layering as MMProgressBar, with BackColor inset by one pixel.
         myGraphic.FillRectangle(New SolidBrush(color1), 0, 0, Me.Width, Me.Height)
