@@ -1,7 +1,7 @@
 // Plain stand-in for the MTV3D65 3D engine (device, camera, input, factories, lights, atmosphere), with only the
 // members that 012 WPMapPreview2 calls. It draws nothing. It keeps what the code reads back: camera position,
 // texture and light ids by name, the tick count, and which keys are held (A/D/W/S and the rest arrive as
-// KeyDown/KeyUp of the window given to Init3DWindowed).
+// KeyDown/KeyUp of the form of the window given to Init3DWindowed, while that form is active).
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
@@ -70,8 +70,11 @@ namespace MTV3D65
         public bool Initialize()
         {
             if (TVEngine.Window == null) return false;
-            TVEngine.Window.KeyDown += (s, e) => held.Add(e.KeyCode);
-            TVEngine.Window.KeyUp += (s, e) => held.Remove(e.KeyCode);
+            // The keyboard of the whole window: the viewer's form previews the keys of whichever control has the focus.
+            Control window = (Control)TVEngine.Window.FindForm() ?? TVEngine.Window;
+            if (window is Form) ((Form)window).KeyPreview = true;
+            window.KeyDown += (s, e) => held.Add(e.KeyCode);
+            window.KeyUp += (s, e) => held.Remove(e.KeyCode);
             return true;
         }
 
