@@ -17,22 +17,23 @@ Partial Public Class Form1
             sDownloader = New WebFileDownloader
             sDownloader.URL = UpdateURL
             sDownloader.Location = Application.StartupPath & "\Update.zip"
-            sDownloader.DownloadFileWithProgress()
+            Dim DownloadThread As New Threading.Thread(AddressOf sDownloader.DownloadFileWithProgress)
+            DownloadThread.Start()
         End If
     End Sub
 
     Public Sub DownloadGetsSize(ByVal iFileSize As Long) Handles sDownloader.FileDownloadSizeObtained
         DSize = iFileSize
-        mDLProgress.Max = CInt(DSize)
+        Invoke(Sub() mDLProgress.Max = CInt(DSize))
     End Sub
     Public Sub DownloadUpdateComA(ByVal iProgress As Long) Handles sDownloader.AmountDownloadedChanged
-        mDLProgress.Value = CInt(iProgress)
+        BeginInvoke(Sub() mDLProgress.Value = CInt(iProgress))
     End Sub
     Public Sub DownloadCompleted() Handles sDownloader.FileDownloadComplete
-        mDownload.Checked = True
+        Invoke(Sub() mDownload.Checked = True)
         mExtractor.ExtractArchive(Application.StartupPath & "\Update.zip", Application.StartupPath)
-        mExtract.Checked = True
-        mComplete.Checked = True
+        Invoke(Sub() mExtract.Checked = True)
+        Invoke(Sub() mComplete.Checked = True)
         If IO.File.Exists(Application.StartupPath & "\PopMM.exe") = True Then
             Shell(IO.Path.Combine(Application.StartupPath, "PopMM.exe"))
             End

@@ -17,7 +17,10 @@ Public Class PopMMUpdaterTests
     <Fact>
     Public Sub PopMMUpdaterWithoutPopMMShowsItsMessageAfterExtracting()
         File.Delete(Path.Combine(dir, "PopMM.exe"))
-        Assert.Contains("Client 2.x EXE not found at updater root path!", Run("PopMMUpdater.exe", Updates & "Update.zip"))
+        ' Its window is shown before the download and extraction end in the message.
+        Dim trace As String = Run("PopMMUpdater.exe", Updates & "Update.zip", ",M:System.Windows.Forms.Form:OnShown")
+        Assert.Contains("Client 2.x EXE not found at updater root path!", trace)
+        Assert.Contains("ENTER: System.Windows.Forms.Form:OnShown", trace)
         Assert.True(File.Exists(Path.Combine(dir, "Update", "Notes.txt")))
     End Sub
 End Class

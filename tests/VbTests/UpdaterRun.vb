@@ -46,21 +46,22 @@ Public MustInherit Class UpdaterRun
         Return Nothing
     End Function
 
-    ' Runs a program of the copy; returns the text of the first MsgBox it shows (Mono's trace prints the call),
-    ' or "" when it ends without one.
-    Protected Function Run(ByVal exe As String, ByVal args As String) As String
-        Dim info As New ProcessStartInfo("mono", "--trace=M:Microsoft.VisualBasic.Interaction:MsgBox """ & Path.Combine(dir, exe) & """ " & args)
+    ' Runs a program of the copy; returns the text of the first MsgBox it shows (Mono's trace prints the call), after
+    ' the calls made before it of the methods in alsoTraced (",M:Type:Method"), or "" when it ends without a MsgBox.
+    Protected Function Run(ByVal exe As String, ByVal args As String, Optional ByVal alsoTraced As String = "") As String
+        Dim info As New ProcessStartInfo("mono", "--trace=M:Microsoft.VisualBasic.Interaction:MsgBox" & alsoTraced & " """ & Path.Combine(dir, exe) & """ " & args)
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         info.EnvironmentVariables("http_proxy") = "http://127.0.0.1:" & server.Port
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using p As Process = Process.Start(info)
             Dim message As Task(Of String) = Task.Run(Function()
-                                                          Dim line As String = p.StandardOutput.ReadLine()
+                                                          Dim line As String = p.StandardOutput.ReadLine(), before As String = ""
                                                           Do Until line Is Nothing OrElse line.Contains("ENTER: Microsoft.VisualBasic.Interaction:MsgBox")
+                                                              If line.Contains("ENTER: ") Then before &= line & vbLf
                                                               line = p.StandardOutput.ReadLine()
                                                           Loop
-                                                          Return If(line, "")
+                                                          Return If(line Is Nothing, "", before & line)
                                                       End Function)
             Dim answered As Boolean = message.Wait(60000)
             If Not (answered AndAlso message.Result = "" AndAlso p.WaitForExit(10000)) Then p.Kill()
