@@ -164,8 +164,8 @@ Partial Public Class frmMain
     Private _optionKeys As Dictionary(Of CheckBox, String)
 
     ''' <summary>
-    ''' Puts the saved settings on the page at the start (frmLogin's Load, once the skin is applied): each option box
-    ''' sets its flag through OnOptionChanged, and the word lists fill the filter, the ignore list and the alert list.
+    ''' Puts the saved settings on the page at the start (frmLogin's Load, once the skin is applied): the option boxes
+    ''' set their flags through OnOptionChanged, and the word lists fill the filter, the ignore list and the alert list.
     ''' </summary>
     Public Sub LoadSettings()
         _optionKeys = New Dictionary(Of CheckBox, String) From {{cFadeInOut, "PopMMFade"}, {o_FilterChat, "PopMMFilterChat"},
@@ -176,6 +176,8 @@ Partial Public Class frmMain
             ' Fading is on until it is turned off; the other options are off until turned on.
             pair.Key.Checked = CBool(AppState.Config.GetOrSetValue(pair.Value, CStr(pair.Key Is cFadeInOut)))
         Next
+        ' A box loaded unticked raises no CheckedChanged, so the flags are set from all the boxes once here.
+        OnOptionChanged(cFadeInOut, EventArgs.Empty)
         chkHardware.Checked = AppState.Config.GetOrSetValue("MMLoginType", String.Empty) = "GameLogin"
         chkSoftware.Checked = AppState.Config.GetOrSetValue("MMLoginType", String.Empty) = "SuperNetLogin"
         CR_Wid.Text = AppState.Config.GetOrSetValue("PopMMResWidth", String.Empty)

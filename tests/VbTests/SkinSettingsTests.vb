@@ -90,13 +90,13 @@ Public Class SkinSettingsTests
         Assert.False(AppFlags.UseAnimations)
         Assert.Equal({"True", "False", "SuperNetLogin", "1280", "1024"}, {Saved("PopMMFilterChat"), Saved("PopMMFade"), Saved("MMLoginType"), Saved("PopMMResWidth"), Saved("PopMMResHeight")})
 
-        ' The next start: the settings file as saved, read by the start's LoadSettings.
-        AppState.Config.SetValue("PopMMFilterChat", "False")
-        AppState.Config.SetValue("PopMMFade", "True")
+        ' The next start: a new program's flags and the settings file as saved, read by the start's LoadSettings.
+        AppFlags.UseAnimations = True : AppFlags.FilterEnabled = False
         main.LoadSettings()
-        Assert.False(AppFlags.FilterEnabled)
-        Assert.True(AppFlags.UseAnimations)
+        Assert.True(AppFlags.FilterEnabled)
+        Assert.False(AppFlags.UseAnimations)
         Assert.True(Part(Of RadioButton)("chkSoftware").Checked)
+        Part(Of CheckBox)("o_FilterChat").Checked = False : Part(Of CheckBox)("cFadeInOut").Checked = True
     End Sub
 
     <Fact>
