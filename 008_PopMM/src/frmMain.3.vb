@@ -599,12 +599,11 @@ Partial Public Class frmMain
     Private Sub HandleTitleBarMouseMove(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseMove
         If e.Button = MouseButtons.Left And _isDragging = True Then
             If WindowState <> FormWindowState.Maximized Then
-                ' This acts as a resize grip: the picture box follows the mouse and the form is
-                ' sized to end 20 px past it. DoEvents repaints while dragging. Maximized windows
-                ' are not resized.
-                MoveForm(GetSixthPictureBox, e.X, e.Y)
-                Me.Width = GetSixthPictureBox.Left + 20
-                Me.Height = GetSixthPictureBox.Top + 20
+                ' This acts as a resize grip: the form is sized by the mouse's move, and the picture
+                ' box, anchored bottom right, follows it. DoEvents repaints while dragging. Maximized
+                ' windows are not resized.
+                Me.Width = Me.Width + e.X - _dragStartX2
+                Me.Height = Me.Height + e.Y - _dragStartY2
                 Application.DoEvents()
             End If
         End If

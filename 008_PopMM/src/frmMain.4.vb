@@ -24,12 +24,6 @@ Partial Public Class frmMain
         Return ctrl.PointToScreen(New Point(0, ctrl.Height))
     End Function
 
-    ''' <summary>Moves a control by the mouse's offset from the point where the drag grabbed it.</summary>
-    Private Sub MoveForm(ByVal ctrl As Control, ByVal x As Integer, ByVal y As Integer)
-        ctrl.Left = ctrl.Left + x - _dragStartX2
-        ctrl.Top = ctrl.Top + y - _dragStartY2
-    End Sub
-
     ' The controls as the rest of the code asks for them.
     Public Function GetMainTabControl() As Dotnetrix.Controls.TabControlEX
         Return Tabs
