@@ -215,6 +215,10 @@ Partial Public Class frmMain
         ' Lobby page: games tree left, room tabs and chat in the middle, users and rooms right.
         '
         Me.lstUsers.ImageList = Me.iRanks : Me.lstGames.ImageList = Me.iRanks
+        ' The rank images (admin, moderator) and the node images the user and games trees look up: blank placeholders.
+        For Each key As Integer In New Integer() {98199031, 98198979, 98199929, 98173335}
+            Me.iRanks.Images.Add(StringTable.GetString(key), New Bitmap(16, 16))
+        Next
         Me.lstUsers.Size = New Size(200, 300) : Me.lstGames.Size = New Size(200, 500)
         Me.lstRooms.Size = New Size(200, 150)
         Me.lstRooms.View = View.Details : Me.lstRooms.FullRowSelect = True

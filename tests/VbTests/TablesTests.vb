@@ -162,6 +162,9 @@ Public Class TablesTests
         Assert.False(form.GetThirdMenuItem().Enabled)
 
         form = LogIn("root")
+        ' The user tree's node and the admin's rank have their images.
+        Assert.True(form.nodeC.ImageIndex >= 0)
+        Assert.True(Pump(Function() form.nodeC.Nodes.Cast(Of TreeNode)().Any(Function(n) n.Text = "root" AndAlso n.ImageIndex >= 0)))
         Press(form.GetNavigationTree(), form.nodeC.Nodes(CStr(bob.Id)), MouseButtons.Right)
         Assert.True(form.GetThirdMenuItem().Enabled)
         form.GetThirdMenuItem().PerformClick()
