@@ -128,12 +128,7 @@ Public NotInheritable Class MappackDownloadController
 
         Dim group As SlotGroup
 
-        ' Refresh the installed map packs
-        AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().MP_RefreshPB)
-        AppGlobals.Forms().MainForm().GetFileListBox.Items.Clear()
-        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
-        AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Clear()
-        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
+        RefreshPacks()
         ' Rebuilds the list downloader and the installed set after the lists are refreshed.
         Initialize()
 
@@ -163,14 +158,18 @@ Public NotInheritable Class MappackDownloadController
             AppGlobals.Forms().MappackListForm().lnkSelectAll.Enabled = True
             AppGlobals.Forms().MappackListForm().LnkSelectNone.Enabled = True
 
-            ' Refresh the installed map packs
-            AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().MP_RefreshPB)
-            AppGlobals.Forms().MainForm().GetFileListBox.Items.Clear()
-            AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
-            AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Clear()
-            AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
+            RefreshPacks()
             Initialize()
         End If
+    End Sub
+
+    ''' <summary>Refreshes the installed map packs: the pack folder into both pack lists</summary>
+    Public Sub RefreshPacks()
+        AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().MP_RefreshPB)
+        AppGlobals.Forms().MainForm().GetFileListBox.Items.Clear()
+        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
+        AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Clear()
+        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
     End Sub
 
     Private Sub ExtractPack(ByVal path As String)

@@ -644,6 +644,11 @@ Partial Public Class frmMain
         If lstMaps.SelectedIndex >= 0 Then _packPreview.LoadMap(lstMaps.SelectedIndex + 1)
     End Sub
 
+    ' Refresh rereads the pack folder into both pack lists, as a finished download does.
+    Private Sub HandleMappacksRefreshClick(ByVal Sender As Object, ByVal e As EventArgs) Handles MP_Refresh.Click
+        AppState.Downloader.RefreshPacks()
+    End Sub
+
     ' The random map's preview opens the level in the large 3D window.
     Private Sub HandleRandomMapPreviewDoubleClick(ByVal Sender As Object, ByVal e As EventArgs) Handles gMapPreview.DoubleClick
         My.Forms.frmRMG3D.Show()

@@ -48,12 +48,19 @@ Public Class MappackTests
     End Sub
 
     <Fact>
-    Public Sub InstalledPacksAreListedInTheMainFormAndTheGamesPackListAtLogin()
+    Public Sub InstalledPacksAreListedInTheMainFormAndTheGamesPackListAtLoginAndOnRefresh()
         AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
         AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
 
         Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
         Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
+
+        ' A pack copied into the pack folder shows on the map packs page's Refresh.
+        File.Copy(AppState.Patcher.GetBasePath() & "/sample.pak", AppState.Patcher.GetBasePath() & "/copied.pak")
+        AppState.Downloader = New MappackDownloadController
+        PopMMToolsTests.Click(PopMMToolsTests.Part(AppGlobals.Forms().MainForm(), "MP_Refresh"))
+        Assert.Equal({"/sample.pak", "/copied.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
+        Assert.Equal({"/sample.pak", "/copied.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
     End Sub
 
     ' The server's pack list and packs through stubs/webserver, as http_proxy points them there.
