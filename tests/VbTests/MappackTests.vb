@@ -48,24 +48,17 @@ Public Class MappackTests
     End Sub
 
     <Fact>
-    Public Sub InstalledPacksAreListedInTheMainFormAndTheGamesPackListAtLoginAndOnRefresh()
+    Public Sub InstalledPacksAreListedInTheMainFormAndTheGamesPackListAtLogin()
         AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
         AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
 
         Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
         Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
-
-        ' A pack copied into the pack folder shows on the map packs page's Refresh.
-        File.Copy(AppState.Patcher.GetBasePath() & "/sample.pak", AppState.Patcher.GetBasePath() & "/copied.pak")
-        AppState.Downloader = New MappackDownloadController
-        PopMMToolsTests.Click(PopMMToolsTests.Part(AppGlobals.Forms().MainForm(), "MP_Refresh"))
-        Assert.Equal({"/sample.pak", "/copied.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
-        Assert.Equal({"/sample.pak", "/copied.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
     End Sub
 
-    ' The server's pack list and packs through stubs/webserver, as http_proxy points them there.
+    ' The server's pack list and packs through stubs/webserver, as http_proxy points them there; Refresh rereads the folder.
     <Fact>
-    Public Sub DownloadListsTheServersPacksNotInstalledAndDownloadsTheTickedOnesIntoTheInstalledList()
+    Public Sub DownloadListsTheServersPacksNotInstalledAndDownloadsTheTickedOnesIntoTheInstalledListAndRefreshRereadsIt()
         File.Delete(AppState.Patcher.GetBasePath() & "/sample.pak")
         AppState.Patcher = New PatchManager
         Dim server As New WebServer.Server(www, 0)
@@ -93,6 +86,12 @@ Public Class MappackTests
             Assert.True(AppState.Patcher.HasEntry(SampleKey))
             Thread.Sleep(500) : Application.DoEvents()
             Assert.Equal(0, list.Items.Count)
+
+            ' A pack copied into the pack folder joins both lists on the page's Refresh.
+            File.Copy(AppState.Patcher.GetBasePath() & "/sample.pak", AppState.Patcher.GetBasePath() & "/copied.pak")
+            PopMMToolsTests.Click(PopMMToolsTests.Part(AppGlobals.Forms().MainForm(), "MP_Refresh"))
+            Assert.Equal({"/sample.pak", "/copied.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
+            Assert.Equal({"/sample.pak", "/copied.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
         Finally
             packs.Close()
             AppGlobals.Forms().MainForm().Hide()
