@@ -170,7 +170,9 @@ Partial Public Class frmMain
             ' Fading is on until it is turned off; the other options are off until turned on.
             pair.Key.Checked = CBool(AppState.Config.GetOrSetValue(pair.Value, CStr(pair.Key Is cFadeInOut)))
         Next
-        ' A box loaded unticked raises no CheckedChanged, so the flags are set from all the boxes once here.
+        ' A box loaded unticked raises no CheckedChanged, so the flags are set from all the boxes once here. Fading is
+        ' set here alone: a form fades only with the fader made as it is built, so the box takes effect from the next start.
+        AppFlags.UseAnimations = cFadeInOut.Checked
         OnOptionChanged(cFadeInOut, EventArgs.Empty)
         chkHardware.Checked = AppState.Config.GetOrSetValue("MMLoginType", String.Empty) = "GameLogin"
         chkSoftware.Checked = AppState.Config.GetOrSetValue("MMLoginType", String.Empty) = "SuperNetLogin"
@@ -197,7 +199,6 @@ Partial Public Class frmMain
     Private Sub OnOptionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cFadeInOut.CheckedChanged, o_FilterChat.CheckedChanged,
             o_LowerCase.CheckedChanged, o_DisplaySmileys.CheckedChanged, o_FlashPM.CheckedChanged, o_UserAlerts.CheckedChanged,
             UA_BySound.CheckedChanged, UA_ByPopup.CheckedChanged, U_FixTextures.CheckedChanged, U_CustomRes.CheckedChanged
-        AppFlags.UseAnimations = cFadeInOut.Checked
         AppFlags.FilterEnabled = o_FilterChat.Checked
         AppFlags.FilterStrict = o_LowerCase.Checked
         AppFlags.FlashOnWhisper = o_FlashPM.Checked

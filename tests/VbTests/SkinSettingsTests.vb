@@ -87,7 +87,6 @@ Public Class SkinSettingsTests
         Part(Of TextBox)("CR_Wid").Text = "1280" : Part(Of TextBox)("CR_Hei").Text = "1024"
         Raise("CR_Save", "OnClick")
         Assert.True(AppFlags.FilterEnabled)
-        Assert.False(AppFlags.UseAnimations)
         Assert.Equal({"True", "False", "SuperNetLogin", "1280", "1024"}, {Saved("PopMMFilterChat"), Saved("PopMMFade"), Saved("MMLoginType"), Saved("PopMMResWidth"), Saved("PopMMResHeight")})
 
         ' The next start: a new program's flags and the settings file as saved, read by the start's LoadSettings.
@@ -96,7 +95,12 @@ Public Class SkinSettingsTests
         Assert.True(AppFlags.FilterEnabled)
         Assert.False(AppFlags.UseAnimations)
         Assert.True(Part(Of RadioButton)("chkSoftware").Checked)
+        ' Fading ticked mid-session is saved, and is on from the next start: the forms built meanwhile have no fader.
         Part(Of CheckBox)("o_FilterChat").Checked = False : Part(Of CheckBox)("cFadeInOut").Checked = True
+        Assert.False(AppFlags.UseAnimations)
+        Assert.Equal("True", Saved("PopMMFade"))
+        main.LoadSettings()
+        Assert.True(AppFlags.UseAnimations)
     End Sub
 
     <Fact>
