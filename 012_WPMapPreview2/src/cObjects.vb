@@ -54,7 +54,7 @@ Public Class cObjects
     ''' <summary>
     ''' Slots run from 1 to NumObj. Index 0 is never handed out by GetFreeObjectID.
     ''' </summary>
-    Public Obj() As Objects_S
+    Public Obj(0) As Objects_S
     Public NumObj As Integer
     Dim Boss As cRenderer
 
