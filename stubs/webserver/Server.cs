@@ -49,7 +49,17 @@ namespace WebServer
                 {
                     return;
                 }
-                ThreadPool.QueueUserWorkItem(state => this.Answer(client));
+                ThreadPool.QueueUserWorkItem(state =>
+                {
+                    try
+                    {
+                        this.Answer(client);
+                    }
+                    catch (IOException)
+                    {
+                        // The client went away mid-answer: only its answer ends.
+                    }
+                });
             }
         }
 
