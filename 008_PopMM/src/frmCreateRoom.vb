@@ -81,6 +81,10 @@ Public Class frmCreateRoom
             e.Handled = False
         End If
 
+        If e.KeyChar = "o"c Then
+            e.Handled = False
+        End If
+
         ' The length is read before this key is applied, so the limit counts only characters
         ' already in the box. Backspace is re-allowed after it, so a full box can still be
         ' shortened.
@@ -89,10 +93,6 @@ Public Class frmCreateRoom
         End If
 
         If e.KeyChar = ControlChars.Back Then
-            e.Handled = False
-        End If
-
-        If e.KeyChar = "o"c Then
             e.Handled = False
         End If
 

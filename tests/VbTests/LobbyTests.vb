@@ -159,14 +159,21 @@ Public Class LobbyTests
         Connect(server.Port, "alice", "pw")
         Dim main As frmMain = AppGlobals.Forms.MainForm
         Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(StringTable.GetString(98199355))))
-        AppState.GetConnection().SendChat("second")
-        Assert.True(Pump(Function() main.GetPageTabControl().TabPages.ContainsKey("second")))
-        Assert.Equal("second", AppState.GetConnection().CurrentTab)
-        Assert.Equal("1", main.GetItemList().Items("second").SubItems(1).Text)
+        ' Create room's name box: typed keys go in as the box lets them, up to its limit (an "o" too); Enter creates it.
+        Raise(main.GetFifthButton2(), "OnClick", EventArgs.Empty)
+        Dim name As TextBox = CType(PopMMToolsTests.Part(AppGlobals.Forms.CreateRoomForm, "txtRoomName"), TextBox)
+        For Each key As Char In "secondroomsoo" & ControlChars.Cr
+            Dim press As New KeyPressEventArgs(key)
+            Raise(name, "OnKeyPress", press)
+            If Not press.Handled Then name.AppendText(key)
+        Next
+        Assert.True(Pump(Function() main.GetPageTabControl().TabPages.ContainsKey("secondrooms")))
+        Assert.Equal("secondrooms", AppState.GetConnection().CurrentTab)
+        Assert.Equal("1", main.GetItemList().Items("secondrooms").SubItems(1).Text)
         Raise(main.GetFourthButton3(), "OnClick", EventArgs.Empty)
-        Assert.True(Pump(Function() Not main.GetPageTabControl().TabPages.ContainsKey("second")))
+        Assert.True(Pump(Function() Not main.GetPageTabControl().TabPages.ContainsKey("secondrooms")))
         Assert.Equal(StringTable.GetString(98199355), AppState.GetConnection().CurrentTab)
-        Assert.Equal("0", main.GetItemList().Items("second").SubItems(1).Text)
+        Assert.Equal("0", main.GetItemList().Items("secondrooms").SubItems(1).Text)
     End Sub
 
     <Fact>
