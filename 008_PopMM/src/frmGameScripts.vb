@@ -1,6 +1,7 @@
 Public Class frmGameScripts
     Private sScriptSelected As String
     Private Sub sScript_Approve(ByVal sender As Object, ByVal e As EventArgs) Handles ApproveButton.Click
+        If lstInstalledScripts.SelectedItem Is Nothing Then Exit Sub
         Dim strArg As String = sScriptSelected
         MapSetup.CurrentMapName = strArg
         ' MapSetup is set first and the request reads it back, so the server and local setup get

@@ -137,6 +137,8 @@ Public Class TablesTests
         Assert.True(Pump(Function() form.GetRemainingLabel().Text = StringTable.GetString(98198454)))
 
         Dim scripts As frmGameScripts = AppGlobals.Forms.ScriptsForm
+        scripts.ScriptListBox().ClearSelected()
+        PopMMToolsTests.Click(Part(Of Control)(scripts, "ApproveButton")) ' no script chosen: nothing is sent
         scripts.ScriptListBox().SelectedIndex = scripts.ScriptListBox().Items.Add("NoSuchScript")
         PopMMToolsTests.Click(Part(Of Control)(scripts, "ApproveButton"))
         Dim script As Packet = bob.WaitFor(PacketType.GameOption)
