@@ -58,9 +58,12 @@ Public NotInheritable Class LineStore
                     ' Check for EndOfTextFields
                     If myByte = 0 And myLastbyte = 0 And myNextlastbyte = 0 Then
                         ' Three zero bytes in a row close a field: the zero after the last
-                        ' character plus the two end-of-field zeros written by Save.
+                        ' character plus the two end-of-field zeros written by Save. An empty
+                        ' field has only its two zeros, so the closing zero stands for the zero
+                        ' after a character and two more zeros close the next field.
                         myScripts(myItem) = myStringBuilder.ToString
                         myStringBuilder.Remove(0, myStringBuilder.Length)
+                        myLastbyte = -1
 
                         ' Increment the item
                         myItem += 1

@@ -33,7 +33,7 @@ Public Class MappackTests
         Next
     End Sub
 
-    ' The game's own files: both files of the 16 level slots, and a language file of 1244 fields.
+    ' The game's own files: both files of the 16 level slots, and a language file of 1244 fields (one of them empty).
     Private Sub InstallGame()
         For i As Integer = 1 To 16
             File.WriteAllText(game & bb.qj & AppState.Patcher.FileNames(i) & "." & bb.qh, "game level " & i)
@@ -41,7 +41,7 @@ Public Class MappackTests
         Next
         Dim language As New Text.StringBuilder
         For field As Integer = 0 To 1243
-            language.Append("text " & field & ChrW(0))
+            language.Append(If(field = 100, "", "text " & field) & ChrW(0))
         Next
         File.WriteAllText(game & StringTable.GetString(98195818), language.ToString(), New Text.UnicodeEncoding(False, False))
         File.WriteAllText(AppPaths.appPath & StringTable.GetString(98196210), language.ToString(), New Text.UnicodeEncoding(False, False))
