@@ -26,9 +26,8 @@ Public Class GroupRegistry
     Friend Sub RaiseGroupAdded(ByRef group As SlotGroup)
         AppState.Log.WriteLogEvent(StringTable.GetString(98200163) & group.GetGroupId() & StringTable.GetString(98198846), _strDebugName, True)
         If group IsNot Nothing Then
-            ' RaiseGroupAdded and RaiseGroupRemoved both remove the group by ID and then raise
+            ' The group stays in the registry; RaiseGroupRemoved removes it by ID. Both then raise
             ' Changed.
-            RemoveGroup(group.GetGroupId())
             RaiseEvent Changed()
         End If
     End Sub

@@ -253,9 +253,9 @@ Public Class SlotGroup
                     TreeViewUpdater.ClearItemNode(Me, intCount)
                     If intCount = 0 Then
                         TreeViewUpdater.RemoveGroupNode(Me)
-                        ' RaiseGroupAdded removes this group from the registry by ID and raises
+                        ' RaiseGroupRemoved removes this group from the registry by ID and raises
                         ' Changed.
-                        _owner.RaiseGroupAdded(Me)
+                        _owner.RaiseGroupRemoved(Me)
                     End If
                     _slots(intCount) = Nothing
                 Else
