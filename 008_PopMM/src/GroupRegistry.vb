@@ -24,8 +24,8 @@ Public Class GroupRegistry
     End Sub
 
     Friend Sub RaiseGroupAdded(ByRef group As SlotGroup)
-        AppState.Log.WriteLogEvent(StringTable.GetString(98200163) & group.GetGroupId() & StringTable.GetString(98198846), _strDebugName, True)
         If group IsNot Nothing Then
+            AppState.Log.WriteLogEvent(StringTable.GetString(98200163) & group.GetGroupId() & StringTable.GetString(98198846), _strDebugName, True)
             ' The group stays in the registry; RaiseGroupRemoved removes it by ID. Both then raise
             ' Changed.
             RaiseEvent Changed()
@@ -33,8 +33,8 @@ Public Class GroupRegistry
     End Sub
 
     Friend Sub RaiseGroupRemoved(ByRef group As SlotGroup)
-        AppState.Log.WriteLogEvent(StringTable.GetString(98200184) & group.GetGroupId() & StringTable.GetString(98198846), _strDebugName, True)
         If group IsNot Nothing Then
+            AppState.Log.WriteLogEvent(StringTable.GetString(98200184) & group.GetGroupId() & StringTable.GetString(98198846), _strDebugName, True)
             RemoveGroup(group.GetGroupId())
             RaiseEvent Changed()
         End If

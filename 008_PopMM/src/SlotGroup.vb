@@ -195,7 +195,7 @@ Public Class SlotGroup
     ''' <returns>The index of the slot, or -1 if no slot is free.</returns>
     Public Function AddItemAt(ByRef character As CharacterInfo, ByVal index As Integer) As Integer
         Dim intCount As Integer
-        AppState.Log.WriteLogEvent(StringTable.GetString(98200232) & character.GetName() & StringTable.GetString(98199536) & index & StringTable.GetString(98198846), _strDebugName, True)
+        If character IsNot Nothing Then AppState.Log.WriteLogEvent(StringTable.GetString(98200232) & character.GetName() & StringTable.GetString(98199536) & index & StringTable.GetString(98198846), _strDebugName, True)
 
         ' Slot 0 is reserved for the owner. An index of 0, a negative index, or one past the last
         ' slot falls back to a search for the first free slot. For example, with 3 slots an index
