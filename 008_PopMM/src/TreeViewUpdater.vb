@@ -13,7 +13,7 @@ Module TreeViewUpdater
         childNode = Nothing
         Dim firstSlot As Slot = group.GetFirstSlot()
         ' If a node already exists for the same owner ID, nothing is added.
-        If firstSlot IsNot Nothing And Not HasGroupNode(group) Then
+        If firstSlot IsNot Nothing AndAlso Not HasGroupNode(group) Then
             groupNode = AppGlobals.Forms().MainForm().GetSecondaryTree().Nodes.Add(CStr(firstSlot.GetItem().GetId()), firstSlot.GetItem().GetName())
             groupNode.ImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(firstSlot.GetItem().GetIconKey())
             groupNode.SelectedImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(firstSlot.GetItem().GetIconKey())
