@@ -117,7 +117,7 @@ Public NotInheritable Class GameProcessMonitor
         Dim character As CharacterInfo = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().CurrentRoomId)
         If PendingTarget <> String.Empty Then
             For i As Integer = 0 To _group.GetSlotCount() - 1
-                If _group.GetSlot(i).GetItem().GetId() = character.GetId() Then
+                If _group.GetSlot(i) IsNot Nothing AndAlso _group.GetSlot(i).GetItem().GetId() = character.GetId() Then
                     _group.GetSlot(i).SetStatus(Slot.SlotStatus.Completed)
                     AppState.GetConnection().SendScore(_group.GetGroupId(), i, AppState.GetConnection().CurrentRoomId)
                     _group.GetSlot(i).SetMarked(True)
