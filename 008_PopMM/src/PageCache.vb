@@ -4,7 +4,7 @@ Imports System.Net
 ''' <summary>Holds the list of pages (name, address and hash) fetched from the server</summary>
 Public NotInheritable Class PageCache
     Private pages() As PageEntry
-    Private lastIndex As Integer
+    Private lastIndex As Integer = -1
     Private WithEvents listDownloader As AsyncDownloader
 
     Public Event PagesLoaded As PagesLoadedHandler
