@@ -23,7 +23,9 @@ Public Class SocketServer
 
     Private Sub SckPoints_ConnectionRequest(ByVal requestID As Integer) Handles SckPoints.ConnectionRequest
         ' SckPoints only listens. Accepted connections are handed to sckPoints2, which does all
-        ' the reading and replying.
+        ' the reading and replying; it accepts only once closed, so an earlier connection is
+        ' closed first.
+        sckPoints2.Close()
         sckPoints2.Accept(requestID)
     End Sub
 
