@@ -1053,7 +1053,6 @@ Partial Public NotInheritable Class ServerConnection
     ' it.
     If State <> -1 AndAlso (gameID = localUserID Or GameManager.FindGroup(State) Is Nothing) Then
       SetState(-1)
-      RaiseEvent StateChanged(-1)
       AppGlobals.Forms().MainForm().SetStateLayout(0)
     End If
   End Sub
