@@ -5,8 +5,9 @@ Public Class frmKickUsr
         Dim nTime As Long
         ' With a non-numeric time nothing is sent and the form stays open.
         If IsNumeric(TimeTextBox.Text) Then
-            ' Val returns a Double and storing it in a Long rounds it, so "12.5" gives 12.
-            nTime = Val(TimeTextBox.Text)
+            ' CLng reads the time as IsNumeric does (thousands separators too) and rounds it, so
+            ' "12.5" gives 12.
+            nTime = CLng(TimeTextBox.Text)
             AppState.GetConnection().SendTableMessage(nUserID, nTime, ReasonTextBox.Text, nUserName)
             Visible = False
         End If
