@@ -123,9 +123,9 @@ Partial Public Class frmMain
         If AppFlags.UseAnimations Then
             Me.fader = New Fader(Me, 500, Fader.FadeState.FadeIn)
             MyBase.Opacity = 0
+        Else
+            MyBase.Opacity = 1
         End If
-
-        MyBase.Opacity = 1
         ConfigureColumns()
 
         ' Maximising fills the working area of the form's screen instead of its full bounds.
