@@ -256,6 +256,7 @@ Partial Public Class frmMain
         'now we actually update it
         If AppState.GetConnection().State = -1 Then
             AppState.Log.WriteLogEvent("No game selected", "frmMain-updateGameTab", False)
+            AppState.Log.Unindent(True)
             Exit Sub
         End If
 
@@ -264,6 +265,7 @@ Partial Public Class frmMain
 
         If cg Is Nothing Then
             AppState.Log.WriteLogEvent("Game is nothing", "frmMain-updateGameTab", False)
+            AppState.Log.Unindent(True)
             Exit Sub
         End If
 
