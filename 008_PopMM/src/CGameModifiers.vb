@@ -39,6 +39,7 @@ Public Class CGameModifiers
         ' fade in
         If AppFlags.UseAnimations Then fader.FadeTo(Fader.FadeState.FadeIn, True) : Me.Opacity = 0.85 ' initial
         ' slide  down
+        If tmr IsNot Nothing Then tmr.Dispose()
         tmr = New Timer
 
         tmr.Enabled = True

@@ -238,8 +238,8 @@ Public Class frmCreateRoom
             Opacity = 0.85
         End If
 
-        ' A new timer is made on each call. Reassigning the WithEvents field unhooks the previous
-        ' timer's Tick.
+        ' A new timer is made on each call; the previous one is disposed, which stops it.
+        If tmr IsNot Nothing Then tmr.Dispose()
         tmr = New Timer()
         tmr.Enabled = True
         tmr.Interval = 15

@@ -38,6 +38,7 @@ Public Class frmGameMappacks
             Me.Opacity = 0.85
         End If
 
+        If tmr IsNot Nothing Then tmr.Dispose()
         tmr = New Timer()
         tmr.Enabled = True
         tmr.Interval = 15

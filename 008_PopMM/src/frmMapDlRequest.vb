@@ -39,6 +39,7 @@ Public Class frmMapDlRequest
         End If
 
 
+        If tmr IsNot Nothing Then tmr.Dispose()
         tmr = New Timer
         tmr.Enabled = True
         tmr.Interval = 15

@@ -142,6 +142,7 @@ Public Class frmNewGame
             fader.FadeTo(Fader.FadeState.FadeIn, True)
             Me.Opacity = 0.85
         End If
+        If tmr IsNot Nothing Then tmr.Dispose()
         tmr = New System.Windows.Forms.Timer
         tmr.Enabled = True
         tmr.Interval = 15

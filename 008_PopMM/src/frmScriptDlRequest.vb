@@ -68,6 +68,7 @@ Public Class frmScriptDlRequest
     ''' Grows from zero height by 10 pixels every 15 ms up to goalHeight.
     ''' </summary>
     Public Sub StartAnimation()
+        If tmr IsNot Nothing Then tmr.Dispose()
         tmr = New Timer
         tmr.Interval = 15
         tmr.Enabled = True
