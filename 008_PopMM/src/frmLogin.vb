@@ -175,7 +175,7 @@ Partial Public Class frmLogin
         RefreshButton.Enabled = True
 
         ' select
-        If curSelIt <> 0 Then
+        If sList.GetPageCount() > 0 Then
             ServerComboBox.SelectedIndex = curSelIt
         End If
     End Sub
