@@ -30,7 +30,7 @@ Public NotInheritable Class LineStore
 
 
     Public Sub Load()
-        Dim myFileNumber As System.IO.StreamReader
+        Dim myFileNumber As System.IO.StreamReader = Nothing
         Dim myByte As Integer
         Dim myLastbyte As Integer, myNextlastbyte As Integer
         Dim myItem As Integer
@@ -90,6 +90,7 @@ Public NotInheritable Class LineStore
             myCount = myItem - 1
 
         Catch ex As Exception
+            If myFileNumber IsNot Nothing Then myFileNumber.Close()
             MsgBox(StringTable.GetString(98195780), CType(CInt(StringTable.GetString(98196138)), MsgBoxStyle))
         End Try
 
