@@ -48,7 +48,7 @@ Public NotInheritable Class Crc32Calculator
         ' Purpose: Return CRC of given file.
 
         If System.IO.File.Exists(path) Then
-            ComputeFileCrc = FormatCrc(ComputeCrc(New System.IO.FileStream(path, IO.FileMode.Open)))
+            ComputeFileCrc = FormatCrc(ComputeCrc(New System.IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)))
         Else
             ComputeFileCrc = FormatCrc(-1)
         End If

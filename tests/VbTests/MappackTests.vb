@@ -162,6 +162,10 @@ Public Class MappackTests
     Public Sub APackIsKnownByTheCrc32OfItsFile()
         Assert.Equal(SampleKey, CType(AppState.Patcher.GetManifest()._entries(0), MappackEntry).LoadContent(False))
         Assert.True(AppState.Patcher.HasEntry(SampleKey))
+        ' Read again while another reader holds the pack open (sharing reads only).
+        Using held As New FileStream(AppState.Patcher.GetBasePath() & "/sample.pak", FileMode.Open, FileAccess.Read, FileShare.Read)
+            Assert.Equal(SampleKey, CType(AppState.Patcher.GetManifest()._entries(0), MappackEntry).LoadContent(True))
+        End Using
         Assert.Equal("/sample.pak", AppState.Patcher.GetEntryName(SampleKey))
         Assert.False(AppState.Patcher.HasEntry("0000ABCD"))
         Assert.Equal(bb.qx, AppState.Patcher.GetEntryName("0000ABCD"))
