@@ -11,8 +11,7 @@ Public Class frmDownloadGame
         With Me.Brows1
             .Description = "Select a Path:"
             .RootFolder = Environment.SpecialFolder.MyComputer
-            .ShowDialog()
-            If .SelectedPath <> String.Empty Then
+            If .ShowDialog() = DialogResult.OK AndAlso .SelectedPath <> String.Empty Then
                 Me.TxPath.Text = .SelectedPath
                 ' Mid from position Len returns only the last character, so a backslash is added
                 ' only when the path does not already end in one.

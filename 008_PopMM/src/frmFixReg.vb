@@ -3,13 +3,12 @@ Public Class frmFixReg
     Private _drive As String
 
     ''' <summary>
-    ''' An empty SelectedPath means no folder was chosen, and nothing is written.
+    ''' A cancelled dialog or an empty SelectedPath means no folder was chosen, and nothing is written.
     ''' </summary>
     Private Sub brows_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MmButton1.Click
         Brows1.Description = "Locate PopMM Directory."
         Brows1.RootFolder = Environment.SpecialFolder.MyComputer
-        Brows1.ShowDialog()
-        If Brows1.SelectedPath <> String.Empty Then
+        If Brows1.ShowDialog() = DialogResult.OK AndAlso Brows1.SelectedPath <> String.Empty Then
             _path = Brows1.SelectedPath
             ' The last character must be "\". For example, "C:\popmm" becomes "C:\popmm\", while a
             ' drive root "C:\" is left as is.

@@ -44,10 +44,10 @@ Public Class PopMMToolsTests
         Loop
     End Sub
 
-    ' Closes the modal dialogs a job opens (folder browser, MsgBox), as a user would.
-    Friend Shared Function ClosingDialogs() As Timer
+    ' Answers the modal dialogs a job opens (folder browser, MsgBox), as a user would.
+    Friend Shared Function ClosingDialogs(Optional ByVal answer As DialogResult = DialogResult.Cancel) As Timer
         Dim closer As New Timer With {.Interval = 200, .Enabled = True}
-        AddHandler closer.Tick, Sub() Array.ForEach(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray(), Sub(f) f.Close())
+        AddHandler closer.Tick, Sub() Array.ForEach(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray(), Sub(f) f.DialogResult = answer)
         Return closer
     End Function
 
@@ -60,10 +60,18 @@ Public Class PopMMToolsTests
     <Fact>
     Public Sub FixRegistryWritesTheChosenFolderAndFindsTheGameThere()
         Dim game As String = NewFolder()
-        Using form As frmFixReg = OpenWith(Of frmFixReg)("MmButton1"), closer As Timer = ClosingDialogs()
+        Using form As frmFixReg = OpenWith(Of frmFixReg)("MmButton1")
             DirectCast(Part(form, "Brows1"), FolderBrowserDialog).SelectedPath = game
-            Click(Part(form, "MmButton1"))
+            Using closer As Timer = ClosingDialogs(DialogResult.OK)
+                Click(Part(form, "MmButton1"))
+            End Using
             Assert.False(form.Visible)
+            ' Opened again and the folder dialog cancelled: nothing is written, the form stays.
+            OpenWith(Of frmFixReg)("MmButton1")
+            Using closer As Timer = ClosingDialogs()
+                Click(Part(form, "MmButton1"))
+            End Using
+            Assert.True(form.Visible)
         End Using
         Assert.Equal(game & "\", Registry.GetValue(RegistryStore.KeyName(dn.LogLevel.Registry, "w1"), "Path", Nothing))
         Assert.Equal(game & Path.DirectorySeparatorChar, AppState.installDir)
