@@ -35,6 +35,7 @@ Public NotInheritable Class GameFileCopier
     Private Sub LoadFileList()
         Dim sr As IO.StreamReader = IO.File.OpenText(AppPaths.appPath & "pzchecksum.txt")
         Dim reader As TokenReader = New TokenReader(sr.ReadToEnd, "#")
+        sr.Close()
         Dim count As Long
         Dim token As String
 

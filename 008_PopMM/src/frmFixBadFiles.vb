@@ -23,6 +23,7 @@ Public Class frmFixBadFiles
 
         s = File.OpenText(LPath())
         d = New TokenReader(s.ReadToEnd, "|")
+        s.Close()
         lbState.Text = "Building list"
 
         Do While d.HasMore
@@ -136,6 +137,7 @@ Public Class frmFixBadFiles
         Dim l$
         s = File.OpenText(FileName)
         l = s.ReadLine
+        s.Close()
         If Not l = String.Empty Then
             Return l
         Else
