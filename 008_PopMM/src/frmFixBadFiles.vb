@@ -26,7 +26,8 @@ Public Class frmFixBadFiles
         s.Close()
         lbState.Text = "Building list"
 
-        Do While d.HasMore
+        arcFile = New String() {}
+        Do While d.HasMore AndAlso d.Current() <> String.Empty
             If Cancel Then CancelOut() : Return
             Application.DoEvents()
             ReDim Preserve arcFile(I)

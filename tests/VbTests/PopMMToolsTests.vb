@@ -88,8 +88,19 @@ Public Class PopMMToolsTests
             Assert.Equal("All files have been replaced.", DirectCast(Part(form, "lbState"), Label).Text)
             Assert.Equal({"sample.dat | " & "46cc0df55d22d6eb6c37cabbc09f5193" & " sould be ec096c2680da00f45a07d06eebd890aa"},
                          DirectCast(Part(form, "lstCorruptFiles"), ListBox).Items.Cast(Of String)())
+            Assert.Equal("Sample file, checked by its MD5." & vbLf, File.ReadAllText(target))
+            Dim state As Label = DirectCast(Part(form, "lbState"), Label)
+            Dim list As String = Path.Combine(AppPaths.GetAppPath(), "downloads", "filelist.txt")
+            Dim listed As String = File.ReadAllText(list)
+            Try
+                ' An empty list has no file to check.
+                File.WriteAllText(list, "")
+                Click(Part(form, "MmButton1"))
+                Assert.Equal("No file to patch.", state.Text)
+            Finally
+                File.WriteAllText(list, listed)
+            End Try
         End Using
-        Assert.Equal("Sample file, checked by its MD5." & vbLf, File.ReadAllText(target))
     End Sub
 
     <Fact>
