@@ -152,6 +152,7 @@ Public Class frmFixBadFiles
         Cancel = False
         FileDL = New FileDownloader
         ListArchives()
+        If Cancel Then CancelOut() : Return
         SearchBadFiles()
         If TotalBad > 0L Then
             ReplaceCorruptedFiles()
