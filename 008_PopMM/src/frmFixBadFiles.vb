@@ -110,6 +110,7 @@ Public Class frmFixBadFiles
         Dim I As Integer
         For I = 0 To arcFile.Length - 1
             If FileMD5(I).IsCorrupt Then
+                If Cancel Then CancelOut() : Return
                 ' verify if file exist
                 If File.Exists(AppPaths.appPath & FileMD5(I).FileName) Then
                     Kill(AppPaths.appPath & FileMD5(I).FileName)

@@ -93,6 +93,14 @@ Public Class PopMMToolsTests
             Dim list As String = Path.Combine(AppPaths.GetAppPath(), "downloads", "filelist.txt")
             Dim listed As String = File.ReadAllText(list)
             Try
+                ' Cancel pressed as the replacing starts: the file in hand is installed, the next is neither deleted nor fetched.
+                File.WriteAllText(target, "damaged")
+                File.WriteAllText(list, "sample.dat|sample.dat")
+                Dim cancel As EventHandler = Sub() If state.Text = "Replacing bad files" Then Click(Part(form, "MmButton2"))
+                AddHandler state.TextChanged, cancel
+                Click(Part(form, "MmButton1"))
+                RemoveHandler state.TextChanged, cancel
+                Assert.Equal("Canceled", state.Text)
                 ' An empty list has no file to check.
                 File.WriteAllText(list, "")
                 Click(Part(form, "MmButton1"))
