@@ -96,6 +96,7 @@ Public Class frmFixBadFiles
             If Not String.IsNullOrEmpty(targetDir) Then Directory.CreateDirectory(targetDir)
             If File.Exists(target) Then File.Delete(target)
             File.Move(DownloadPath, target)
+            TotalBad -= 1L
         Else
             File.Delete(DownloadPath)
             lstCorruptFiles.Items.Add(FileMD5(index).FileName & " | download does not match " & FileMD5(index).Hash)
@@ -122,7 +123,7 @@ Public Class frmFixBadFiles
             End If
         Next
 
-        lbState.Text = "All files have been replaced."
+        If TotalBad = 0L Then lbState.Text = "All files have been replaced." Else lbState.Text = TotalBad & " files could not be replaced."
         MmButton1.Enabled = True
         MmButton2.Enabled = False
 
