@@ -48,6 +48,7 @@ Public NotInheritable Class FileDownloader
 
     Public Sub DownloadWithProgress()
         Dim outFile As FileStream = Nothing
+        Dim fileResponse As WebResponse = Nothing
         Try
             _fileName = GetFilenameFromPath(Me._sourceUrl)
             Dim bytesread As Integer 'amount read per file.
@@ -60,7 +61,7 @@ Public NotInheritable Class FileDownloader
             ' FileMode.Create empties any existing file before the request is sent.
             outFile = New FileStream(Me._destinationPath, FileMode.Create, FileAccess.Write)
             Dim fileReq As WebRequest = WebRequest.Create(Me._sourceUrl)
-            Dim fileResponse As WebResponse = fileReq.GetResponse()
+            fileResponse = fileReq.GetResponse()
 
             RaiseEvent StartingDownload(fileResponse.ContentLength)
 
@@ -88,11 +89,12 @@ Public NotInheritable Class FileDownloader
             RaiseEvent DownloadCompleted()
 
         Catch ex As Exception
-            ' Any bytes already written stay on disk; only the handle is released.
+            ' Any bytes already written stay on disk; only the file's handle and the response are released.
             If outFile IsNot Nothing Then
                 outFile.Close()
                 outFile = Nothing
             End If
+            If fileResponse IsNot Nothing Then fileResponse.Close()
             RaiseEvent ErrorOccured(ex)
         End Try
     End Sub
