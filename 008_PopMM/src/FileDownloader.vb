@@ -73,8 +73,8 @@ Public NotInheritable Class FileDownloader
                 'Write bytes from the ftp stream to the file stream.
                 outFile.Write(readData, 0, bytesread)
                 totalBytesread += bytesread
-                ' Caps each progress report at the size announced in StartingDownload.
-                If fileResponse.ContentLength < totalBytesread Then
+                ' Caps each progress report at the size announced in StartingDownload, when one was (not -1).
+                If fileResponse.ContentLength >= 0 AndAlso fileResponse.ContentLength < totalBytesread Then
                     RaiseEvent ProgressChanged(fileResponse.ContentLength)
                 Else
                     RaiseEvent ProgressChanged(totalBytesread)
