@@ -41,8 +41,8 @@ Public Class MMCheckBox
             Left = 0
             Dim Top2 As Integer
             Dim Left2 As Integer
-            ' Uses the font's point size as the text height.
-            Top2 = Me.Height / 2 - Me.Font.Size / 2 - 1
+            ' Centres the caption's measured height the same way.
+            Top2 = Me.Height / 2 - .MeasureString(Text, Me.Font).Height / 2 - 1
             Left2 = Img.Width + 10
             .DrawImageUnscaled(IIf(Checked = True, checkedImage, uncheckedImage), Left, Top)
             .DrawString(Text, Me.Font, New SolidBrush(Me.ForeColor), Left2, Top2)
@@ -73,9 +73,9 @@ Public Class MMCheckBox
         Dim Sizes As Drawing.SizeF = grafic.MeasureString(Text, Me.Font)
         Dim newHeight As Integer
         Dim newWidth As Integer
-        ' Height is the image height plus 10 when the image is taller than the text, else the font
-        ' point size plus 10. Width adds a 10-pixel gap, e.g. 14 + 10 + 60 = 84.
-        newHeight = IIf(img.Height > Sizes.Height, img.Height + 10, Me.Font.Size + 10)
+        ' Height is the image height plus 10 when the image is taller than the text, else the
+        ' measured text height plus 10. Width adds a 10-pixel gap, e.g. 14 + 10 + 60 = 84.
+        newHeight = IIf(img.Height > Sizes.Height, img.Height + 10, Sizes.Height + 10)
         Me.Height = newHeight
         newWidth = img.Width + 10 + Sizes.Width
         Me.Width = newWidth

@@ -36,9 +36,9 @@ Public Class MMRadiobutton
         ' give 12 - 7 - 1 = 4.
         Dim imageYoffset As Int32 = Me.Height / 2 - currentImage.Height / 2 - 1
         Dim imageXOffset As Int32 = 0
-        ' Uses the font size in points, not the measured text height. Example: Height 24 and size
-        ' 8.25 give 6.875, stored as 7.
-        Dim textYoffset As Int32 = Me.Height / 2 - Me.Font.Size / 2 - 1
+        ' Centres the measured text height the same way. Example: Height 24 and text height 14
+        ' give 12 - 7 - 1 = 4.
+        Dim textYoffset As Int32 = Me.Height / 2 - myGraphic.MeasureString(Me.Text, Me.Font).Height / 2 - 1
         ' This 10-pixel gap matches the one added in ResizeControl.
         Dim textXOffset As Int32 = currentImage.Width + 10
         myGraphic.DrawImageUnscaled(IIf(Me.Checked, checkedImage, uncheckedImage), imageXOffset, imageYoffset)
@@ -66,7 +66,7 @@ Public Class MMRadiobutton
         Dim offScreen As Graphics = Me.CreateGraphics
         Dim textSize As SizeF = offScreen.MeasureString(Me.Text, Me.Font)
         ' Height follows whichever is taller, the image or the measured text, plus 10.
-        Dim h As Int32 = IIf(currentImage.Height > textSize.Height, currentImage.Height + 10, Me.Font.Size + 10)
+        Dim h As Int32 = IIf(currentImage.Height > textSize.Height, currentImage.Height + 10, textSize.Height + 10)
         Me.Height = h
         Dim w As Int32 = currentImage.Width + 10 + textSize.Width
         Me.Width = w

@@ -17,14 +17,19 @@ Public Class MMControlsTests
         Return b.GetPixel(x, y).ToArgb()
     End Function
 
+    Private Shared Function BottomRow(c As Control) As IEnumerable(Of Integer)
+        Return Enumerable.Range(0, c.Width).Select(Function(x) PixelAt(c, x, c.Height - 1))
+    End Function
+
     Private Shared Sub Click(c As Control)
         c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
     <Fact>
     Public Sub EachControlShowsOnAFormAndCheckControlsSwitchPicturesOnClick()
-        Dim check As New MMCheckBox With {.Text = "check"}
-        Dim radio As New MMRadiobutton With {.Text = "radio"}
+        ' A large font: the captions' text is taller than the pictures.
+        Dim check As New MMCheckBox With {.Font = New Font(FontFamily.GenericSansSerif, 30), .Text = "check, gy"}
+        Dim radio As New MMRadiobutton With {.Font = New Font(FontFamily.GenericSansSerif, 30), .Text = "radio, gy"}
         Using f As New Form()
             f.Controls.AddRange(New Control() {New MMButton With {.Text = "b"}, check, radio, New MMGroupBox, New MMProgressBar With {.Max = 10, .Value = 5}, New MMTextScroller, New MMTreeView})
             f.Show()
@@ -37,6 +42,8 @@ Public Class MMControlsTests
                 Click(box)
                 Assert.True(box.Checked)
                 Assert.Equal(Color.Red.ToArgb(), PixelAt(box, 2, box.Height \ 2))
+                ' The caption fits: nothing of it reaches the bottom row.
+                Assert.All(BottomRow(box), Sub(p) Assert.Equal(f.BackColor.ToArgb(), p))
             Next
         End Using
     End Sub
