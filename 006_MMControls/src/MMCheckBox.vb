@@ -71,6 +71,7 @@ Public Class MMCheckBox
         Dim grafic As Drawing.Graphics
         grafic = Me.CreateGraphics
         Dim Sizes As Drawing.SizeF = grafic.MeasureString(Text, Me.Font)
+        grafic.Dispose()
         Dim newHeight As Integer
         Dim newWidth As Integer
         ' Height is the image height plus 10 when the image is taller than the text, else the
