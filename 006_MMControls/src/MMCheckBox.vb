@@ -45,7 +45,9 @@ Public Class MMCheckBox
             Top2 = Me.Height / 2 - .MeasureString(Text, Me.Font).Height / 2 - 1
             Left2 = Img.Width + 10
             .DrawImageUnscaled(IIf(Checked = True, checkedImage, uncheckedImage), Left, Top)
-            .DrawString(Text, Me.Font, New SolidBrush(Me.ForeColor), Left2, Top2)
+            Using TextBrush As New SolidBrush(Me.ForeColor)
+                .DrawString(Text, Me.Font, TextBrush, Left2, Top2)
+            End Using
         End With
     End Sub
 

@@ -177,7 +177,9 @@ Public Class MMGroupBox
             Dim X2 As Integer = Grootte.Width + 5
             Dim Y2 As Integer = Grootte.Height + 5
             GrF.FillRectangle(New SolidBrush(color7), New Rectangle(2, 3, X2 - 2, Y2 - 3))
-            GrF.DrawString(Text, New Font("Arial", 8), New SolidBrush(Me.ForeColor), 3, 4)
+            Using CaptionFont As New Font("Arial", 8), CaptionBrush As New SolidBrush(Me.ForeColor)
+                GrF.DrawString(Text, CaptionFont, CaptionBrush, 3, 4)
+            End Using
             GrF.DrawLine(New Pen(color5), 3, Y2, X2, Y2)
             GrF.DrawLine(New Pen(color9), 2, 2, 2, Y2)
             GrF.DrawLine(New Pen(color8), 2, Y2, 2, Y2)

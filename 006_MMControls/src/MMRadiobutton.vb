@@ -42,7 +42,9 @@ Public Class MMRadiobutton
         ' This 10-pixel gap matches the one added in ResizeControl.
         Dim textXOffset As Int32 = currentImage.Width + 10
         myGraphic.DrawImageUnscaled(IIf(Me.Checked, checkedImage, uncheckedImage), imageXOffset, imageYoffset)
-        myGraphic.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), textXOffset, textYoffset)
+        Using textBrush As New SolidBrush(Me.ForeColor)
+            myGraphic.DrawString(Me.Text, Me.Font, textBrush, textXOffset, textYoffset)
+        End Using
 
     End Sub
 
