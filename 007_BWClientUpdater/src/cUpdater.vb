@@ -14,7 +14,7 @@ Public Class cCRC32
 
   Public Function getCrc32File(ByVal fName As String) As String
     If System.IO.File.Exists(fName) Then
-      Return makeHex(GetCrc32(New System.IO.FileStream(fName, IO.FileMode.Open)))
+      Return makeHex(GetCrc32(New System.IO.FileStream(fName, IO.FileMode.Open, IO.FileAccess.Read)))
     Else
       ' A missing file yields "FFFFFFFF".
       Return makeHex(-1)

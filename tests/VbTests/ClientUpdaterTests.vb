@@ -20,7 +20,13 @@ Public Class ClientUpdaterTests
         File.WriteAllText(sample, "Sample file, new version." & vbCrLf)
         File.SetLastWriteTimeUtc(sample, New DateTime(2001, 1, 1))
         AddPopMMStandIn()
-        Run("PopClientUpdater.exe", Updates & "client/ " & Updates & "client/crc.txt")
+        ' Read-only, for root too (the immutable attribute): the check only has to read it.
+        Diagnostics.Process.Start("chattr", "+i " & sample).WaitForExit()
+        Try
+            Run("PopClientUpdater.exe", Updates & "client/ " & Updates & "client/crc.txt")
+        Finally
+            Diagnostics.Process.Start("chattr", "-i " & sample).WaitForExit()
+        End Try
         Assert.Equal(New DateTime(2001, 1, 1), File.GetLastWriteTimeUtc(sample))
         Assert.NotNull(PopMMStartedFrom())
     End Sub
