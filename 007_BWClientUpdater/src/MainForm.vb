@@ -43,7 +43,7 @@ Public Class MainForm
             If CRC(i).file_crc <> CRCChk.getCrc32File(Application.StartupPath & "\" & CRC(i).File_x) Then
                 ' only download files that have changed
                 If CRC(i).File_x.Length > 0 AndAlso IsInsideStartupPath(CRC(i).File_x) Then
-                    iX = InStr(CRC(i).File_x, "\")
+                    iX = InStrRev(CRC(i).File_x, "\")
                     If iX > 0 Then
                         CheckDirectoryExists(Microsoft.VisualBasic.Left(CRC(i).File_x, iX - 1)) ' check down level directories
                     End If

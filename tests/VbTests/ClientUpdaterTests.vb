@@ -12,6 +12,9 @@ Public Class ClientUpdaterTests
         Assert.Equal("", Run("PopClientUpdater.exe", Updates & "client/ " & Updates & "client/crc.txt"))
         Assert.Equal("Sample file, new version." & vbCrLf, File.ReadAllText(Path.Combine(dir, "Sample.txt")))
         Assert.Equal(dir & Path.DirectorySeparatorChar, PopMMStartedFrom())
+        ' A listed file two folders down, neither folder there yet.
+        Assert.Equal("", Run("PopClientUpdater.exe", Updates & "client/ " & Updates & "client/crc-deep.txt"))
+        Assert.Equal("Sample file, new version." & vbCrLf, File.ReadAllText(Path.Combine(dir, "Maps", "Deep", "Sample.txt")))
     End Sub
 
     <Fact>
