@@ -33,6 +33,7 @@ Public Class MainForm
             CRC(nCRC).File_x = CRCList.getNext
             CRC(nCRC).file_crc = CRCList.getNext
         Loop
+        SReader.Close()
         CRCCheckAndUpdate()
     End Sub
     Public Sub CRCCheckAndUpdate()
