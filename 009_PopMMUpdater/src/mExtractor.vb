@@ -26,12 +26,7 @@ Module mExtractor
                 Loop
                 fout.Close()
             End If
-            Try
-                entry = st.GetNextEntry()
-            Catch ex As Exception
-                'Complete!
-                entry = Nothing
-            End Try
+            entry = st.GetNextEntry()
         Loop
         If st Is Nothing = False Then
             st.Close()

@@ -23,4 +23,13 @@ Public Class PopMMUpdaterTests
         Assert.Contains("ENTER: System.Windows.Forms.Form:OnShown", trace)
         Assert.True(File.Exists(Path.Combine(dir, "Update", "Notes.txt")))
     End Sub
+
+    <Fact>
+    Public Sub PopMMUpdaterStartsNoPopMMFromAnArchiveCutShort()
+        AddPopMMStandIn()
+        ' Truncated.zip ends within the header of its second file.
+        Run("PopMMUpdater.exe", Updates & "Truncated.zip")
+        Assert.True(File.Exists(Path.Combine(dir, "Truncated", "One.txt")))
+        Assert.Null(PopMMStartedFrom())
+    End Sub
 End Class
