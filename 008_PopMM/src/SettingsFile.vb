@@ -34,10 +34,9 @@ Public NotInheritable Class SettingsFile
         entryCount = 0
         Dim line As String = String.Empty
         While Not EOF(fileNumber)
-            ' Input reads one delimited field at a time, so a comma ends a value just as a line
-            ' end does.
-            Input(fileNumber, line)
-            ' SaveFile ends each entry with the line separator, so a field can hold several entries.
+            ' LineInput reads a whole line, commas included.
+            line = LineInput(fileNumber)
+            ' SaveFile ends each entry with the line separator, so a line can hold several entries.
             ' Entries without the separator are skipped. The key is the text before its first
             ' occurrence, and the value starts right after it. A repeated key keeps its last value.
             For Each entry As String In Split(line, StringTable.GetString(98197526))

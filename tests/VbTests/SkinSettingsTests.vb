@@ -122,6 +122,12 @@ Public Class SkinSettingsTests
         Part(Of ListBox)("BL_Users").SelectedItem = "troll"
         Raise("BL_Users", "OnDoubleClick")
         Assert.Empty(AppState.IgnoreList)
+        ' A comma is part of the saved value, not its end.
+        Part(Of TextBox)("BL_Inp").Text = "Smith, J"
+        Raise("BL_Add", "OnClick")
+        Assert.Equal("Smith, J", Saved("PopMMBlockList"))
+        Part(Of ListBox)("BL_Users").SelectedItem = "Smith, J"
+        Raise("BL_Users", "OnDoubleClick")
 
         ' The user tree's menu puts a user on the alert list that the buddy alerts read.
         Dim tree As TreeView = main.GetNavigationTree()
