@@ -80,6 +80,7 @@ Public NotInheritable Class ArchiveIndex
                     _readStream.Seek(offset - 1, System.IO.SeekOrigin.Begin)
                     buffer = reader.ReadBytes(length)
                 Catch ex As Exception
+                    Return False
                 Finally
                     If Not _readStream Is Nothing Then _readStream.Close()
                 End Try
@@ -90,6 +91,7 @@ Public NotInheritable Class ArchiveIndex
                     writer = New System.IO.BinaryWriter(_writeStream)
                     writer.Write(buffer)
                 Catch ex As Exception
+                    Return False
                 Finally
                     If Not _writeStream Is Nothing Then _writeStream.Close()
                 End Try

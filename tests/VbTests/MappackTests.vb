@@ -180,6 +180,12 @@ Public Class MappackTests
         Assert.Equal("LVL1", File.ReadAllText(AppPaths.appPath & "Temp\extracted"))
         Assert.Equal("LVL1", File.ReadAllText(AppPaths.appPath & "Temp\replaced"))
         Assert.False(archive.ExtractFile("missing.dat", AppPaths.appPath & "Temp\missing"))
+        ' Nothing extracted when the destination cannot be written or the archive is gone since Load.
+        Assert.False(archive.ExtractFile("LEVEL.DAT", AppPaths.appPath & "Temp\no folder\extracted"))
+        File.Copy(AppState.Patcher.GetBasePath() & "/sample.pak", AppPaths.appPath & "Temp\gone.pak", True)
+        archive.Load(AppPaths.appPath & "Temp\gone.pak")
+        File.Delete(AppPaths.appPath & "Temp\gone.pak")
+        Assert.False(archive.ExtractFile("LEVEL.DAT", AppPaths.appPath & "Temp\gone"))
     End Sub
 
     <Fact>
