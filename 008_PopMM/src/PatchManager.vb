@@ -193,6 +193,7 @@ Partial Public NotInheritable Class PatchManager
                     AppState.Config.SetValue(qv.qk, 1)
                     AppState.Config.SetValue(qv.ql, 1)
                     AppState.Config.SaveFile(String.Empty)
+                    result = True
 
                 Catch ex As Exception
                     ' Any failure during purge, extract or save puts back the backups of all 16
@@ -235,6 +236,7 @@ Partial Public NotInheritable Class PatchManager
             AppState.Config.SetValue(qv.qk, 0)
             AppState.Config.SaveFile(String.Empty)
             _lines.ResetToTemplate()
+            result = True
 
         Catch ex As Exception
             MsgBox("Purge Exception occured: " & ex.Message & " - Halting Command And Destroy")

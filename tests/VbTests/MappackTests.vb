@@ -193,7 +193,7 @@ Public Class MappackTests
         InstallGame()
         Dim slot1 As String = AppState.Patcher.FileNames(1) & "." & bb.qh
 
-        AppState.Patcher.ApplyEntry(SampleKey)
+        Assert.True(AppState.Patcher.ApplyEntry(SampleKey))
         Assert.Equal("LVL1", File.ReadAllText(game & bb.ql & slot1))
         Assert.Equal("HDR1", File.ReadAllText(game & bb.ql & AppState.Patcher.FileNames(1) & "." & bb.qi))
         Assert.False(File.Exists(game & bb.qj & slot1))
@@ -204,7 +204,7 @@ Public Class MappackTests
         Assert.Equal("text 721", names(721))
         Assert.Equal("1", AppState.Config.GetOrSetValue(qv.qk, "0"))
 
-        AppState.Patcher.RestoreBackups()
+        Assert.True(AppState.Patcher.RestoreBackups())
         For i As Integer = 1 To 16
             Assert.Equal("game level " & i, File.ReadAllText(game & bb.qj & AppState.Patcher.FileNames(i) & "." & bb.qh))
             Assert.Equal("game header " & i, File.ReadAllText(game & bb.qj & AppState.Patcher.FileNames(i) & "." & bb.qi))
