@@ -65,14 +65,17 @@ namespace ClientRepair
             set
             {
                 myURLDownloader.DownloadStreamEventHandler handler = new myURLDownloader.DownloadStreamEventHandler(this.UDownloadComplete);
+                myURLDownloader.DownloadErrorEventHandler handler2 = new myURLDownloader.DownloadErrorEventHandler(this.UDownloadError);
                 if (this._UPdDownloader != null)
                 {
                     this._UPdDownloader.DownloadStream -= handler;
+                    this._UPdDownloader.DownloadError -= handler2;
                 }
                 this._UPdDownloader = value;
                 if (this._UPdDownloader != null)
                 {
                     this._UPdDownloader.DownloadStream += handler;
+                    this._UPdDownloader.DownloadError += handler2;
                 }
             }
         }
@@ -113,6 +116,15 @@ namespace ClientRepair
                 Interaction.MsgBox("WARNING: Updater executable is missing!", MsgBoxStyle.OkOnly, null);
                 ProjectData.EndApp();
             }
+        }
+
+        /// <summary>
+        /// Handles a failed update check: the update list could not be read.
+        /// </summary>
+        public void UDownloadError(ref Exception errorObject)
+        {
+            Interaction.MsgBox("WARNING: Update check failed: " + errorObject.Message, MsgBoxStyle.OkOnly, null);
+            ProjectData.EndApp();
         }
 
         /// <summary>

@@ -33,13 +33,13 @@ public class ClientRepairTests : IDisposable
     }
 
     // Runs ClientRepair; returns the text of the first MsgBox it shows (Mono's trace prints the call), or "" when
-    // it ends without one.
-    private string Run()
+    // it ends without one. "from" is the server it asks (the sample data by default).
+    private string Run(WebServer.Server from = null)
     {
         ProcessStartInfo info = new ProcessStartInfo("mono", "--trace=M:Microsoft.VisualBasic.Interaction:MsgBox \"" + Path.Combine(dir, "ClientRepair.exe") + "\"");
         info.UseShellExecute = false;
         info.RedirectStandardOutput = true;
-        info.EnvironmentVariables["http_proxy"] = "http://127.0.0.1:" + server.Port;
+        info.EnvironmentVariables["http_proxy"] = "http://127.0.0.1:" + (from ?? server).Port;
         info.EnvironmentVariables["MONO_IOMAP"] = "all";
         using (Process p = Process.Start(info))
         {
@@ -83,5 +83,19 @@ public class ClientRepairTests : IDisposable
     public void WithoutTheUpdaterBesideItShowsItsWarning()
     {
         Assert.Contains("WARNING: Updater executable is missing!", Run());
+    }
+
+    [Fact]
+    public void WhenTheUpdateListCannotBeReadShowsTheError()
+    {
+        WebServer.Server empty = new WebServer.Server(dir, 0); // serves no update list: ver.php answers 404
+        try
+        {
+            Assert.Contains("404", Run(empty));
+        }
+        finally
+        {
+            empty.Stop();
+        }
     }
 }
