@@ -75,7 +75,7 @@ namespace org.talbetec.dispatching {
                     order = tasks.Dequeue();
                 }
                 if (order != null) {
-                    Action method = order.getMethod();
+                    Delegate method = order.getMethod();
                     if (method != null) {
                         try {
                             method.DynamicInvoke(order.getArgs());
@@ -103,7 +103,7 @@ namespace org.talbetec.dispatching {
         /// </summary>
         /// <param name="method">the command to execute</param>
         /// <param name="args">the arguments for the command</param>
-        public static void invoke(Action method, Object[] args) {
+        public static void invoke(Delegate method, Object[] args) {
             invoke(new Task(method, args));
         }
 
@@ -131,7 +131,7 @@ namespace org.talbetec.dispatching {
     public class Task {
 
         //Instance Variables
-        private Action method;
+        private Delegate method;
         private Object[] args;
 
         /// <summary>
@@ -150,7 +150,7 @@ namespace org.talbetec.dispatching {
         /// </summary>
         /// <param name="method">the method for the task to invoke</param>
         /// <param name="args">the argument for the method</param>
-        public Task(Action method, Object[] args) {
+        public Task(Delegate method, Object[] args) {
             this.method = method;
             this.args = args;
         }
@@ -159,7 +159,7 @@ namespace org.talbetec.dispatching {
         /// Returns the method the task will invoke
         /// </summary>
         /// <returns>the method the task will invoke</returns>
-        public Action getMethod() {
+        public Delegate getMethod() {
             return method;
         }
 

@@ -18,7 +18,7 @@ public class DispatcherTests
     }
 
     [Fact]
-    public void QueuedActionRunsOnTheUiThreadAndIsHeldWhileStopped()
+    public void QueuedActionRunsOnTheUiThreadWithItsArgumentsAndIsHeldWhileStopped()
     {
         Application.DoEvents();
         Dispatcher.InitDispatcher();
@@ -26,6 +26,10 @@ public class DispatcherTests
         new Thread(() => Dispatcher.invoke(() => ranOn = Thread.CurrentThread.ManagedThreadId)).Start();
         Assert.True(PumpUntil(() => ranOn != 0));
         Assert.Equal(Thread.CurrentThread.ManagedThreadId, ranOn);
+        string got = null;
+        Dispatcher.invoke(new Action<string>(text => got = text), new object[] { "argument" });
+        Assert.True(PumpUntil(() => got != null));
+        Assert.Equal("argument", got);
 
         Dispatcher.StopDispatching();
         bool held = false;
