@@ -35,9 +35,9 @@ namespace org.talbetec.simplesock
         {
             if (socket != null)
             {
+                listening = false;
                 socket.Close();
                 socket = new Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp);
-                listening = false;
             }
         }
 
@@ -125,6 +125,8 @@ namespace org.talbetec.simplesock
             }
             catch (Exception ex)
             {
+                if (!listening) // stop was called.
+                    return;
                 throwError(SS_ERROR.SSE_ReceiveFailed, "Receiving data failes: " + ex.Message);
             }
 

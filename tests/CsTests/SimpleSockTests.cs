@@ -78,7 +78,9 @@ public class SimpleSockTests
         var receiver = new SSUdpClient();
         var sender = new SSUdpClient();
         string got = null, from = null;
+        SS_ERROR? error = null;
         receiver.onDataReceived += (s, data, ip, port) => { got = Encoding.ASCII.GetString(data); from = ip; };
+        receiver.onError += (s, e, m) => error = e;
         receiver.startListening();
         sender.sendData("127.0.0.1", receiver.getListenPort(), Encoding.ASCII.GetBytes("ping"));
         try
@@ -88,6 +90,7 @@ public class SimpleSockTests
             Assert.Equal("127.0.0.1", from);
         }
         finally { receiver.stop(); sender.stop(); }
+        Assert.False(PumpUntil(() => error != null, 300), "stopping raised " + error);
     }
 
     [Fact]
