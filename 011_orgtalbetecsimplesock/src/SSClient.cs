@@ -201,7 +201,8 @@ namespace org.talbetec.simplesock
 
                     while (sendqueue.Count > 0)
                     {
-                        var data = sendqueue.Dequeue();
+                        byte[] data;
+                        lock (sendqueue) data = sendqueue.Dequeue();
                         if (data != null)
                         {
                             client.Client.Send(data);
@@ -329,7 +330,7 @@ namespace org.talbetec.simplesock
             }
 
             if (b != null)
-                sendqueue.Enqueue(b);
+                lock (sendqueue) sendqueue.Enqueue(b);
         }
     }
 }

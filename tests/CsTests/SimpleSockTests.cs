@@ -5,6 +5,7 @@ using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
+using System.Threading;
 using Microsoft.CSharp;
 using org.talbetec.simplesock;
 using Xunit;
@@ -45,6 +46,13 @@ public class SimpleSockTests
             Assert.Equal("hello", serverGot);
             Assert.Equal("world", clientGot);
             Assert.Equal(CONNECT_STATE.CS_Connected, client.getConnectionState());
+
+            // the send thread takes from the queue while this thread adds to it
+            int total = 0;
+            serverSide.onStringData += (s, text) => total += text.Length;
+            for (int i = 0; i < 300000; i++) { client.send("x"); if (i % 10 == 0) Thread.SpinWait(2000); }
+            PumpUntil(() => total == 300000, 30000);
+            Assert.Equal(300000, total);
         }
         finally
         {
