@@ -318,7 +318,7 @@ namespace org.talbetec.simplesock
                 }
             }
 
-            state = CONNECT_STATE.CS_Disconnected;
+            setState(CONNECT_STATE.CS_Disconnected);
         }
 
         public void send(byte[] b)
