@@ -282,13 +282,9 @@ Public Class RandomMap
                         headspell = Rnd(1, 3)
                         If headspell = 1 Then
                             headspell = Rnd(rms.Commands(j).FromParameters(5), rms.Commands(j).ToParameters(5))
-                        End If
-
-                        If headspell = 2 Then
+                        ElseIf headspell = 2 Then
                             headspell = Rnd(rms.Commands(j).FromParameters(6), rms.Commands(j).ToParameters(6))
-                        End If
-
-                        If headspell = 3 Then
+                        ElseIf headspell = 3 Then
                             headspell = Rnd(rms.Commands(j).FromParameters(7), rms.Commands(j).ToParameters(7))
                         End If
 

@@ -7,9 +7,9 @@ Public Class RmgTests
 
     Private Shared ReadOnly SamplePath As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "RmgSample.txt")
 
-    Private Shared Function Generate(script As RandomMapScript, Optional stats As Boolean = False) As RandomMap
+    Private Shared Function Generate(script As RandomMapScript, Optional stats As Boolean = False, Optional seed As Integer = 42) As RandomMap
         Dim map As New RandomMap()
-        Assert.True(map.GenerateMap(script, 4, 42, stats), map.ErrorText)
+        Assert.True(map.GenerateMap(script, 4, seed, stats), map.ErrorText)
         Return map
     End Function
 
@@ -28,6 +28,17 @@ Public Class RmgTests
         Assert.Contains("Players : 4" & vbCrLf, map.Statistics)
         Assert.Contains("Heads : 1" & vbCrLf, map.Statistics)
         Assert.Equal(map.GetLevelFile(), Generate(script).GetLevelFile())
+        ' A head's spell comes from one of its three ranges (values 6, 7 and 8), drawn at random: over a few seeds each shows.
+        Dim heads As New RandomMapScript()
+        Assert.True(heads.CompileRMS("Island: 2, 0, 60, 15, 10, 10, 117, 117" & vbLf & "Head: 1, 10, 5, 5, 10, 2, 20, 30, 10, 10, 117, 117", Nothing))
+        Dim spells As New SortedSet(Of Byte)
+        For seed = 1 To 12
+            Dim level = Generate(heads, seed:=seed).GetLevelFile()
+            For record = 81987 To level.Length - 55 Step 55
+                If level(record) = 2 AndAlso level(record + 1) = 6 AndAlso level(record + 7) = 11 Then spells.Add(level(record + 8))
+            Next
+        Next
+        Assert.Equal(New Byte() {2, 20, 30}, spells)
     End Sub
 
     <Fact>
