@@ -1263,7 +1263,7 @@ donestatspois:
 
         ' Statistics is only appended to, so each run adds its report after any text already
         ' there.
-        Statistics = Statistics & "Land : " & pStatistics.LandMass & " (" & ((pStatistics.LandMass * 100) \ 16000) & "%)" & vbCrLf
+        Statistics = Statistics & "Land : " & pStatistics.LandMass & " (" & ((pStatistics.LandMass * 100) \ 16384) & "%)" & vbCrLf
         Statistics = Statistics & "Islands : " & pStatistics.Islands & vbCrLf
 
         For i = 1 To Math.Min(4, pStatistics.Islands)
