@@ -62,8 +62,8 @@ Public Class RandomMapScript
 
     Public Function LoadRMS(ByVal Filename As String) As Boolean
         Try
-            ' The test is case-sensitive, so ".TXT" is read as a binary file.
-            If Filename.EndsWith(".txt") Then
+            ' A ".txt" file, in any case, is a text script; any other is read as binary.
+            If Filename.ToLower.EndsWith(".txt") Then
                 'Compile
                 Return CompileRMS(My.Computer.FileSystem.ReadAllText(Filename), Errors)
             End If
@@ -149,7 +149,7 @@ Public Class RandomMapScript
                 CCommand = 0
                 CLine = VLLines(i)
                 If CLine.Length > 0 Then
-                    Select Case CLine.Substring(0, 2)
+                    Select Case Left(CLine, 2)
                         ' These prefixes mark lines that are skipped: they are not stored and are
                         ' not errors.
                         Case "//"
@@ -320,6 +320,7 @@ Public Class RandomMapScript
                 If Noparms > UBound(Parm) Then
                     ScriptError = ScriptError & vbCrLf & "Line: " & Line + 1 & " Too many parameters! "
                     ScriptErr = True
+                    Exit Sub
                 End If
 
                 'Get a variable Parm
@@ -374,6 +375,8 @@ Public Class RandomMapScript
                 Parm(Noparms, 1) = Replace(Parm(Noparms, 1), "off", "0")
                 Parm(Noparms, 0) = Replace(Parm(Noparms, 0), "on", "1")
                 Parm(Noparms, 1) = Replace(Parm(Noparms, 1), "on", "1")
+                Parm(Noparms, 0) = Replace(Parm(Noparms, 0), "#", "") 'Remove any # characters
+                Parm(Noparms, 1) = Replace(Parm(Noparms, 1), "#", "")
 
                 For KChar = 0 To 1
                     ' Each character is checked separately; "-" is allowed so that negative
@@ -389,9 +392,7 @@ Public Class RandomMapScript
                     Next LoopChar
                 Next KChar
 
-                Parm(Noparms, 0) = Replace(Parm(Noparms, 0), "#", "") 'Remove any # characters
                 Parm(Noparms, 0) = Replace(Parm(Noparms, 0), ":", "") 'Remove any : characters
-                Parm(Noparms, 1) = Replace(Parm(Noparms, 1), "#", "")
                 Parm(Noparms, 1) = Replace(Parm(Noparms, 1), ":", "")
 
                 'set last pointer
