@@ -70,19 +70,19 @@ Public Class cBuildings
                 If OffsetZ = 2 Then
                     V.z = V.z - 1
                 End If
-                ' Anything moved past tile 127 wraps to tile 1, and anything below 1 wraps to 127.
-                ' A wrap drops the fractional centring offset.
-                If V.x > 127 Then
-                    V.x = 1
+                ' Tiles wrap with the land's period of 128: 128 becomes 0 and -1 becomes 127. A wrap
+                ' keeps the fractional centring offset.
+                If V.x >= 128 Then
+                    V.x = V.x - 128
                 End If
-                If V.x < 1 Then
-                    V.x = 127
+                If V.x < 0 Then
+                    V.x = V.x + 128
                 End If
-                If V.z > 127 Then
-                    V.z = 1
+                If V.z >= 128 Then
+                    V.z = V.z - 128
                 End If
-                If V.z < 1 Then
-                    V.z = 127
+                If V.z < 0 Then
+                    V.z = V.z + 128
                 End If
                 Building(u).Mesh.SetPosition((V.x * 32), Boss.Land.Lx.GetHeight(V.x * 32, V.z * 32), (V.z * 32))
             End If

@@ -247,8 +247,8 @@ Public Class cLands
     End Sub
 
     ''' <summary>
-    ''' SX and SZ stay within 0 to 127, e.g. -1 becomes 126 and 128 becomes 1. Indices wrap with
-    ''' period 127: SX = 5 and DX = 126 give 131, and (130 Mod 127) + 1 = 4. A sum of 0 stays 0.
+    ''' SX and SZ stay within 0 to 127, e.g. -1 becomes 127 and 128 becomes 0. Indices wrap with
+    ''' period 128: SX = 5 and DX = 126 give 131, and 131 Mod 128 = 3.
     ''' </summary>
     Public Sub OffsetLandPoints(ByVal OffsetX As Integer, ByVal OffsetZ As Integer)
         ' Given a flag of movement, displace the environment grid
@@ -260,16 +260,16 @@ Public Class cLands
         If OffsetX = 2 Then SX = SX - 1
         If OffsetZ = 1 Then SZ = SZ + 1
         If OffsetZ = 2 Then SZ = SZ - 1
-        If SX < 0 Then SX += 127
-        If SZ < 0 Then SZ += 127
-        If SX > 127 Then SX -= 127
-        If SZ > 127 Then SZ -= 127
+        If SX < 0 Then SX += 128
+        If SZ < 0 Then SZ += 128
+        If SX > 127 Then SX -= 128
+        If SZ > 127 Then SZ -= 128
         For DX = 0 To 127
             For DZ = 0 To 127
                 XX = SX + DX
                 ZX = SZ + DZ
-                XX = ((XX - 1) Mod 127) + 1
-                ZX = ((ZX - 1) Mod 127) + 1
+                XX = XX Mod 128
+                ZX = ZX Mod 128
                 MapOfs(XX, ZX) = Map(DX, DZ)
                 If MapOfs(XX, ZX) > 0 Then
                     SetLandHeight(XX, ZX, ((MapOfs(XX, ZX) / 6) + 3 + MapBase(XX, ZX)))

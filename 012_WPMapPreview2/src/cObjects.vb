@@ -389,12 +389,12 @@ Public Class cObjects
                 If OffsetZ = 1 Then tmp.z = tmp.z + 1
                 If OffsetZ = 2 Then tmp.z = tmp.z - 1
 
-                ' Positions wrap inside 1 to 127. Stepping past 127 lands on 1, and stepping below
-                ' 1 lands on 127.
-                If tmp.x > 127 Then tmp.x = 1
-                If tmp.x < 1 Then tmp.x = 127
-                If tmp.z > 127 Then tmp.z = 1
-                If tmp.z < 1 Then tmp.z = 127
+                ' Positions wrap inside 0 to 128, as the land does. Stepping to 128 lands on 0, and
+                ' stepping below 0 lands on 127.
+                If tmp.x >= 128 Then tmp.x -= 128
+                If tmp.x < 0 Then tmp.x += 128
+                If tmp.z >= 128 Then tmp.z -= 128
+                If tmp.z < 0 Then tmp.z += 128
 
 
                 ' The height is sampled again at the new point, so objects stay on the terrain.

@@ -45,12 +45,12 @@ Public Class cUnits
                 If OffsetX = 2 Then Check.x = Check.x - 1
                 If OffsetZ = 1 Then Check.z = Check.z + 1
                 If OffsetZ = 2 Then Check.z = Check.z - 1
-                ' Cells wrap within 1 to 127, so stepping past 127 lands on 1 and stepping below 1
-                ' lands on 127.
-                If Check.x > 127 Then Check.x = 1
-                If Check.x < 1 Then Check.x = 127
-                If Check.z > 127 Then Check.z = 1
-                If Check.z < 1 Then Check.z = 127
+                ' Cells wrap within 0 to 128, as the land does, so stepping to 128 lands on 0 and
+                ' stepping below 0 lands on 127.
+                If Check.x >= 128 Then Check.x -= 128
+                If Check.x < 0 Then Check.x += 128
+                If Check.z >= 128 Then Check.z -= 128
+                If Check.z < 0 Then Check.z += 128
                 ' Height is read again so the unit stays on the terrain at its new cell.
                 Unit(C).Mesh.SetPosition(Check.x * 32, Boss.Land.Lx.GetHeight(Check.x * 32, Check.z * 32), Check.z * 32)
             End If

@@ -113,7 +113,8 @@ Public Class MapPreviewTests
 
     <Fact>
     Public Sub WPMapViewerKeysScrollLandAndObjectsOneCellAndWrap()
-        Dim level = WriteLevel(Function(cell) 800, Unit(1, 5, 255, 60, 60))
+        ' Height 600 + 6 * (column + row): the land at a cell is 103 + column + row.
+        Dim level = WriteLevel(Function(cell) CShort(600 + 6 * (cell Mod 128 + cell \ 128)), Unit(1, 5, 255, 60, 60))
         Using f As New Form(), viewer As New WPMapViewer()
             f.Controls.Add(viewer)
             f.Show()
@@ -124,12 +125,15 @@ Public Class MapPreviewTests
             Dim x = tree.GetPosition().x
             Assert.Equal(0, r.Land.SX)
             Assert.Equal(1, r.Land.SZ)
+            ' Land cell (5, z) holds row 127 - 5 = 122; with SZ = 1 column 127 wraps to z = 0 and column 0 is at z = 1.
+            Assert.Equal(103 + 127 + 122, r.Land.GetLandHeight(5, 0))
+            Assert.Equal(103 + 0 + 122, r.Land.GetLandHeight(5, 1))
             ' A click does not focus the viewer, so the keys arrive at its form.
             Press(f, "OnKeyDown", Keys.A)
             viewer.Render()
             Assert.Equal(1, r.Land.SX)
             Assert.Equal(x + 32, tree.GetPosition().x)
-            ' A wins over D; once A is up, D steps back, twice past 0 to 126.
+            ' A wins over D; once A is up, D steps back, twice past 0 to 127.
             Press(f, "OnKeyDown", Keys.D)
             viewer.Render()
             Assert.Equal(2, r.Land.SX)
@@ -137,12 +141,14 @@ Public Class MapPreviewTests
             viewer.Render()
             viewer.Render()
             viewer.Render()
-            Assert.Equal(126, r.Land.SX)
+            Assert.Equal(127, r.Land.SX)
             Press(f, "OnKeyUp", Keys.D)
             Press(f, "OnKeyDown", Keys.W)
             viewer.Render()
             Assert.Equal(0, r.Land.SZ)
-            Assert.Equal(126, r.Land.SX)
+            Assert.Equal(127, r.Land.SX)
+            ' With SX = 127 and SZ = 0 cell (5, 0) holds first index 6 (row 121) and column 0.
+            Assert.Equal(103 + 0 + 121, r.Land.GetLandHeight(5, 0))
         End Using
     End Sub
 End Class
