@@ -326,8 +326,8 @@ Public Class cObjects
             Obj(tmp).Mesh.SetLightingMode(CONST_TV_LIGHTINGMODE.TV_LIGHT_LIGHTING)
             ' The world X is mirrored against the land width, and each grid step is 16 units. X 10
             ' and Z 20 give world X = width + 470 - 160 and world Z = 320, with the height sampled
-            ' at 160, 320 and raised by MeshSize.
-            Obj(tmp).Mesh.SetPosition((Boss.Land.Lx.GetLandRealWidth + 470) - (X * 16), (Boss.Land.Lx.GetHeight(X * 16, Z * 16) + Obj(tmp).MeshSize), Z * 16)
+            ' at that same point and raised by MeshSize.
+            Obj(tmp).Mesh.SetPosition((Boss.Land.Lx.GetLandRealWidth + 470) - (X * 16), (Boss.Land.Lx.GetHeight((Boss.Land.Lx.GetLandRealWidth + 470) - (X * 16), Z * 16) + Obj(tmp).MeshSize), Z * 16)
             ' Direction 100 becomes a rotation of 60.
             Obj(tmp).Mesh.SetRotation(0, Rotation * 0.6, 0)
             Obj(tmp).ObjectType = ObjType

@@ -88,8 +88,8 @@ Public Class cUnits
                 If UType = E_UnitTypes.U_SHAMAN Then UTex = Boss.TG.GetTex("Shaman_" & Boss.Objs.Owner(PlayerID))
 
                 ' X is mirrored from the land's far edge at 16 per cell, so X 10 gives the real
-                ' width plus 380.
-                Unit(ID).Mesh = Boss.Sx.CreateBillboard(UTex, Boss.Land.Lx.GetLandRealWidth + 540 - X * 16, Boss.Land.Lx.GetHeight(X * 16, Z * 16), Z * 16 + 64, 64, 64, "U " & ID)
+                ' width plus 380; the height is sampled where the billboard stands.
+                Unit(ID).Mesh = Boss.Sx.CreateBillboard(UTex, Boss.Land.Lx.GetLandRealWidth + 540 - X * 16, Boss.Land.Lx.GetHeight(Boss.Land.Lx.GetLandRealWidth + 540 - X * 16, Z * 16 + 64), Z * 16 + 64, 64, 64, "U " & ID)
                 Unit(ID).Mesh.SetLightingMode(CONST_TV_LIGHTINGMODE.TV_LIGHTING_NORMAL)
                 Unit(ID).Mesh.SetCullMode(CONST_TV_CULLING.TV_BACK_CULL)
                 Unit(ID).PlayerID = PlayerID
