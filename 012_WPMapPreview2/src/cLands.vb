@@ -90,7 +90,7 @@ Public Class cLands
         Dim Current As Integer = 0
         Dim TVLand As TV_3DVECTOR
 
-        For Current = 0 To i
+        For Current = 0 To i - 1
             W.GetVertex(Current, X, 0, Z, d1, d2, d3, d4, tu, tv, tw, texW)
             TVLand.x = X
             TVLand.z = Z
