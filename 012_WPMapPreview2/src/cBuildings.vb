@@ -119,8 +119,9 @@ Public Class cBuildings
             Dim BID As Integer = GetFreeBuildingID()
             ' A plain mesh builder is assigned first so that a type with no model branch below
             ' still has a mesh to name, rotate and render. Each branch that has a model replaces
-            ' it.
-            Building(BID).Mesh = Boss.Sx.CreateMeshBuilder
+            ' it, and the plain builder is then destroyed.
+            Dim Plain As TVMesh = Boss.Sx.CreateMeshBuilder
+            Building(BID).Mesh = Plain
             Building(BID).Free = False
             Building(BID).PlayerID = PlayerID
             If BType = cBuildings.E_BuildingType.BT_SmallHut Then
@@ -172,6 +173,7 @@ Public Class cBuildings
                 Dim TXX As Integer = Boss.Tx.LoadTexture(Boss.BasePath & "data\tx27.bmp")
                 Building(BID).Mesh.SetTexture(TXX)
             End If
+            If Building(BID).Mesh IsNot Plain Then Plain.Destroy()
             Building(BID).Mesh.SetMeshName("B" & BID)
             If BType = cBuildings.E_BuildingType.BT_FWTrain Then
                 Building(BID).X = X

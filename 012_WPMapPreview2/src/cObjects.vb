@@ -276,7 +276,8 @@ Public Class cObjects
             ' The slot is claimed before any mesh work, so a failed call does not give the same
             ' slot out again.
             Obj(tmp).Free = False
-            Obj(tmp).Mesh = Boss.Sx.CreateMeshBuilder
+            Dim Plain As TVMesh = Boss.Sx.CreateMeshBuilder
+            Obj(tmp).Mesh = Plain
 
 
             If ObjType = E_ObjectType.OT_Tree Then
@@ -319,6 +320,8 @@ Public Class cObjects
                 Obj(tmp).Mesh.SetScale(5, 5, 5)
                 Obj(tmp).BaseScale = 5
             End If
+            ' A type with a model replaced the plain builder, which is then destroyed.
+            If Obj(tmp).Mesh IsNot Plain Then Plain.Destroy()
 
             ' Slot 7 is named "O7", so the name is unique among live slots.
             Obj(tmp).Mesh.SetMeshName("O" & tmp)
