@@ -127,6 +127,7 @@ Public Class cLands
                 Else
                     MsgBox("There i an error with file previewdata/curve.dat" & vbCrLf & vbCrLf & "try running the clientrepair.exe or get it from: " & vbCr & vbCrLf & "http://downloads.example/updates/files/")
                     Boss.ErrorHappened = True
+                    inputFile.Close()
                     Exit Sub
                 End If
             Next
@@ -201,6 +202,7 @@ Public Class cLands
         Catch ex As Exception
             MsgBox("There is an error with the map you tried to load, perhaps a corrupted map.")
             Boss.ErrorHappened = True
+            br.Close()
             Exit Sub
         End Try
 
