@@ -54,7 +54,7 @@ Public Class cAtmosphere
             Cloud(i).Mesh = Boss.Sx.CreateMeshBuilder()
             Cloud(i).Mesh.CreateSphere(3500, 16, 16)
             Cloud(i).Mesh.SetTexture(Clouds(i))
-            Cloud(0).Mesh.SetAlphaTest(True, 2)
+            Cloud(i).Mesh.SetAlphaTest(True, 2)
             Cloud(i).Mesh.SetBlendingMode(CONST_TV_BLENDINGMODE.TV_BLEND_ALPHA)
             ' With a positive argument, Rnd returns a value in [0, 1), so TilingU falls in [0,
             ' 0.002) and TilingV in [0, 0.0009).
