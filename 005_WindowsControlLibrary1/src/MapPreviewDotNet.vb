@@ -220,6 +220,7 @@ Public Class MapPreviewDotNet
         Dim sr As IO.StreamReader
         Dim i, j As Integer
         Try
+            lastreadmodel = New ModelInfo
             sr = New IO.StreamReader(fname)
             ' Format: a count line, then lines whose fields 1..3 are used, with field 0 ignored.
             ' CDbl parses using the current culture's decimal separator.
@@ -244,8 +245,9 @@ Public Class MapPreviewDotNet
             sr.Close()
         Catch ex As Exception
             ' On any error, the message goes to the console and lastreadmodel keeps whatever was
-            ' read so far; Initialize still copies it.
+            ' read of this file so far (nothing if it is missing); Initialize still copies it.
             Console.WriteLine(ex.Message())
+            If sr IsNot Nothing Then sr.Close()
         End Try
     End Sub
 
