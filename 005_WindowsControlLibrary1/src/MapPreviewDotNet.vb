@@ -385,36 +385,39 @@ Public Class MapPreviewDotNet
         Dim sbx, sby As Long
         _Loading = True
         InfoRead = New IO.BinaryReader(InfoStr)
-        For i = 0 To 127
-            For j = 0 To 127
-                Map2(i, j) = InfoRead.ReadInt16()
-                Map(i, j) = Map2(i, j)
+        Try
+            For i = 0 To 127
+                For j = 0 To 127
+                    Map2(i, j) = InfoRead.ReadInt16()
+                    Map(i, j) = Map2(i, j)
+                Next
             Next
-        Next
-        ' The unit block is read from this fixed byte offset. 1024 records of 55 bytes (9 fields
-        ' plus 46 extra) need the file to be at least 81987 + 56320 = 138307 bytes, otherwise
-        ' ReadByte throws EndOfStreamException. Nothing here catches it, so _Loading stays True
-        ' and Render keeps returning early.
-        InfoStr.Seek(81987, IO.SeekOrigin.Begin)
-        For i = 0 To 1023
-            Unit(i).UnitID = InfoRead.ReadByte()
-            Unit(i).UnitID2 = InfoRead.ReadByte()
-            Unit(i).UnitPlayer = InfoRead.ReadByte()
-            Unit(i).Extra1 = InfoRead.ReadByte()
-            ' Fields are read one at a time, so this read order, not the declaration order in
-            ' Units, defines the record layout.
-            Unit(i).PositionX = InfoRead.ReadByte()
-            Unit(i).Extra2 = InfoRead.ReadByte()
-            Unit(i).PositionY = InfoRead.ReadByte()
-            Unit(i).Extra3 = InfoRead.ReadByte()
-            Unit(i).Direction = InfoRead.ReadByte()
-            ReDim Unit(i).ExtraInfo(45)
-            For j = 0 To 45
-                Unit(i).ExtraInfo(j) = InfoRead.ReadByte()
+            ' The unit block is read from this fixed byte offset. 1024 records of 55 bytes (9 fields
+            ' plus 46 extra) need the file to be at least 81987 + 56320 = 138307 bytes, otherwise
+            ' ReadByte throws EndOfStreamException. Nothing here catches it (Finally still closes the
+            ' file), so _Loading stays True and Render keeps returning early.
+            InfoStr.Seek(81987, IO.SeekOrigin.Begin)
+            For i = 0 To 1023
+                Unit(i).UnitID = InfoRead.ReadByte()
+                Unit(i).UnitID2 = InfoRead.ReadByte()
+                Unit(i).UnitPlayer = InfoRead.ReadByte()
+                Unit(i).Extra1 = InfoRead.ReadByte()
+                ' Fields are read one at a time, so this read order, not the declaration order in
+                ' Units, defines the record layout.
+                Unit(i).PositionX = InfoRead.ReadByte()
+                Unit(i).Extra2 = InfoRead.ReadByte()
+                Unit(i).PositionY = InfoRead.ReadByte()
+                Unit(i).Extra3 = InfoRead.ReadByte()
+                Unit(i).Direction = InfoRead.ReadByte()
+                ReDim Unit(i).ExtraInfo(45)
+                For j = 0 To 45
+                    Unit(i).ExtraInfo(j) = InfoRead.ReadByte()
+                Next
             Next
-        Next
-        InfoRead.Close()
-        InfoStr.Close()
+        Finally
+            InfoRead.Close()
+            InfoStr.Close()
+        End Try
         Dim longX, longY, toplyX, toplyY As Long
         longX = 0
         longY = 0
