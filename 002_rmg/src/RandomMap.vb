@@ -866,6 +866,9 @@ Public Class RandomMap
         Static ObjectLimitReached As Boolean
         Dim y_tile As Byte
 
+        ' A new map starts with an empty object buffer, and so with the limit cleared.
+        If LastObjectOffset = 0 Then ObjectLimitReached = False
+
         If Not ObjectLimitReached Then
             y_tile = 127 - Y
 

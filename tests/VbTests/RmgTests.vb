@@ -73,6 +73,7 @@ Public Class RmgTests
     <Theory>
     <InlineData("rsgen: 5, 3, 4, 10, 10, 60, 60", "Error on command : 1 (Object:RSGen)")>
     <InlineData("rsgen: 0, 3, 4, 10, 10, 60, 60", "Insufficient land for SOR! ")>
+    <InlineData("island: 1, 2, 0, 12, 0, 0, 127, 127" & vbLf & "trees: 15.0, 0, 0, 127, 127", "More than 2000 objects generated! ")>
     Public Sub PlacementFailuresReturnFalseWithTheirMessage(script As String, expected As String)
         Dim rms As New RandomMapScript()
         Assert.True(rms.CompileRMS(script, Nothing))
@@ -80,5 +81,9 @@ Public Class RmgTests
         Assert.False(map.GenerateMap(rms, 1, 1))
         Assert.Equal(expected, map.ErrorText)
         Assert.Equal(192137, map.GetLevelFile().Length)
+        ' The same generator then makes the next map whole, as a new one does.
+        Dim sample As New RandomMapScript(SamplePath)
+        Assert.True(map.GenerateMap(sample, 4, 42))
+        Assert.Equal(Generate(sample).GetLevelFile(), map.GetLevelFile())
     End Sub
 End Class
