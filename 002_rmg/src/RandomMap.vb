@@ -104,6 +104,7 @@ Public Class RandomMap
             End If
 
             ErrorText = Nothing
+            Statistics = Nothing
             IsError = False
             pStatistics = New StatisticsStruct()
             CurrentProgress = 0
@@ -1264,8 +1265,7 @@ donestatspois:
 
         If pStatistics.Islands > 0 Then pStatistics.IslandSize(1) = TieList(1, 1)
 
-        ' Statistics is only appended to, so each run adds its report after any text already
-        ' there.
+        ' GenerateMap clears Statistics, so it holds this map's report alone.
         Statistics = Statistics & "Land : " & pStatistics.LandMass & " (" & ((pStatistics.LandMass * 100) \ 16384) & "%)" & vbCrLf
         Statistics = Statistics & "Islands : " & pStatistics.Islands & vbCrLf
 

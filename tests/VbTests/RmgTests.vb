@@ -27,6 +27,10 @@ Public Class RmgTests
         Assert.Equal(New Byte() {4, &H82}, header.Skip(88).Take(2).ToArray())
         Assert.Contains("Players : 4" & vbCrLf, map.Statistics)
         Assert.Contains("Heads : 1" & vbCrLf, map.Statistics)
+        ' The next map's statistics replace the last ones.
+        Dim stats = map.Statistics
+        Assert.True(map.GenerateMap(script, 4, 42, True))
+        Assert.Equal(stats, map.Statistics)
         Assert.Equal(map.GetLevelFile(), Generate(script).GetLevelFile())
         ' A head's spell comes from one of its three ranges (values 6, 7 and 8), drawn at random: over a few seeds each shows.
         Dim heads As New RandomMapScript()
