@@ -1,6 +1,6 @@
-// The three interop interfaces that MapPreviewer.cs uses and did not come with it: the control's
-// event dispinterface, its managed event interface and the coclass interface. They describe an
-// ActiveX control (WPMapPreviewer) that is not registered here and cannot run under Mono.
+// The control's event dispinterface, its managed event interface and the coclass interface, which
+// the types in MapPreviewer.cs implement. They describe an ActiveX control (WPMapPreviewer) that is
+// not registered here and cannot run under Mono.
 namespace MapPreviewer
 {
     [System.Runtime.InteropServices.ComImport]
