@@ -12,14 +12,14 @@ public class RandomGenerator : IDisposable
 
 	public unsafe RandomGenerator()
 	{
-		RGGClass* instance = (RGGClass*)Module1.@new(NativeSize);
+		RGGClass* instance = (RGGClass*)RGGCore.@new(NativeSize);
 		bool constructed = false;
 		RGGClass* generator;
 		try
 		{
 			if (instance != null)
 			{
-				generator = Module1.gk(instance);
+				generator = RGGCore.Construct(instance);
 			}
 			else
 			{
@@ -29,11 +29,11 @@ public class RandomGenerator : IDisposable
 		}
 		finally
 		{
-			// If Module1.gk throws, constructed stays false and the raw allocation is deleted here
+			// If RGGCore.Construct throws, constructed stays false and the raw allocation is deleted here
 			// instead of leaking.
 			if (!constructed)
 			{
-				Module1.delete((void*)instance);
+				RGGCore.delete((void*)instance);
 			}
 		}
 		mrgg = generator;
@@ -44,8 +44,8 @@ public class RandomGenerator : IDisposable
 		RGGClass* generator = mrgg;
 		if (generator != null)
 		{
-			Module1.gl(generator);
-			Module1.delete((void*)generator);
+			RGGCore.Destroy(generator);
+			RGGCore.delete((void*)generator);
 			// Clearing the pointer makes a second dispose skip the native calls, so the memory is
 			// freed only once.
 			mrgg = null;
@@ -54,14 +54,14 @@ public class RandomGenerator : IDisposable
 
 	public unsafe void generate(uint seed)
 	{
-		Module1.gw(mrgg, seed);
+		RGGCore.Generate(mrgg, seed);
 	}
 
 	// Copies the level of the last generate call (all zero before one) into buffer, up to its
 	// length or the level's 192,137 bytes.
 	public unsafe void writeToBuffer(byte[] buffer)
 	{
-		Marshal.Copy((IntPtr)mrgg->level, buffer, 0, Math.Min(buffer.Length, Module1.LevelSize));
+		Marshal.Copy((IntPtr)mrgg->level, buffer, 0, Math.Min(buffer.Length, RGGCore.LevelSize));
 	}
 
 	public unsafe void setOption(int option, int value)

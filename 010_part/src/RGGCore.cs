@@ -1,9 +1,9 @@
 using System;
 using System.Runtime.InteropServices;
 
-// The native half of RandomGenerator, written in C#: RGGClass is the generator's state and
-// Module1 holds its operator new/delete, constructor (gk), destructor (gl) and generator (gw).
-// gw builds a level in the 192,137-byte layout of 002 rmg's RandomMap: 128 x 128 heights as
+// The core of RandomGenerator: RGGClass is the generator's state and RGGCore holds its operator
+// new/delete, constructor (Construct), destructor (Destroy) and generator (Generate).
+// Generate builds a level in the 192,137-byte layout of 002 rmg's RandomMap: 128 x 128 heights as
 // little-endian shorts, then 55-byte object records from byte 81987 (model, type, owner, -,
 // x * 2, -, row * 2, ...), each row holding one y as the file stores it.
 
@@ -18,7 +18,7 @@ internal unsafe struct RGGClass
 	[FieldOffset(24)] public byte* level;      // LevelSize bytes
 }
 
-internal static unsafe class Module1
+internal static unsafe class RGGCore
 {
 	internal const int LevelSize = 192137;
 	internal const int ObjectStart = 81987;
@@ -44,7 +44,7 @@ internal static unsafe class Module1
 		}
 	}
 
-	public static RGGClass* gk(RGGClass* generator)
+	public static RGGClass* Construct(RGGClass* generator)
 	{
 		generator->optionCount = 2;
 		generator->players = 4;
@@ -53,7 +53,7 @@ internal static unsafe class Module1
 		return generator;
 	}
 
-	public static void gl(RGGClass* generator)
+	public static void Destroy(RGGClass* generator)
 	{
 		delete(generator->level);
 		generator->level = null;
@@ -64,7 +64,7 @@ internal static unsafe class Module1
 	/// RandomMap. Each tribe gets a site in its own quarter of the map, raised onto a flat hill;
 	/// then come wildmen and trees on land, away from the sites.
 	/// </summary>
-	public static void gw(RGGClass* generator, uint seed)
+	public static void Generate(RGGClass* generator, uint seed)
 	{
 		byte* level = generator->level;
 		for (int i = 0; i < LevelSize; i++)
