@@ -33,7 +33,7 @@ public class RandomGenerator : IDisposable
 			// instead of leaking.
 			if (!constructed)
 			{
-				RGGCore.delete((void*)instance);
+				RGGCore.delete(instance);
 			}
 		}
 		mrgg = generator;
@@ -45,7 +45,7 @@ public class RandomGenerator : IDisposable
 		if (generator != null)
 		{
 			RGGCore.Destroy(generator);
-			RGGCore.delete((void*)generator);
+			RGGCore.delete(generator);
 			// Clearing the pointer makes a second dispose skip the native calls, so the memory is
 			// freed only once.
 			mrgg = null;
@@ -99,7 +99,7 @@ public class RandomGenerator : IDisposable
 		return 0;
 	}
 
-	protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
+	protected virtual void Dispose(bool disposing)
 	{
 		if (disposing)
 		{
