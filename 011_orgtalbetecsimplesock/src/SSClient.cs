@@ -135,7 +135,7 @@ namespace org.talbetec.simplesock
             }
         }
 
-        private void connectResult(IAsyncResult o)
+        private void connectResult(IAsyncResult result)
         {
             if (abortConnecting)
             {
@@ -151,7 +151,7 @@ namespace org.talbetec.simplesock
 
             try
             {
-                client.Client.EndConnect(o);
+                client.Client.EndConnect(result);
             }
             catch (Exception ex)
             {
@@ -321,7 +321,7 @@ namespace org.talbetec.simplesock
             setState(CONNECT_STATE.CS_Disconnected);
         }
 
-        public void send(byte[] b)
+        public void send(byte[] data)
         {
             if (state != CONNECT_STATE.CS_Connected)
             {
@@ -329,8 +329,8 @@ namespace org.talbetec.simplesock
                 return;
             }
 
-            if (b != null)
-                lock (sendqueue) sendqueue.Enqueue(b);
+            if (data != null)
+                lock (sendqueue) sendqueue.Enqueue(data);
         }
     }
 }
