@@ -83,11 +83,9 @@ namespace org.talbetec.simplesock
             clientIp = ip;
             clientPort = port;
 
-            var sendbuf = data;
-
             var endPoint = new IPEndPoint(IPAddress.Parse(ip), port);
 
-            socket.BeginSendTo(sendbuf, 0, sendbuf.Length, SocketFlags.None, endPoint, OnSent, null);
+            socket.BeginSendTo(data, 0, data.Length, SocketFlags.None, endPoint, OnSent, null);
         }
 
         private void OnSent(IAsyncResult result)
