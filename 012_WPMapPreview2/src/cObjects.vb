@@ -325,8 +325,8 @@ Public Class cObjects
 
             ' Slot 7 is named "O7", so the name is unique among live slots.
             Obj(tmp).Mesh.SetMeshName("O" & tmp)
-            Obj(tmp).Mesh.SetCullMode(CONST_TV_CULLING.TV_BACK)
-            Obj(tmp).Mesh.SetLightingMode(CONST_TV_LIGHTINGMODE.TV_LIGHT_LIGHTING)
+            Obj(tmp).Mesh.SetCullMode(CONST_TV_CULLING.TV_BACK_CULL)
+            Obj(tmp).Mesh.SetLightingMode(CONST_TV_LIGHTINGMODE.TV_LIGHTING_NORMAL)
             ' The world X is mirrored against the land width, and each grid step is 16 units. X 10
             ' and Z 20 give world X = width + 470 - 160 and world Z = 320, with the height sampled
             ' at that same point and raised by MeshSize.
