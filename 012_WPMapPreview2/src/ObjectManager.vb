@@ -45,13 +45,12 @@ Public Class ObjectManager
 	''' </summary>
 	Public Function GetObject(ByVal Obj_Name As String) As TVMesh
 
-		Dim iLoop As Integer, TempVal As TVMesh
+		Dim iLoop As Integer
 		For iLoop = 1 To NumObjects
 
 			If Objects(iLoop).Obj_Name = Obj_Name Then
 
-				TempVal = Objects(iLoop).Obj_Mesh.Duplicate
-				Return TempVal
+				Return Objects(iLoop).Obj_Mesh.Duplicate
 
 			End If
 		Next
@@ -78,14 +77,13 @@ Public Class ObjectManager
 
 	Public Function GetActor(ByVal Act_Name As String) As TVActor
 
-		Dim iLoop As Integer, TempVal As TVActor
+		Dim iLoop As Integer
 		For iLoop = 1 To NumActors
 
 			If Actors(iLoop).Act_Name = Act_Name Then
 
 				' Every copy gets the same name, "new name".
-				TempVal = Actors(iLoop).Act_Actor.Duplicate("new name")
-				Return TempVal
+				Return Actors(iLoop).Act_Actor.Duplicate("new name")
 
 			End If
 		Next
