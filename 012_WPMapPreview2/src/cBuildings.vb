@@ -296,7 +296,7 @@ Public Class cBuildings
         Catch ex As Exception
             ' Any failure in creating a building is reported to the user and flagged on the
             ' renderer instead of being thrown to the caller.
-            MsgBox("An error happened trying to create a building: " & " building type: " & CType(BType, cBuildings.E_BuildingType).ToString & " At Position: X, " & X & " Z, " & Z)
+            MsgBox("An error happened trying to create a building: " & " building type: " & BType.ToString & " At Position: X, " & X & " Z, " & Z)
             Boss.ErrorHappened = True
         End Try
     End Sub
