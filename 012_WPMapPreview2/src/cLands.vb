@@ -107,23 +107,23 @@ Public Class cLands
 
     Public Sub InitBaseMatrix()
         Dim inputFile As StreamReader
-        ' Expects 128 * 128 = 16384 lines of "x z value". The height is applied from cell (Rising,
+        ' Expects 128 * 128 = 16384 lines of "x z value". The height is applied from cell (ZX,
         ' XX), so the lines must run in that loop order. A value of 100 gives 100 / 5 + 3 = 23.
         inputFile = New StreamReader(Boss.BasePath & "\curve.dat")
-        Dim Arrel() As String ' Every element in the line
-        Dim Braid As String 'Holds one line of text at a time
-        Dim Rising As Integer
+        Dim Fields() As String ' Every element in the line
+        Dim TextLine As String 'Holds one line of text at a time
+        Dim ZX As Integer
         Dim XX As Integer
-        For Rising = 0 To 127
+        For ZX = 0 To 127
             For XX = 0 To 127
-                Braid = inputFile.ReadLine
+                TextLine = inputFile.ReadLine
 
-                Arrel = Split(Braid, " ")
+                Fields = Split(TextLine, " ")
                 ' A line without exactly three fields, or a file that ends early, shows the
                 ' message, sets ErrorHappened and leaves the heights unflushed.
-                If Arrel.Length = 3 Then
-                    MapBase(Val(Arrel(0)), Val(Arrel(1))) = Val(Arrel(2))                ' place value into the correct Business Block
-                    SetLandHeight(Rising, XX, ((MapBase(Rising, XX) / 5) + 3))
+                If Fields.Length = 3 Then
+                    MapBase(Val(Fields(0)), Val(Fields(1))) = Val(Fields(2))                ' place value into the correct Business Block
+                    SetLandHeight(ZX, XX, ((MapBase(ZX, XX) / 5) + 3))
                 Else
                     MsgBox("There i an error with file previewdata/curve.dat" & vbCrLf & vbCrLf & "try running the clientrepair.exe or get it from: " & vbCr & vbCrLf & "http://downloads.example/updates/files/")
                     Boss.ErrorHappened = True
