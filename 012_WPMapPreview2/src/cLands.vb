@@ -37,7 +37,7 @@ Public Class cLands
     Dim MapOfs(127, 127) As Integer
     Dim MapBase(127, 127) As Integer
 
-    Dim W As TVMesh
+    Dim Water As TVMesh
     Dim LandMat As Integer
     Dim Boss As cRenderer
 
@@ -81,28 +81,28 @@ Public Class cLands
         Lx.SetTextureScale(10, 10)
 
         ' Creating water grid
-        W = Boss.Sx.CreateMeshBuilder("Water")
-        W.AddFloorGrid(0, 0, 0, Lx.GetLandRealWidth(), Lx.GetLandRealHeight(), 4, 4, 4)
-        W.SetLightingMode(CONST_TV_LIGHTINGMODE.TV_LIGHTING_NORMAL)
-        W.SetMaterial(LandMat)
+        Water = Boss.Sx.CreateMeshBuilder("Water")
+        Water.AddFloorGrid(0, 0, 0, Lx.GetLandRealWidth(), Lx.GetLandRealHeight(), 4, 4, 4)
+        Water.SetLightingMode(CONST_TV_LIGHTINGMODE.TV_LIGHTING_NORMAL)
+        Water.SetMaterial(LandMat)
 
-        i = W.GetVertexCount()
+        i = Water.GetVertexCount()
         Dim Current As Integer = 0
-        Dim TVLand As TV_3DVECTOR
+        Dim Vertex As TV_3DVECTOR
 
         For Current = 0 To i - 1
-            W.GetVertex(Current, X, 0, Z, d1, d2, d3, d4, tu, tv, tw, texW)
-            TVLand.x = X
-            TVLand.z = Z
+            Water.GetVertex(Current, X, 0, Z, d1, d2, d3, d4, tu, tv, tw, texW)
+            Vertex.x = X
+            Vertex.z = Z
             ' Water sits 4 units above the base curve. X is in world units, e.g. X = 640 reads
             ' MapBase cell 20.
-            TVLand.y = GetLandBaseHeight(X, Z)
-            W.SetVertex(Current, X, TVLand.y + 4, Z, d1, d2, d3, d4, tu, tv, tw, texW)
+            Vertex.y = GetLandBaseHeight(X, Z)
+            Water.SetVertex(Current, X, Vertex.y + 4, Z, d1, d2, d3, d4, tu, tv, tw, texW)
         Next
 
         ' Set water texture and enable texture modification
-        W.SetTexture(idTexWater)
-        W.SetTextureModEnable(True)
+        Water.SetTexture(idTexWater)
+        Water.SetTextureModEnable(True)
     End Sub
 
     Public Sub InitBaseMatrix()
@@ -241,11 +241,11 @@ Public Class cLands
     Public Sub Render()
         ' Render land and water
         Lx.Render()
-        W.Render()
+        Water.Render()
     End Sub
 
     Public Sub OffsetTexts(ByVal x As Single, ByVal z As Single)
-        W.SetTextureModTranslationScale(x, z)
+        Water.SetTextureModTranslationScale(x, z)
     End Sub
 
     ''' <summary>
