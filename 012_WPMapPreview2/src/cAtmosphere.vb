@@ -17,7 +17,7 @@ Public Class cAtmosphere
 
     Private SunID As Integer
 
-    Private Clouds(1) As Integer
+    Private CloudTextures(1) As Integer
     Private Horiz As Integer
 
     Private Cloud() As S_Cloud
@@ -27,8 +27,8 @@ Public Class cAtmosphere
         InitLight()
 
         ' Create clouds and sky textures
-        Clouds(0) = Boss.Tx.LoadTexture(Boss.BasePath & "Textures\clouds.tga", "Clouds", 600, 600, CONST_TV_COLORKEY.TV_COLORKEY_USE_ALPHA_CHANNEL)
-        Clouds(1) = Boss.Tx.LoadTexture(Boss.BasePath & "Textures\clouds2.tga", "Clouds2", 600, 600, CONST_TV_COLORKEY.TV_COLORKEY_USE_ALPHA_CHANNEL)
+        CloudTextures(0) = Boss.Tx.LoadTexture(Boss.BasePath & "Textures\clouds.tga", "Clouds", 600, 600, CONST_TV_COLORKEY.TV_COLORKEY_USE_ALPHA_CHANNEL)
+        CloudTextures(1) = Boss.Tx.LoadTexture(Boss.BasePath & "Textures\clouds2.tga", "Clouds2", 600, 600, CONST_TV_COLORKEY.TV_COLORKEY_USE_ALPHA_CHANNEL)
         Horiz = Boss.Tx.LoadTexture(Boss.BasePath & "Textures\horizontg.jpg", "Horizon")
 
         ' Setup fog and skysphere
@@ -47,13 +47,13 @@ Public Class cAtmosphere
 
     ' Create cloud meshes
     Public Sub CreateCloud()
-        ' There are two slots, one for each texture in Clouds. Call this after the constructor has
+        ' There are two slots, one for each texture in CloudTextures. Call this after the constructor has
         ' loaded those textures; SkyRender needs Cloud to exist.
         ReDim Cloud(1)
         For i As Integer = 0 To 1
             Cloud(i).Mesh = Boss.Sx.CreateMeshBuilder()
             Cloud(i).Mesh.CreateSphere(3500, 16, 16)
-            Cloud(i).Mesh.SetTexture(Clouds(i))
+            Cloud(i).Mesh.SetTexture(CloudTextures(i))
             Cloud(i).Mesh.SetAlphaTest(True, 2)
             Cloud(i).Mesh.SetBlendingMode(CONST_TV_BLENDINGMODE.TV_BLEND_ALPHA)
             ' With a positive argument, Rnd returns a value in [0, 1), so TilingU falls in [0,
