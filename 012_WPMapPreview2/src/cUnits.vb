@@ -35,7 +35,7 @@ Public Class cUnits
     Public Sub OffsetUnitPoints(ByVal OffsetX As Integer, ByVal OffsetZ As Integer)
         For C = 1 To NumberOfUnits
             Dim Check As TV_3DVECTOR
-            If Not Unit(C).Mesh Is Nothing = True Then
+            If Not Unit(C).Mesh Is Nothing Then
                 Check = Unit(C).Mesh.GetPosition
                 ' There are 32 world units per cell, so x 320 is cell 10 and a shift of 1 moves it
                 ' to 352.
@@ -58,7 +58,7 @@ Public Class cUnits
     End Sub
     Public Sub FlushAllUnits()
         For C = 1 To NumberOfUnits
-            If Not Unit(C).Mesh Is Nothing = True Then
+            If Not Unit(C).Mesh Is Nothing Then
                 Unit(C).Mesh.Destroy()
                 Unit(C).Mesh = Nothing
                 Unit(C).Free = True
