@@ -218,7 +218,7 @@ Public Class RandomMap
                             Call TextProgress("Creating Reincarnation site")
 
                             Dim TribeNumber As Integer = Rnd(rms.Commands(j).FromParameters(0), rms.Commands(j).ToParameters(0))
-                            Dim TheSOR As Integer = Rnd(rms.Commands(j).FromParameters(1), rms.Commands(j).ToParameters(1))
+                            Dim FlattenRange As Integer = Rnd(rms.Commands(j).FromParameters(1), rms.Commands(j).ToParameters(1))
 
                             Call PlaceSOR(TribeNumber, _
                              Rnd(rms.Commands(j).FromParameters(2), rms.Commands(j).ToParameters(2)), _
@@ -228,12 +228,12 @@ Public Class RandomMap
                              Rnd(rms.Commands(j).FromParameters(6), rms.Commands(j).ToParameters(6)))
 
 
-                            ' Flattens the square of half-width TheSOR around the site to the
+                            ' Flattens the square of half-width FlattenRange around the site to the
                             ' site's own height, clipped at the map edge rather than wrapped. A
                             ' tribe number outside 0..3 makes SOR(TribeNumber) throw, which ends
                             ' the script as a command error.
-                            For landxcounter = SOR(TribeNumber).x - TheSOR To SOR(TribeNumber).x + TheSOR
-                                For landycounter = SOR(TribeNumber).y - TheSOR To SOR(TribeNumber).y + TheSOR
+                            For landxcounter = SOR(TribeNumber).x - FlattenRange To SOR(TribeNumber).x + FlattenRange
+                                For landycounter = SOR(TribeNumber).y - FlattenRange To SOR(TribeNumber).y + FlattenRange
                                     If landxcounter >= 0 And landxcounter <= 127 And landycounter >= 0 And landycounter <= 127 Then
                                         Land(landxcounter, landycounter) = Land(SOR(TribeNumber).x, SOR(TribeNumber).y)
                                     End If
