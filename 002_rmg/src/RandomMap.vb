@@ -167,7 +167,7 @@ Public Class RandomMap
         Dim landscape As Byte
         Dim spells As Integer
         Dim godmode As Boolean
-        Dim wildies As Single
+        Dim percentage As Single
         Dim headspell As Integer
         Dim landxcounter, landycounter, attempt As Integer
         Dim i, j As Integer
@@ -251,13 +251,13 @@ Public Class RandomMap
                         ' the first, giving a percentage with decimals: 3 and 25 give 3 + 0.25 =
                         ' 3.25. Division stops at the first value below 1, so 10 and 1 both become
                         ' 0.1, and 0 stays 0.
-                        wildies = Rnd(rms.Commands(j).FromParameters(1), rms.Commands(j).ToParameters(1))
-                        Do While wildies >= 1
-                            wildies = wildies / 10
+                        percentage = Rnd(rms.Commands(j).FromParameters(1), rms.Commands(j).ToParameters(1))
+                        Do While percentage >= 1
+                            percentage = percentage / 10
                         Loop
-                        wildies = wildies + Rnd(rms.Commands(j).FromParameters(0), rms.Commands(j).ToParameters(0))
+                        percentage = percentage + Rnd(rms.Commands(j).FromParameters(0), rms.Commands(j).ToParameters(0))
 
-                        Call Me.Wildies(wildies, _
+                        Call Wildies(percentage, _
                           Rnd(rms.Commands(j).FromParameters(2), rms.Commands(j).ToParameters(2)), _
                           Rnd(rms.Commands(j).FromParameters(3), rms.Commands(j).ToParameters(3)), _
                           Rnd(rms.Commands(j).FromParameters(4), rms.Commands(j).ToParameters(4)), _
@@ -265,13 +265,13 @@ Public Class RandomMap
 
                     Case 5 'Object:Trees
                         Call TextProgress("Creating Trees")
-                        wildies = Rnd(rms.Commands(j).FromParameters(1), rms.Commands(j).ToParameters(1))
-                        Do While wildies >= 1
-                            wildies = wildies / 10
+                        percentage = Rnd(rms.Commands(j).FromParameters(1), rms.Commands(j).ToParameters(1))
+                        Do While percentage >= 1
+                            percentage = percentage / 10
                         Loop
-                        wildies = wildies + Rnd(rms.Commands(j).FromParameters(0), rms.Commands(j).ToParameters(0))
+                        percentage = percentage + Rnd(rms.Commands(j).FromParameters(0), rms.Commands(j).ToParameters(0))
 
-                        Call Trees(wildies, _
+                        Call Trees(percentage, _
                                Rnd(rms.Commands(j).FromParameters(2), rms.Commands(j).ToParameters(2)), _
                                Rnd(rms.Commands(j).FromParameters(3), rms.Commands(j).ToParameters(3)), _
                                Rnd(rms.Commands(j).FromParameters(4), rms.Commands(j).ToParameters(4)), _
