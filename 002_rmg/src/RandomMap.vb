@@ -1147,7 +1147,7 @@ Public Class RandomMap
         pStatistics.HighestLand = 0
 
         pStatistics.LandMass = 0
-        Dim area As Integer
+        Dim neighbour As Integer
 
         For h = 0 To 127
             For i = 0 To 127
@@ -1193,9 +1193,9 @@ Public Class RandomMap
 
                     pStatistics.Islands = IslandNumbers(i, h)
 
-                    For area = 1 To 8
-                        If (t(area) <> 0 And t(area) < pStatistics.Islands) Then
-                            pStatistics.Islands = t(area)
+                    For neighbour = 1 To 8
+                        If (t(neighbour) <> 0 And t(neighbour) < pStatistics.Islands) Then
+                            pStatistics.Islands = t(neighbour)
                         End If
                     Next
 
@@ -1206,8 +1206,8 @@ Public Class RandomMap
                     For row = 0 To 127
                         For col = 0 To 127
                             If (IslandNumbers(col, row) <> 0 And IslandNumbers(col, row) <> pStatistics.Islands) Then
-                                For area = 1 To 8
-                                    If (IslandNumbers(col, row) = t(area)) Then
+                                For neighbour = 1 To 8
+                                    If (IslandNumbers(col, row) = t(neighbour)) Then
                                         IslandNumbers(col, row) = pStatistics.Islands
                                         Exit For
                                     End If
