@@ -967,7 +967,7 @@ Public Class RandomMap
         If Tribe >= 0 And Tribe < 4 Then
             ' Clearing the site first keeps this tribe's previous site from blocking its own
             ' search in CheckSORRange, and leaves (0,0) if the search fails.
-            SOR(Tribe).x = 0 'Protection added
+            SOR(Tribe).x = 0
             SOR(Tribe).y = 0
 
             Call FindSORSpot(SOR(Tribe).x, SOR(Tribe).y, X1, Y1, X2, Y2)
