@@ -733,7 +733,7 @@ Public Class RandomMap
     ''' edges. A cell of 15 with three water neighbours and five at 15 becomes 75 \ 8 = 9.
     ''' </summary>
     Private Sub Smoothmap(Optional ByVal Smoothing As Integer = 1)
-        Dim x(8) As Integer
+        Dim neighbours(8) As Integer
 
         For cyc As Integer = 1 To Smoothing
             For x_tile As Integer = 0 To 127
@@ -745,15 +745,15 @@ Public Class RandomMap
                     Dim lefty As Integer = (y_tile + 127) Mod 128
 
                     If Land(x_tile, y_tile) Then
-                        x(1) = Land(leftx, lefty)
-                        x(2) = Land(leftx, y_tile)
-                        x(3) = Land(leftx, righty)
-                        x(4) = Land(rightx, lefty)
-                        x(5) = Land(rightx, y_tile)
-                        x(6) = Land(rightx, righty)
-                        x(7) = Land(x_tile, lefty)
-                        x(8) = Land(x_tile, righty)
-                        Land(x_tile, y_tile) = ((x(1) + x(2) + x(3) + x(4) + x(5) + x(6) + x(7) + x(8)) \ 8)
+                        neighbours(1) = Land(leftx, lefty)
+                        neighbours(2) = Land(leftx, y_tile)
+                        neighbours(3) = Land(leftx, righty)
+                        neighbours(4) = Land(rightx, lefty)
+                        neighbours(5) = Land(rightx, y_tile)
+                        neighbours(6) = Land(rightx, righty)
+                        neighbours(7) = Land(x_tile, lefty)
+                        neighbours(8) = Land(x_tile, righty)
+                        Land(x_tile, y_tile) = ((neighbours(1) + neighbours(2) + neighbours(3) + neighbours(4) + neighbours(5) + neighbours(6) + neighbours(7) + neighbours(8)) \ 8)
                     End If
                 Next
             Next
