@@ -150,18 +150,6 @@ Public Class MapPreviewDotNet
     Private Declare Sub ZeroMemory Lib "kernel32.dll" Alias "RtlZeroMemory" (ByRef Destination As Tao.Platform.Windows.Gdi.PIXELFORMATDESCRIPTOR, ByVal Length As Integer)
 
 
-    Private Enum GLConstants As Integer
-        GL_COLOR_BUFFER_BIT = &H4000
-        GL_DEPTH_BUFFER_BIT = &H100
-        GL_SMOOTH = 7425 '&H1D01
-        GL_DEPTH_TEST = &HB71
-        GL_LEQUAL = &H203
-        GL_PERSPECTIVE_CORRECTION_HINT = &HC50
-        GL_NICEST = &H1102
-        GL_PROJECTION = 5889 '&H1701
-        GL_MODELVIEW = 5889
-        GL_POLYGON = 9
-    End Enum
     Public Sub EnableOpenGL(ByVal ghDC As Long)
         Dim pfd As Gdi.PIXELFORMATDESCRIPTOR
         Dim iFormat As Integer
@@ -271,7 +259,7 @@ Public Class MapPreviewDotNet
         'Renders a model with a number of polygons
         Dim i As Integer
         For i = 1 To md.NumPol
-            Gl.glBegin(Convert.ToUInt32(GLConstants.GL_POLYGON))
+            Gl.glBegin(Gl.GL_POLYGON)
             ' Each polygon gets up to 0.15 of random extra per channel, so colours change every
             ' time the list is rebuilt.
             Gl.glColor3f(BaseCR + Rnd() * 0.15, _

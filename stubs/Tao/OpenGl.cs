@@ -6,6 +6,7 @@ namespace Tao.OpenGl
     {
         public const int GL_LINES = 0x0001;
         public const int GL_QUADS = 0x0007;
+        public const int GL_POLYGON = 0x0009;
         public const int GL_FRONT = 0x0404;
         public const int GL_BACK = 0x0405;
         public const int GL_DEPTH_TEST = 0x0B71;
