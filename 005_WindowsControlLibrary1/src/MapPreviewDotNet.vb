@@ -515,7 +515,7 @@ Public Class MapPreviewDotNet
         TreeModel = lastreadmodel
     End Sub
     Private Sub Triangle(Optional ByVal DoObjects As Boolean = True)
-        Dim ccx, ccy, ir, ig As Single
+        Dim red, ccy, green, blue As Single
         Dim ConsXY As XY
         Dim O, A, B, C As XYZ
         Dim bew, bew2, sX1, sY1 As Byte
@@ -581,17 +581,17 @@ Public Class MapPreviewDotNet
                 ' = clamp(ccy, 32, 256) / 128, blue = max(0, 20 - ccy) / 128. For example, ccy =
                 ' 10 gives roughly 0.30, 0.25, 0.08, and ccy = 100 gives 0, 0.78, 0. OpenGL clamps
                 ' green values above 1.
-                ccx = 48 - ccy
-                If ccx < 0 Then ccx = 0
-                ir = ccy
-                If ir < 32 Then ir = 32
-                If ir > 256 Then ir = 256
-                ig = 20 - ccy
-                If ig < 0 Then ig = 0
-                If (ccx = 0) And (ir = 0) And (ig = 0) Then ccx = 1
-                ccx /= 128
-                ir /= 128
-                ig /= 128
+                red = 48 - ccy
+                If red < 0 Then red = 0
+                green = ccy
+                If green < 32 Then green = 32
+                If green > 256 Then green = 256
+                blue = 20 - ccy
+                If blue < 0 Then blue = 0
+                If (red = 0) And (green = 0) And (blue = 0) Then red = 1
+                red /= 128
+                green /= 128
+                blue /= 128
                 sX2 = CByte(sX1) + sX
                 sY2 = CByte(sY1) + sY
                 sY2 = ((sY2 - 1) Mod 127) + 1
@@ -619,7 +619,7 @@ Public Class MapPreviewDotNet
                 ' Cells whose averaged height is exactly 0 get no quad, so the blue base quad
                 ' shows through.
                 If ccy <> 0 Then
-                    Gl.glColor3f(ccx, ir, ig)
+                    Gl.glColor3f(red, green, blue)
                     ' O, A, C, B go round the cell (x, y), (x+1, y), (x+1, y+1), (x, y+1), so the
                     ' quad does not cross itself. Only Y is scaled by HCONST.
                     Gl.glVertex3f(O.X, O.Y * HCONST, O.Z)
