@@ -24,11 +24,11 @@ Public Class MMRadiobutton
     ''' <summary>
     ''' Refresh repaints at once, so the image swaps as soon as Checked changes.
     ''' </summary>
-    Private Sub MMCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.CheckedChanged
+    Private Sub MMRadiobutton_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.CheckedChanged
         Me.Refresh()
     End Sub
 
-    Private Sub MMCheckBox_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub MMRadiobutton_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim myGraphic As Graphics = e.Graphics
         myGraphic.Clear(Me.BackColor)
         Dim currentImage As Image = IIf(Me.Checked, checkedImage, uncheckedImage)
@@ -58,7 +58,7 @@ Public Class MMRadiobutton
         End Set
     End Property
 
-    Private Sub MMCheckBox_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub MMRadiobutton_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ResizeControl()
 
     End Sub
