@@ -33,20 +33,20 @@ Public Class MMCheckBox
         With e.Graphics
             .Clear(Me.BackColor)
             Dim Img As Image = IIf(Checked = True, checkedImage, uncheckedImage)
-            Dim Top As Integer
-            Dim Left As Integer
+            Dim imageTop As Integer
+            Dim imageLeft As Integer
             ' Centres the image vertically; e.g. Height 34 and a 14-pixel image give 17 - 7 - 1 =
             ' 9.
-            Top = Me.Height / 2 - Img.Height / 2 - 1
-            Left = 0
-            Dim Top2 As Integer
-            Dim Left2 As Integer
+            imageTop = Me.Height / 2 - Img.Height / 2 - 1
+            imageLeft = 0
+            Dim textTop As Integer
+            Dim textLeft As Integer
             ' Centres the caption's measured height the same way.
-            Top2 = Me.Height / 2 - .MeasureString(Text, Me.Font).Height / 2 - 1
-            Left2 = Img.Width + 10
-            .DrawImageUnscaled(IIf(Checked = True, checkedImage, uncheckedImage), Left, Top)
+            textTop = Me.Height / 2 - .MeasureString(Text, Me.Font).Height / 2 - 1
+            textLeft = Img.Width + 10
+            .DrawImageUnscaled(IIf(Checked = True, checkedImage, uncheckedImage), imageLeft, imageTop)
             Using TextBrush As New SolidBrush(Me.ForeColor)
-                .DrawString(Text, Me.Font, TextBrush, Left2, Top2)
+                .DrawString(Text, Me.Font, TextBrush, textLeft, textTop)
             End Using
         End With
     End Sub
