@@ -108,23 +108,23 @@ Public Class MMTextScroller
         ' stops at the left edge or the start of the buffer.
         Dim curCharPos = Width - curX
         Gfx.Clear(BackColor)
-        Dim allSpaces As Boolean = False
+        Dim textShown As Boolean = False
         While curCharPos > 0 And i > 0
             curCharPos = curCharPos - Font.Size
 
             Dim ch As String = Mid(currentMessage, i, 1)
             Gfx.DrawString(ch, Font, brush, curCharPos, 0)
-            ' allSpaces becomes True once any non-space character is drawn. If none is drawn, the
+            ' textShown becomes True once any non-space character is drawn. If none is drawn, the
             ' timer stops until addMessage restarts it.
             If Mid(currentMessage, i, 1) <> " " Then
-                allSpaces = True
+                textShown = True
             End If
             i -= 1
 
         End While
 
         ' if we have output whole msg, turn of timer until new data required to prevent cpu hammering
-        If allSpaces = False AndAlso numMsg = -1 Then
+        If textShown = False AndAlso numMsg = -1 Then
             tmr.Enabled = False
         End If
 
