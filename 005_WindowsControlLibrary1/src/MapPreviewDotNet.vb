@@ -518,7 +518,7 @@ Public Class MapPreviewDotNet
         Dim red, ccy, green, blue As Single
         Dim ConsXY As XY
         Dim O, A, B, C As XYZ
-        Dim bew, bew2, sX1, sY1 As Byte
+        Dim neighbourX, neighbourY, sX1, sY1 As Byte
         Dim sX2, sY2 As Single
         Poly = 0
         Gl.glNewList(triangl_list, Gl.GL_COMPILE)
@@ -567,13 +567,13 @@ Public Class MapPreviewDotNet
                 ccy = Map2(sX1, sY1) / 8
                 For k = -1 To 1
                     For m = -1 To 1
-                        bew = sX1 + k
-                        bew2 = sY1 + m
-                        If bew < 0 Then bew += 127
-                        If bew2 < 0 Then bew2 += 127
-                        If bew > 127 Then bew -= 127
-                        If bew2 > 127 Then bew2 -= 127
-                        ccy = ccy + Map2(bew, bew2) / 8
+                        neighbourX = sX1 + k
+                        neighbourY = sY1 + m
+                        If neighbourX < 0 Then neighbourX += 127
+                        If neighbourY < 0 Then neighbourY += 127
+                        If neighbourX > 127 Then neighbourX -= 127
+                        If neighbourY > 127 Then neighbourY -= 127
+                        ccy = ccy + Map2(neighbourX, neighbourY) / 8
                     Next
                 Next
                 ccy /= 9
