@@ -65,9 +65,9 @@ Public Class MMRadiobutton
 
     Private Sub ResizeControl()
         Dim currentImage As Image = IIf(Me.Checked, checkedImage, uncheckedImage)
-        Dim offScreen As Graphics = Me.CreateGraphics
-        Dim textSize As SizeF = offScreen.MeasureString(Me.Text, Me.Font)
-        offScreen.Dispose()
+        Dim controlGraphics As Graphics = Me.CreateGraphics
+        Dim textSize As SizeF = controlGraphics.MeasureString(Me.Text, Me.Font)
+        controlGraphics.Dispose()
         ' Height follows whichever is taller, the image or the measured text, plus 10.
         Dim h As Int32 = IIf(currentImage.Height > textSize.Height, currentImage.Height + 10, textSize.Height + 10)
         Me.Height = h
