@@ -160,7 +160,6 @@ Public Class MMGroupBox
 
     Private Sub MMGroupBox_OnPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         With Me
-            Dim Caption As String = _caption
             Dim GrF As Graphics = e.Graphics
             Dim Achtergrond As Color = Me.BackColor
 
