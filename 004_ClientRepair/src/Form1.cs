@@ -95,14 +95,14 @@ namespace ClientRepair
         {
             string FileName;
             string History;
-            cStringTokenizer obj2;
+            cStringTokenizer tokenizer;
             // read the results of our stream to the ver.php file.
             StreamReader objReader = new StreamReader(result);
-            obj2 = new cStringTokenizer(objReader.ReadToEnd(), "\r\n");
+            tokenizer = new cStringTokenizer(objReader.ReadToEnd(), "\r\n");
             // we're only worried about FileName, History, and Repair for the updater.
-            History = obj2.getNext();
-            FileName = obj2.getNext();
-            string Repair = obj2.getNext();
+            History = tokenizer.getNext();
+            FileName = tokenizer.getNext();
+            string Repair = tokenizer.getNext();
 
             if (File.Exists(this.RootPath + @"\PopClientUpdater.exe"))
             {
