@@ -108,9 +108,8 @@ namespace ClientRepair
                 DownloadErrorEventHandler downloadErrorEvent = this.DownloadErrorEvent;
                 if (downloadErrorEvent != null)
                 {
-                    DownloadErrorEventHandler handler = downloadErrorEvent;
                     Exception errorValue = e.Error;
-                    handler(ref errorValue);
+                    downloadErrorEvent(ref errorValue);
                 }
             }
             else
@@ -135,9 +134,8 @@ namespace ClientRepair
                 DownloadErrorEventHandler downloadErrorEvent = this.DownloadErrorEvent;
                 if (downloadErrorEvent != null)
                 {
-                    DownloadErrorEventHandler handler = downloadErrorEvent;
                     Exception errorValue = e.Error;
-                    handler(ref errorValue);
+                    downloadErrorEvent(ref errorValue);
                 }
             }
             else
@@ -146,9 +144,8 @@ namespace ClientRepair
                 DownloadStreamEventHandler downloadStreamEvent = this.DownloadStreamEvent;
                 if (downloadStreamEvent != null)
                 {
-                    DownloadStreamEventHandler handler2 = downloadStreamEvent;
                     Stream streamResult = e.Result;
-                    handler2(ref streamResult);
+                    downloadStreamEvent(ref streamResult);
                 }
             }
         }
