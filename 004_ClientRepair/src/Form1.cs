@@ -65,17 +65,17 @@ namespace ClientRepair
             set
             {
                 myURLDownloader.DownloadStreamEventHandler handler = new myURLDownloader.DownloadStreamEventHandler(this.UDownloadComplete);
-                myURLDownloader.DownloadErrorEventHandler handler2 = new myURLDownloader.DownloadErrorEventHandler(this.UDownloadError);
+                myURLDownloader.DownloadErrorEventHandler errorHandler = new myURLDownloader.DownloadErrorEventHandler(this.UDownloadError);
                 if (this._UPdDownloader != null)
                 {
                     this._UPdDownloader.DownloadStream -= handler;
-                    this._UPdDownloader.DownloadError -= handler2;
+                    this._UPdDownloader.DownloadError -= errorHandler;
                 }
                 this._UPdDownloader = value;
                 if (this._UPdDownloader != null)
                 {
                     this._UPdDownloader.DownloadStream += handler;
-                    this._UPdDownloader.DownloadError += handler2;
+                    this._UPdDownloader.DownloadError += errorHandler;
                 }
             }
         }

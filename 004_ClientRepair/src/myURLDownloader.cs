@@ -162,17 +162,17 @@ namespace ClientRepair
             set
             {
                 OpenReadCompletedEventHandler handler = new OpenReadCompletedEventHandler(this.DownloadCompletedStream);
-                DownloadStringCompletedEventHandler handler2 = new DownloadStringCompletedEventHandler(this.DownloadCompletedString);
+                DownloadStringCompletedEventHandler stringHandler = new DownloadStringCompletedEventHandler(this.DownloadCompletedString);
                 if (this._downloader != null)
                 {
                     this._downloader.OpenReadCompleted -= handler;
-                    this._downloader.DownloadStringCompleted -= handler2;
+                    this._downloader.DownloadStringCompleted -= stringHandler;
                 }
                 this._downloader = value;
                 if (this._downloader != null)
                 {
                     this._downloader.OpenReadCompleted += handler;
-                    this._downloader.DownloadStringCompleted += handler2;
+                    this._downloader.DownloadStringCompleted += stringHandler;
                 }
             }
         }
