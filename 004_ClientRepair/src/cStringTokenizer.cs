@@ -35,7 +35,7 @@ namespace ClientRepair
         public string getNext()
         {
             string peek = this.peek();
-            this.index = checked(this.index + 1);
+            this.index++;
             return peek;
         }
 

@@ -8,7 +8,6 @@ namespace ClientRepair.My
     using System.ComponentModel;
     using System.Configuration;
     using System.Diagnostics;
-    using System.Runtime.CompilerServices;
     using System.Threading;
 
     /// <summary>
@@ -19,7 +18,7 @@ namespace ClientRepair.My
     {
         private static bool addedHandler;
         private static MySettings defaultInstance = (MySettings)SettingsBase.Synchronized(new MySettings());
-        private static object addedHandlerLockObject = RuntimeHelpers.GetObjectValue(new object());
+        private static object addedHandlerLockObject = new object();
 
         [DebuggerNonUserCode]
         public MySettings()
