@@ -48,7 +48,7 @@ namespace ClientRepair
             this.SuspendLayout();
             this.AutoScaleDimensions = new SizeF(6f, 13f);
             this.AutoScaleMode = AutoScaleMode.Font;
-            this.ClientSize = new Size(0x103, 0x52);
+            this.ClientSize = new Size(259, 82);
             this.Name = "Form1";
             this.Text = "Form1";
             this.ResumeLayout(false);
