@@ -4,7 +4,7 @@ Imports System.IO
 Public Class MainForm
 
     Structure CRCS
-        Public File_x As String
+        Public file_name As String
         Public file_crc As String
     End Structure
     Public CRC() As CRCS
@@ -30,7 +30,7 @@ Public Class MainForm
         Do While CRCList.hasNext
             nCRC += 1
             ReDim Preserve CRC(nCRC)
-            CRC(nCRC).File_x = CRCList.getNext
+            CRC(nCRC).file_name = CRCList.getNext
             CRC(nCRC).file_crc = CRCList.getNext
         Loop
         SReader.Close()
@@ -41,18 +41,18 @@ Public Class MainForm
         Dim i As Integer
         Dim iX As Integer
         For i = 1 To nCRC
-            If CRC(i).file_crc <> CRCChk.getCrc32File(Application.StartupPath & "\" & CRC(i).File_x) Then
+            If CRC(i).file_crc <> CRCChk.getCrc32File(Application.StartupPath & "\" & CRC(i).file_name) Then
                 ' only download files that have changed
-                If CRC(i).File_x.Length > 0 AndAlso IsInsideStartupPath(CRC(i).File_x) Then
-                    iX = InStrRev(CRC(i).File_x, "\")
+                If CRC(i).file_name.Length > 0 AndAlso IsInsideStartupPath(CRC(i).file_name) Then
+                    iX = InStrRev(CRC(i).file_name, "\")
                     If iX > 0 Then
-                        CheckDirectoryExists(Microsoft.VisualBasic.Left(CRC(i).File_x, iX - 1)) ' check down level directories
+                        CheckDirectoryExists(Microsoft.VisualBasic.Left(CRC(i).file_name, iX - 1)) ' check down level directories
                     End If
-                    l_Updated.Items.Add("File Update: " & CRC(i).File_x)
+                    l_Updated.Items.Add("File Update: " & CRC(i).file_name)
                     ' Encode the spaces in the file name for URL
-                    FileDownloader.URL = BaseFileURL & Replace(CRC(i).File_x, " ", "%20")
+                    FileDownloader.URL = BaseFileURL & Replace(CRC(i).file_name, " ", "%20")
                     ' Ensure the file location on the local computer matches the relative path on the server and doesn't encode spaces
-                    FileDownloader.Location = Application.StartupPath & "\" & CRC(i).File_x
+                    FileDownloader.Location = Application.StartupPath & "\" & CRC(i).file_name
                     FileDownloader.DownloadFileWithProgress() ' download the file
                 End If
             End If
