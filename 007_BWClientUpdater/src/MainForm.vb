@@ -76,11 +76,11 @@ Public Class MainForm
             Directory.CreateDirectory(Application.StartupPath & "\" & dir)
         End If
     End Sub
-    Sub FDUpdate(ByVal PG As Long) Handles FileDownloader.AmountDownloadedChanged
-        FileProgress.Value = PG
+    Sub FDUpdate(ByVal iProgress As Long) Handles FileDownloader.AmountDownloadedChanged
+        FileProgress.Value = iProgress
         Application.DoEvents()
     End Sub
-    Sub FileSizeObtained(ByVal ixz As Long) Handles FileDownloader.FileDownloadSizeObtained
-        FileProgress.Maximum = ixz
+    Sub FileSizeObtained(ByVal iFileSize As Long) Handles FileDownloader.FileDownloadSizeObtained
+        FileProgress.Maximum = iFileSize
     End Sub
 End Class
