@@ -39,14 +39,14 @@ Public Class MainForm
     Public Sub CRCCheckAndUpdate()
         l_Updated.Items.Clear()
         Dim i As Integer
-        Dim iX As Integer
+        Dim lastSlash As Integer
         For i = 1 To nCRC
             If CRC(i).file_crc <> CRCChk.getCrc32File(Application.StartupPath & "\" & CRC(i).file_name) Then
                 ' only download files that have changed
                 If CRC(i).file_name.Length > 0 AndAlso IsInsideStartupPath(CRC(i).file_name) Then
-                    iX = InStrRev(CRC(i).file_name, "\")
-                    If iX > 0 Then
-                        CheckDirectoryExists(Microsoft.VisualBasic.Left(CRC(i).file_name, iX - 1)) ' check down level directories
+                    lastSlash = InStrRev(CRC(i).file_name, "\")
+                    If lastSlash > 0 Then
+                        CheckDirectoryExists(Microsoft.VisualBasic.Left(CRC(i).file_name, lastSlash - 1)) ' check down level directories
                     End If
                     l_Updated.Items.Add("File Update: " & CRC(i).file_name)
                     ' Encode the spaces in the file name for URL
