@@ -18,11 +18,11 @@ Module mExtractor
                     System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(targetPath))
                 End If
                 fout = New FileStream(targetPath, FileMode.Create, FileAccess.Write)
-                Dim a() As Byte = New [Byte](4096) {}
-                Dim istream As Int32 = st.Read(a, 0, 4096)
-                Do Until istream < 1
-                    fout.Write(a, 0, istream)
-                    istream = st.Read(a, 0, 4096)
+                Dim buffer() As Byte = New [Byte](4096) {}
+                Dim count As Int32 = st.Read(buffer, 0, 4096)
+                Do Until count < 1
+                    fout.Write(buffer, 0, count)
+                    count = st.Read(buffer, 0, 4096)
                 Loop
                 fout.Close()
             End If
