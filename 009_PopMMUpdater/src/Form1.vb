@@ -26,7 +26,7 @@ Partial Public Class Form1
         DSize = iFileSize
         Invoke(Sub() mDLProgress.Max = CInt(DSize))
     End Sub
-    Public Sub DownloadUpdateComA(ByVal iProgress As Long) Handles sDownloader.AmountDownloadedChanged
+    Public Sub DownloadProgressChanged(ByVal iProgress As Long) Handles sDownloader.AmountDownloadedChanged
         BeginInvoke(Sub() mDLProgress.Value = CInt(iProgress))
     End Sub
     Public Sub DownloadCompleted() Handles sDownloader.FileDownloadComplete
