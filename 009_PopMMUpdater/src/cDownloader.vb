@@ -1,7 +1,7 @@
 Public Class cDownloader
     Private DownLURL As String
     Private DSave As String
-    Public Shadows Event DownloadComplete()
+    Public Event DownloadComplete()
 
     Public Sub DownloadFile(ByVal SURL As String, ByVal DPlace As String)
         DownLURL = SURL
