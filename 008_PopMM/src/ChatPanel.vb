@@ -45,14 +45,14 @@ Public Class ChatPanel
         Dim font As New Font(fontName, size, style)
         Write(_textBox, text, font, ColorTranslator.FromOle(rgbColor))
         If IsShown() Then
-            Write(AppGlobals.Forms().MainForm().GetInfoText(), text, font, ColorTranslator.FromOle(rgbColor))
-            AppGlobals.Forms().MainForm().GetInfoText().ScrollToCaret()
+            Write(AppGlobals.Forms().MainForm().GetChatOutput(), text, font, ColorTranslator.FromOle(rgbColor))
+            AppGlobals.Forms().MainForm().GetChatOutput().ScrollToCaret()
         End If
     End Sub
 
     Public Sub NewParagraph()
         _textBox.AppendText(vbLf)
-        If IsShown() Then AppGlobals.Forms().MainForm().GetInfoText().AppendText(vbLf)
+        If IsShown() Then AppGlobals.Forms().MainForm().GetChatOutput().AppendText(vbLf)
     End Sub
 
     Private Function IsShown() As Boolean

@@ -166,8 +166,8 @@ Public NotInheritable Class MappackDownloadController
     ''' <summary>Refreshes the installed map packs: the pack folder into both pack lists</summary>
     Public Sub RefreshPacks()
         AppState.Patcher.SyncFiles(AppGlobals.Forms().MainForm().MP_RefreshPB)
-        AppGlobals.Forms().MainForm().GetFileListBox.Items.Clear()
-        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
+        AppGlobals.Forms().MainForm().GetMappackListBox.Items.Clear()
+        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetMappackListBox)
         AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Clear()
         AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
     End Sub

@@ -38,9 +38,9 @@ Partial Public NotInheritable Class ServerConnection
     _userManager = New UserManager()
 
     Dim mainForm As PopMM.frmMain = AppGlobals.Forms().MainForm()
-    Dim itemList As ListView = mainForm.GetItemList()
+    Dim itemList As ListView = mainForm.GetRoomList()
     Dim adapter As New ListViewAdapter(itemList)
-    mainForm.SetItemList(itemList)
+    mainForm.SetRoomList(itemList)
     _roomManager = New RoomManager(adapter)
     _gameManager = New GroupRegistry()
 
@@ -320,7 +320,7 @@ Partial Public NotInheritable Class ServerConnection
     ' The old registry is replaced, so tables from before the roster are dropped. Because
     ' _gameManager is WithEvents, this assignment moves the Changed handler to the new instance.
     _gameManager = New GroupRegistry()
-    AppGlobals.Forms().MainForm().GetSecondaryTree().Nodes.Clear()
+    AppGlobals.Forms().MainForm().GetGameTree().Nodes.Clear()
     AppGlobals.Forms().MainForm().SetStateLayout(0)
 
     For i = 1 To gameCount
@@ -373,10 +373,10 @@ Partial Public NotInheritable Class ServerConnection
     Dim room As ChatPanel = RoomManager.GetRoom(roomName, False)
     ' An unknown room name does nothing, and the current tab keeps its old value.
     If room IsNot Nothing Then
-      AppGlobals.Forms().MainForm().GetInfoText().Rtf = RoomManager.GetRoom(roomName, False).GetTextBox().Rtf
+      AppGlobals.Forms().MainForm().GetChatOutput().Rtf = RoomManager.GetRoom(roomName, False).GetTextBox().Rtf
       ' The caret is placed at the end so ScrollToCaret shows the newest text.
-      AppGlobals.Forms().MainForm().GetInfoText().SelectionStart = AppGlobals.Forms().MainForm().GetInfoText().TextLength
-      AppGlobals.Forms().MainForm().GetInfoText().ScrollToCaret()
+      AppGlobals.Forms().MainForm().GetChatOutput().SelectionStart = AppGlobals.Forms().MainForm().GetChatOutput().TextLength
+      AppGlobals.Forms().MainForm().GetChatOutput().ScrollToCaret()
       localCurrentTab = roomName
       AppGlobals.Forms().MainForm().selectTab(roomName)
       UserManager.Refresh()
@@ -786,10 +786,10 @@ Partial Public NotInheritable Class ServerConnection
     ' being created starts with the display matching processGameCreated's all-off flags.
     AppGlobals.Forms().GameOptionsForm().GetMappackCheck().Checked = False
     AppGlobals.Forms().GameOptionsForm().GetScriptCheck().Checked = False
-    AppGlobals.Forms().MainForm().GetProgressLabel().Text = StringTable.GetString(98198039)
-    AppGlobals.Forms().MainForm().GetPercentLabel().Text = StringTable.GetString(98198121)
-    AppGlobals.Forms().MainForm().GetElapsedLabel().Text = StringTable.GetString(98198143)
-    AppGlobals.Forms().MainForm().GetRemainingLabel().Text = StringTable.GetString(98198097)
+    AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198039)
+    AppGlobals.Forms().MainForm().GetModpackLabel().Text = StringTable.GetString(98198121)
+    AppGlobals.Forms().MainForm().GetRankedLabel().Text = StringTable.GetString(98198143)
+    AppGlobals.Forms().MainForm().GetConstantsLabel().Text = StringTable.GetString(98198097)
 
     Dim m As New Packet(PacketType.CreateGame, "")
     m.AddArgument(gameType)
@@ -904,11 +904,11 @@ Partial Public NotInheritable Class ServerConnection
         Case TableOption.Cards
           table.SetEnabled(enabled)
           If enabled Then
-            AppGlobals.Forms().MainForm().GetRemainingLabel().Text = StringTable.GetString(98198454)
+            AppGlobals.Forms().MainForm().GetConstantsLabel().Text = StringTable.GetString(98198454)
             AppState.Cards.Enable()
             AppGlobals.Forms().MainForm().GetCardsButton().Enabled = True
           ElseIf Not enabled Then
-            AppGlobals.Forms().MainForm().GetRemainingLabel().Text = StringTable.GetString(98198097)
+            AppGlobals.Forms().MainForm().GetConstantsLabel().Text = StringTable.GetString(98198097)
             AppGlobals.Forms().MainForm().GetCardsButton().Enabled = False
           End If
 
@@ -924,11 +924,11 @@ Partial Public NotInheritable Class ServerConnection
             Else
               table.SetLocked(False)
             End If
-            AppGlobals.Forms().MainForm().GetProgressLabel().Text = StringTable.GetString(98198412)
-            AppGlobals.Forms().MainForm().GetResultTabPage().Enabled = True
+            AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198412)
+            AppGlobals.Forms().MainForm().GetRandomMapTabPage().Enabled = True
           ElseIf Not enabled Then
-            AppGlobals.Forms().MainForm().GetProgressLabel().Text = StringTable.GetString(98198039)
-            AppGlobals.Forms().MainForm().GetResultTabPage().Enabled = False
+            AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198039)
+            AppGlobals.Forms().MainForm().GetRandomMapTabPage().Enabled = False
           End If
 
         Case TableOption.Mappack
@@ -939,7 +939,7 @@ Partial Public NotInheritable Class ServerConnection
             ' value the table now holds.
             JoinMappack(table.GetCaption())
           Else
-            AppGlobals.Forms().MainForm().GetProgressLabel().Text = StringTable.GetString(98198039)
+            AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198039)
             ' With the mappack option off, the local seat reports mappack Ready at once so it does
             ' not hold up RequestStartGame.
             SendPlayerStatus(SeatStatus.Ready)
@@ -947,14 +947,14 @@ Partial Public NotInheritable Class ServerConnection
 
         Case TableOption.Open
           If enabled Then
-            AppGlobals.Forms().MainForm().GetElapsedLabel().Text = StringTable.GetString(98198496)
+            AppGlobals.Forms().MainForm().GetRankedLabel().Text = StringTable.GetString(98198496)
             table.SetOpen(True)
           ElseIf Not enabled Then
-            AppGlobals.Forms().MainForm().GetElapsedLabel().Text = StringTable.GetString(98198143)
+            AppGlobals.Forms().MainForm().GetRankedLabel().Text = StringTable.GetString(98198143)
             table.SetOpen(False)
           End If
       End Select
-      AppGlobals.Forms().MainForm().GetSecondaryTabControl().Refresh()
+      AppGlobals.Forms().MainForm().GetGameTabs().Refresh()
     End If
   End Sub
 
@@ -974,14 +974,14 @@ Partial Public NotInheritable Class ServerConnection
   Public Sub JoinTableByName(ByVal scriptCRC As String)
     If AppState.Loader.IsInstalled(scriptCRC) Then
       SendSeatStatus(SeatStatus.Ready)
-      AppGlobals.Forms().MainForm().GetProgressLabel().Text = StringTable.GetString(98198516)
+      AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198516)
       AppGlobals.Forms().ScriptDownloadForm().Visible = False
       If MapSetup._isGenerating Then
         MapSetup.RunMapGeneration()
       End If
     Else
       SendSeatStatus(SeatStatus.Missing)
-      AppGlobals.Forms().MainForm().GetProgressLabel().Text = StringTable.GetString(98198471)
+      AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198471)
       ' The form is centred on the main form: with widths of 800 and 300, goalLeft is 400 - 150 =
       ' 250.
       AppGlobals.Forms().ScriptDownloadForm().goalLeft = CSng(AppGlobals.Forms().MainForm().Width / 2 - AppGlobals.Forms().ScriptDownloadForm().Width / 2)
@@ -997,10 +997,10 @@ Partial Public NotInheritable Class ServerConnection
     If AppState.Patcher.HasEntry(mappackCRC) Then
       SendPlayerStatus(SeatStatus.Ready)
       AppGlobals.Forms().MappackDownloadForm().Visible = False
-      AppGlobals.Forms().MainForm().GetProgressLabel().Text = AppState.Patcher.GetEntryName(mappackCRC)
+      AppGlobals.Forms().MainForm().GetMappackLabel().Text = AppState.Patcher.GetEntryName(mappackCRC)
     Else
       SendPlayerStatus(SeatStatus.Missing)
-      AppGlobals.Forms().MainForm().GetProgressLabel().Text = StringTable.GetString(98198491)
+      AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198491)
       AppGlobals.Forms().MappackDownloadForm().goalLeft = CSng(AppGlobals.Forms().MainForm().Width / 2 - AppGlobals.Forms().MappackDownloadForm().Width / 2)
       AppGlobals.Forms().MappackDownloadForm().goalTop = CSng(AppGlobals.Forms().MainForm().Height / 2 - AppGlobals.Forms().MappackDownloadForm().Height / 2)
       AppGlobals.Forms().MappackDownloadForm().StartAnimation()

@@ -14,9 +14,9 @@ Module TreeViewUpdater
         Dim firstSlot As Slot = group.GetFirstSlot()
         ' If a node already exists for the same owner ID, nothing is added.
         If firstSlot IsNot Nothing AndAlso Not HasGroupNode(group) Then
-            groupNode = AppGlobals.Forms().MainForm().GetSecondaryTree().Nodes.Add(CStr(firstSlot.GetItem().GetId()), firstSlot.GetItem().GetName())
-            groupNode.ImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(firstSlot.GetItem().GetIconKey())
-            groupNode.SelectedImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(firstSlot.GetItem().GetIconKey())
+            groupNode = AppGlobals.Forms().MainForm().GetGameTree().Nodes.Add(CStr(firstSlot.GetItem().GetId()), firstSlot.GetItem().GetName())
+            groupNode.ImageIndex = AppGlobals.Forms().MainForm().GetGameTree().ImageList.Images.IndexOfKey(firstSlot.GetItem().GetIconKey())
+            groupNode.SelectedImageIndex = AppGlobals.Forms().MainForm().GetGameTree().ImageList.Images.IndexOfKey(firstSlot.GetItem().GetIconKey())
             ' The first part of the tag is the owner ID. RenameItemNode, ClearItemNode and
             ' HasGroupNode split on the same separator and compare part 0.
             groupNode.Tag = CStr(firstSlot.GetItem().GetId()) & StringTable.GetString(98199828) & CStr(group.GetGroupId())
@@ -27,8 +27,8 @@ Module TreeViewUpdater
                 ' The slot index ends the tag. RenameItemNode and ClearItemNode read it as the last part
                 ' of the split.
                 childNode.Tag = StringTable.GetString(98199915) & CStr(group.GetGroupId()) & StringTable.GetString(98199828) & CStr(intCount)
-                childNode.ImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
-                childNode.SelectedImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
+                childNode.ImageIndex = AppGlobals.Forms().MainForm().GetGameTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
+                childNode.SelectedImageIndex = AppGlobals.Forms().MainForm().GetGameTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
             Next
             groupNode.ExpandAll()
         End If
@@ -38,12 +38,12 @@ Module TreeViewUpdater
         If group IsNot Nothing Then
             ' The node is removed by the owner ID key, so slot 0 must still be set when this is
             ' called.
-            AppGlobals.Forms().MainForm().GetSecondaryTree().Nodes.RemoveByKey(CStr(group.GetSlot(0).GetItem().GetId()))
+            AppGlobals.Forms().MainForm().GetGameTree().Nodes.RemoveByKey(CStr(group.GetSlot(0).GetItem().GetId()))
         End If
     End Sub
 
     Public Sub RenameItemNode(ByVal group As SlotGroup, ByVal itemId As Integer, ByVal slotIndex As Integer)
-        For Each groupNode As TreeNode In AppGlobals.Forms().MainForm().GetSecondaryTree().Nodes
+        For Each groupNode As TreeNode In AppGlobals.Forms().MainForm().GetGameTree().Nodes
             Dim groupParts() As String = Split(CStr(groupNode.Tag), StringTable.GetString(98199828))
             If group IsNot Nothing AndAlso CDbl(groupParts(0)) = group.GetSlot(0).GetItem().GetId() Then
                 For Each slotNode As TreeNode In groupNode.Nodes
@@ -55,8 +55,8 @@ Module TreeViewUpdater
                         ' the slot.
                         Dim character As CharacterInfo = AppState.GetConnection().UserManager.GetUser(itemId)
                         slotNode.Text = character.GetName()
-                        slotNode.ImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(character.GetIconKey())
-                        slotNode.SelectedImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(character.GetIconKey())
+                        slotNode.ImageIndex = AppGlobals.Forms().MainForm().GetGameTree().ImageList.Images.IndexOfKey(character.GetIconKey())
+                        slotNode.SelectedImageIndex = AppGlobals.Forms().MainForm().GetGameTree().ImageList.Images.IndexOfKey(character.GetIconKey())
                         Exit For
                     End If
                 Next
@@ -68,7 +68,7 @@ Module TreeViewUpdater
     End Sub
 
     Public Sub ClearItemNode(ByVal group As SlotGroup, ByVal slotIndex As Integer)
-        For Each groupNode As TreeNode In AppGlobals.Forms().MainForm().GetSecondaryTree().Nodes
+        For Each groupNode As TreeNode In AppGlobals.Forms().MainForm().GetGameTree().Nodes
             Dim groupParts() As String = Split(CStr(groupNode.Tag), StringTable.GetString(98199828))
             ' Slot 0 is never cleared here. The owner's node is removed as a whole by
             ' RemoveGroupNode.
@@ -77,8 +77,8 @@ Module TreeViewUpdater
                     Dim slotParts() As String = Split(CStr(slotNode.Tag), StringTable.GetString(98199828))
                     If Val(slotParts(UBound(slotParts))) = slotIndex Then
                         slotNode.Text = StringTable.GetString(98199836)
-                        slotNode.ImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
-                        slotNode.SelectedImageIndex = AppGlobals.Forms().MainForm().GetSecondaryTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
+                        slotNode.ImageIndex = AppGlobals.Forms().MainForm().GetGameTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
+                        slotNode.SelectedImageIndex = AppGlobals.Forms().MainForm().GetGameTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
                         Exit For
                     End If
                 Next
@@ -88,7 +88,7 @@ Module TreeViewUpdater
     End Sub
 
     Public Function HasGroupNode(ByVal group As SlotGroup) As Boolean
-        For Each groupNode As TreeNode In AppGlobals.Forms().MainForm().GetSecondaryTree().Nodes
+        For Each groupNode As TreeNode In AppGlobals.Forms().MainForm().GetGameTree().Nodes
             Dim groupParts() As String = Split(CStr(groupNode.Tag), StringTable.GetString(98199828))
             If CDbl(groupParts(0)) = group.GetFirstSlot().GetItem().GetId() Then
                 Return True

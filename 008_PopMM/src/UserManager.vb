@@ -48,7 +48,7 @@ Public Class UserManager
                 Dim node As TreeNode = parent.Nodes.Add(CStr(userID), user.GetName())
                 node.Tag = CStr(userID)
                 node.ToolTipText = user.GetStatusText()
-                node.ImageIndex = form.GetNavigationTree().ImageList.Images.IndexOfKey(user.GetIconKey())
+                node.ImageIndex = form.GetUserTree().ImageList.Images.IndexOfKey(user.GetIconKey())
                 node.SelectedImageIndex = node.ImageIndex
             End If
         Next

@@ -93,7 +93,7 @@ Partial Public Class frmLogin
 
         AppState.Patcher = New PatchManager
         AppState.Patcher.SyncFiles(LoginProgressBar)
-        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
+        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetMappackListBox)
         AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
 
         AppState.Downloader = New MappackDownloadController

@@ -30,170 +30,170 @@ Partial Public Class frmMain
         GetMainTabControl.SetBounds(5, TITLEBAR_HEIGHT, Me.Width - RIGHT_MARGIN, Me.Height - BOTTOM_MARGIN)
 
         'left pane (top-left)
-        GetOptionsGroup.Height = GetMainTabControl.Height / 2 - 10
-        GetOptionsGroup.Top = 5
-        GetOptionsGroup.Left = 5
+        GetMapPackGroup.Height = GetMainTabControl.Height / 2 - 10
+        GetMapPackGroup.Top = 5
+        GetMapPackGroup.Left = 5
 
         'left pane (bottom-left)
         grpMap.Top = GetMainTabControl.Height / 2
         grpMap.Height = (GetMainTabControl.Height / 2) - 90
-        grpMap.Left = GetOptionsGroup.Left
+        grpMap.Left = GetMapPackGroup.Left
 
         MapPreviewer3d.Left = grpMap.Right + 5
         MapPreviewer3d.Width = GetMainTabControl.Width - grpMap.Width - 10
         MapPreviewer3d.Height = GetMainTabControl.Height - 10
 
-        GetBrowseButton.Top = grpMap.Bottom + 10
+        GetDownloadMappacksButton.Top = grpMap.Bottom + 10
 
-        MP_Refresh.Top = GetBrowseButton.Top
+        MP_Refresh.Top = GetDownloadMappacksButton.Top
 
-        ' GetNavigationTree.Width is only recalculated further down, from the space left over.
-        ' Here, and when GetInfoText.Width is set, the width from the previous pass or the
+        ' GetUserTree.Width is only recalculated further down, from the space left over.
+        ' Here, and when GetChatOutput.Width is set, the width from the previous pass or the
         ' designer is used, so the three columns settle over repeated resizes.
-        GetSecondaryTree.Width = GetNavigationTree.Width
-        GetItemList.Width = GetNavigationTree.Width
+        GetGameTree.Width = GetUserTree.Width
+        GetRoomList.Width = GetUserTree.Width
 
-        GetSecondaryTree.Left = 5
-        GetSecondaryTree.Top = 5 + GetPageTabControl.Height + 5
+        GetGameTree.Left = 5
+        GetGameTree.Top = 5 + GetRoomTabs.Height + 5
 
         ' This leaves room below the tree for the join button row, which is as tall as the search
         ' box. For example, with a tab height of 600, a top of 30 and a search box of 20, the
         ' height is 600 - 30 - 30 - 20 - 5 = 515.
-        GetSecondaryTree.Height = GetMainTabControl.Height - GetSecondaryTree.Top - BOTTOM_MARGIN2 - GetSearchBox.Height - 5
+        GetGameTree.Height = GetMainTabControl.Height - GetGameTree.Top - BOTTOM_MARGIN2 - GetChatInput.Height - 5
 
         '------
-        cmdNewGame.Left = GetSecondaryTree.Left
-        cmdNewGame.Top = GetSecondaryTree.Top + GetSecondaryTree.Height + 5
+        cmdNewGame.Left = GetGameTree.Left
+        cmdNewGame.Top = GetGameTree.Top + GetGameTree.Height + 5
 
-        cmdNewGame.Width = GetSecondaryTree.Width
-        cmdNewGame.Height = GetSearchBox.Height
-        GetSecondButton3.Left = cmdNewGame.Left
-        GetSecondButton3.Top = cmdNewGame.Top
+        cmdNewGame.Width = GetGameTree.Width
+        cmdNewGame.Height = GetChatInput.Height
+        GetLaunchGameButton.Left = cmdNewGame.Left
+        GetLaunchGameButton.Top = cmdNewGame.Top
 
-        GetSecondButton3.Height = cmdNewGame.Height
+        GetLaunchGameButton.Height = cmdNewGame.Height
 
         ' The two buttons share cmdNewGame's width, with a 5 px gap. For example, a width of 200
         ' gives 95 each, and the second starts 100 px right.
-        GetSecondButton3.Width = (cmdNewGame.Width / 2) - 5
-        GetFirstButton.Left = GetSecondButton3.Left + GetSecondButton3.Width + 5
-        GetFirstButton.Top = GetSecondButton3.Top
-        GetFirstButton.Width = GetSecondButton3.Width
-        GetFirstButton.Height = GetSecondButton3.Height
+        GetLaunchGameButton.Width = (cmdNewGame.Width / 2) - 5
+        GetLeaveHutButton.Left = GetLaunchGameButton.Left + GetLaunchGameButton.Width + 5
+        GetLeaveHutButton.Top = GetLaunchGameButton.Top
+        GetLeaveHutButton.Width = GetLaunchGameButton.Width
+        GetLeaveHutButton.Height = GetLaunchGameButton.Height
         '-------
 
-        GetSubtitleLabel.Left = GetSecondaryTree.Left
-        GetSubtitleLabel.Top = GetSecondaryTree.Top - (GetSubtitleLabel.Height) - 5
+        GetGamesLabel.Left = GetGameTree.Left
+        GetGamesLabel.Top = GetGameTree.Top - (GetGamesLabel.Height) - 5
         Dim Tmp As Integer
-        Tmp = GetSecondaryTree.Height
+        Tmp = GetGameTree.Height
 
         'Middle one-third
-        GetInfoText.Left = GetSecondaryTree.Left + GetSecondaryTree.Width + 5
-        GetInfoText.Width = GetMainTabControl.Width - GetInfoText.Left - RIGHT_MARGIN - GetNavigationTree.Width - 5
-        GetPageTabControl.Left = GetSecondaryTree.Left + GetSecondaryTree.Width + 5
-        GetPageTabControl.Width = GetInfoText.Width - GetFourthButton3.Width - 5
+        GetChatOutput.Left = GetGameTree.Left + GetGameTree.Width + 5
+        GetChatOutput.Width = GetMainTabControl.Width - GetChatOutput.Left - RIGHT_MARGIN - GetUserTree.Width - 5
+        GetRoomTabs.Left = GetGameTree.Left + GetGameTree.Width + 5
+        GetRoomTabs.Width = GetChatOutput.Width - GetCloseRoomButton.Width - 5
 
-        GetSecondaryTabControl.Visible = hasGame
+        GetGameTabs.Visible = hasGame
         If hasGame Then
-            GetSecondaryTabControl.Left = GetSecondaryTree.Left + GetSecondaryTree.Width + 5
-            GetSecondaryTabControl.Top = 5
-            GetSecondaryTabControl.Width = GetMainTabControl.Width - GetInfoText.Left - RIGHT_MARGIN - GetNavigationTree.Width - 5
+            GetGameTabs.Left = GetGameTree.Left + GetGameTree.Width + 5
+            GetGameTabs.Top = 5
+            GetGameTabs.Width = GetMainTabControl.Width - GetChatOutput.Left - RIGHT_MARGIN - GetUserTree.Width - 5
         End If
 
         'adjust tab top based on whether game is there or not
         'defautly set to 5
-        GetPageTabControl.Top = IIf(hasGame, GetSecondaryTabControl.Top + GetSecondaryTabControl.Height + 5, 5)
-        GetInfoText.Top = GetPageTabControl.Top + GetPageTabControl.Height + 5
+        GetRoomTabs.Top = IIf(hasGame, GetGameTabs.Top + GetGameTabs.Height + 5, 5)
+        GetChatOutput.Top = GetRoomTabs.Top + GetRoomTabs.Height + 5
         ' The info text fills from below the room tabs down to the secondary tree's bottom edge,
         ' so the middle and left columns end level.
-        GetInfoText.Height = (GetSecondaryTree.Height + GetSecondaryTree.Top) - (GetPageTabControl.Top + GetPageTabControl.Height + 5)
+        GetChatOutput.Height = (GetGameTree.Height + GetGameTree.Top) - (GetRoomTabs.Top + GetRoomTabs.Height + 5)
 
-        GetFourthButton3.Left = GetPageTabControl.Left + GetPageTabControl.Width + 5
-        GetFourthButton3.Top = GetPageTabControl.Top
-        GetFourthButton3.Height = GetPageTabControl.Height
+        GetCloseRoomButton.Left = GetRoomTabs.Left + GetRoomTabs.Width + 5
+        GetCloseRoomButton.Top = GetRoomTabs.Top
+        GetCloseRoomButton.Height = GetRoomTabs.Height
 
         ' This right-aligns the settings group 10 px inside the game tab control. It uses that
         ' control's width even while it is hidden.
-        GetSettingsGroup.Left = GetSecondaryTabControl.Width - GetSettingsGroup.Width - 10
+        GetModifiersGroup.Left = GetGameTabs.Width - GetModifiersGroup.Width - 10
 
         'right one-third
-        GetNavigationTree.Top = GetSecondaryTree.Top
-        GetNavigationTree.Left = GetInfoText.Left + GetInfoText.Width + 5
-        GetNavigationTree.Width = GetMainTabControl.Width - GetNavigationTree.Left - RIGHT_MARGIN
+        GetUserTree.Top = GetGameTree.Top
+        GetUserTree.Left = GetChatOutput.Left + GetChatOutput.Width + 5
+        GetUserTree.Width = GetMainTabControl.Width - GetUserTree.Left - RIGHT_MARGIN
         ' The navigation tree takes two thirds of the secondary tree's height, less the status
         ' label. The item list below gets the rest. For example, 515 / 3 * 2 = 343.3, then minus
         ' 15 and 10 gives 318.
-        GetNavigationTree.Height = (GetSecondaryTree.Height / 3 * 2) - GetStatusLabel3.Height - 10
+        GetUserTree.Height = (GetGameTree.Height / 3 * 2) - GetRoomsLabel.Height - 10
 
-        GetTitleLabel2.Top = GetNavigationTree.Top - GetTitleLabel2.Height - 5
-        GetTitleLabel2.Left = GetNavigationTree.Left
+        GetUsersLabel.Top = GetUserTree.Top - GetUsersLabel.Height - 5
+        GetUsersLabel.Left = GetUserTree.Left
 
-        GetStatusLabel3.Top = GetNavigationTree.Top + GetNavigationTree.Height + 5
-        GetStatusLabel3.Left = GetNavigationTree.Left
+        GetRoomsLabel.Top = GetUserTree.Top + GetUserTree.Height + 5
+        GetRoomsLabel.Left = GetUserTree.Left
 
-        GetItemList.Top = GetStatusLabel3.Top + GetStatusLabel3.Height + 5
-        GetItemList.Left = GetStatusLabel3.Left
+        GetRoomList.Top = GetRoomsLabel.Top + GetRoomsLabel.Height + 5
+        GetRoomList.Left = GetRoomsLabel.Left
 
         ' The item list ends level with the bottom of the secondary tree, so the right column
         ' lines up with the left one.
-        GetItemList.Height = GetSecondaryTree.Height + GetSecondaryTree.Top - GetItemList.Top
+        GetRoomList.Height = GetGameTree.Height + GetGameTree.Top - GetRoomList.Top
 
-        GetFifthButton2.Left = GetItemList.Left
-        GetFifthButton2.Top = GetItemList.Top + GetItemList.Height + 5
-        GetFifthButton2.Width = (GetItemList.Width / 2) - 5
-        GetFifthButton2.Height = GetSearchBox.Height
+        GetCreateRoomButton.Left = GetRoomList.Left
+        GetCreateRoomButton.Top = GetRoomList.Top + GetRoomList.Height + 5
+        GetCreateRoomButton.Width = (GetRoomList.Width / 2) - 5
+        GetCreateRoomButton.Height = GetChatInput.Height
 
-        GetApplyButton.Left = GetFifthButton2.Left + GetFifthButton2.Width + 5
-        GetApplyButton.Top = GetFifthButton2.Top
-        GetApplyButton.Width = (GetItemList.Width / 2) - 5
+        GetLogoutButton.Left = GetCreateRoomButton.Left + GetCreateRoomButton.Width + 5
+        GetLogoutButton.Top = GetCreateRoomButton.Top
+        GetLogoutButton.Width = (GetRoomList.Width / 2) - 5
 
-        GetSearchBox.Left = GetInfoText.Left
-        GetSearchBox.Top = GetInfoText.Top + GetInfoText.Height + 5
-        GetSearchBox.Width = GetInfoText.Width
+        GetChatInput.Left = GetChatOutput.Left
+        GetChatInput.Top = GetChatOutput.Top + GetChatOutput.Height + 5
+        GetChatInput.Width = GetChatOutput.Width
 
     End Sub
 
     Sub RemoveTabPages()
         AppState.Log.WriteLogEvent("frmMain-RemoveTabPages", String.Empty, False)
-        GetPageTabControl.TabPages.Clear()
+        GetRoomTabs.TabPages.Clear()
     End Sub
 
     Sub AddTabPage(ByVal roomName As String)
         AppState.Log.WriteLogEvent("frmMain-AddTabPage(" & roomName & ")", String.Empty, False)
         ' The room name is both the key and the caption. RemoveTabPage, selectTab and
         ' HandleRoomTabChanged all find the page by that name, so names must be unique.
-        GetPageTabControl.TabPages.Add(roomName, roomName)
+        GetRoomTabs.TabPages.Add(roomName, roomName)
     End Sub
 
     Sub RemoveTabPage(ByVal roomName As String)
         AppState.Log.WriteLogEvent("frmMain-RemoveTabPage(" & roomName & ")", String.Empty, False)
-        GetPageTabControl.TabPages.RemoveByKey(roomName)
+        GetRoomTabs.TabPages.RemoveByKey(roomName)
     End Sub
 
     Sub selectTab(ByVal roomName As String)
         AppState.Log.WriteLogEvent("frmMain-selectTab(" & roomName & ")", String.Empty, False)
-        Dim newTabIndex As Integer = (GetPageTabControl.TabPages.IndexOfKey(roomName))
-        GetPageTabControl.SelectedIndex = newTabIndex
+        Dim newTabIndex As Integer = (GetRoomTabs.TabPages.IndexOfKey(roomName))
+        GetRoomTabs.SelectedIndex = newTabIndex
     End Sub
 
     Sub addChatLog(ByVal uName As String, ByVal Msg As String)
         ' Text is appended at the end through the selection. No line break is added, so Msg must
         ' carry its own. The caret is then moved to the end so ScrollToCaret shows the newest
         ' line.
-        GetInfoText.SelectionStart = Len(GetInfoText.Text)
-        GetInfoText.SelectedText = "<" & uName & ">" & Msg
+        GetChatOutput.SelectionStart = Len(GetChatOutput.Text)
+        GetChatOutput.SelectedText = "<" & uName & ">" & Msg
 
-        GetInfoText.SelectionStart = Len(GetInfoText.Text)
-        GetInfoText.ScrollToCaret()
+        GetChatOutput.SelectionStart = Len(GetChatOutput.Text)
+        GetChatOutput.ScrollToCaret()
     End Sub
     Private Sub HandleRoomTabKeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtChatIn.KeyDown
-        If e.KeyCode <> Keys.Enter OrElse GetSearchBox.Text = String.Empty Then Exit Sub
+        If e.KeyCode <> Keys.Enter OrElse GetChatInput.Text = String.Empty Then Exit Sub
         e.SuppressKeyPress = True
-        If GetSearchBox.Text.StartsWith("/w ") AndAlso _editingId > 0 Then
-            AppState.GetConnection().ShowPlayerInfo(_editingId, GetSearchBox.Text.Substring(3))
+        If GetChatInput.Text.StartsWith("/w ") AndAlso _editingId > 0 Then
+            AppState.GetConnection().ShowPlayerInfo(_editingId, GetChatInput.Text.Substring(3))
         Else
-            AppState.GetConnection().RequestOpenChannel(GetSearchBox.Text)
+            AppState.GetConnection().RequestOpenChannel(GetChatInput.Text)
         End If
-        GetSearchBox.Text = String.Empty
+        GetChatInput.Text = String.Empty
     End Sub
 
     Private Sub HandleRoomTabChanged(ByVal Sender As Object, ByVal EvArgs As Dotnetrix.Controls.TabPageChangeEventArgs) Handles TabRooms.SelectedIndexChanging
@@ -209,35 +209,35 @@ Partial Public Class frmMain
             Select Case DesiredButtons
 
                 Case 0
-                    GetSecondButton3.Visible = False
-                    GetFirstButton.Visible = False
+                    GetLaunchGameButton.Visible = False
+                    GetLeaveHutButton.Visible = False
                     cmdNewGame.Visible = True
 
 
                 Case 1
-                    GetSecondButton3.Visible = True
-                    GetFirstButton.Visible = True
+                    GetLaunchGameButton.Visible = True
+                    GetLeaveHutButton.Visible = True
                     cmdNewGame.Visible = False
 
-                    GetSaveButton.Visible = True
-                    GetPathGroup.Visible = True
-                    GetResetButton.Visible = True
+                    GetGenerateButton.Visible = True
+                    GetEnginesGroup.Visible = True
+                    GetRandomizeSeedButton.Visible = True
                     GV_NewVal.Visible = True
-                    GetFirstCheckBox.Visible = True
+                    GetSymmetricalCheck.Visible = True
                     GV_TxVal.Visible = True
                     GV_Change.Visible = True
                     GV_Reset.Visible = True
 
                 Case 2
-                    GetSecondButton3.Visible = False
-                    GetFirstButton.Visible = True
+                    GetLaunchGameButton.Visible = False
+                    GetLeaveHutButton.Visible = True
                     cmdNewGame.Visible = False
 
-                    GetSaveButton.Visible = False
-                    GetPathGroup.Visible = False
-                    GetResetButton.Visible = False
+                    GetGenerateButton.Visible = False
+                    GetEnginesGroup.Visible = False
+                    GetRandomizeSeedButton.Visible = False
                     GV_NewVal.Visible = False
-                    GetFirstCheckBox.Visible = False
+                    GetSymmetricalCheck.Visible = False
                     GV_TxVal.Visible = False
                     GV_Change.Visible = False
                     GV_Reset.Visible = False
@@ -330,7 +330,7 @@ Partial Public Class frmMain
             AppState.Log.WriteLogEvent("frmMain-tvFriends_MouseDown", String.Empty, False)
 
             'what node was selected?
-            Dim thisNode As TreeNode = GetSecondaryTree.GetNodeAt(e.Location)
+            Dim thisNode As TreeNode = GetGameTree.GetNodeAt(e.Location)
 
             If thisNode IsNot Nothing Then
                 Dim thisRoom As SlotGroup
@@ -445,7 +445,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub HandleKickUserClick(ByVal Sender As Object, ByVal e As EventArgs) Handles KickUserToolStripMenuItem.Click
-        Dim thisNode As TreeNode = GetNavigationTree.GetNodeAt(_contextMenuX, _clickCount)
+        Dim thisNode As TreeNode = GetUserTree.GetNodeAt(_contextMenuX, _clickCount)
         If thisNode Is Nothing Then Exit Sub
         My.Forms.frmKickUsr.nUserID = Val(thisNode.Tag)
         My.Forms.frmKickUsr.nUserName = thisNode.Text
@@ -460,11 +460,11 @@ Partial Public Class frmMain
 
         Dim tmp As Point
 
-        tmp = BottomLeft(GetFifthButton2)
+        tmp = BottomLeft(GetCreateRoomButton)
         AppGlobals.Forms().CreateRoomForm().goalTop = tmp.Y
         ' This aligns the popup's right edge with the button's right edge. For example, a button
         ' at x 400 with width 100 and a popup of 300 gives a left of 200.
-        AppGlobals.Forms().CreateRoomForm().goalLeft = tmp.X + GetFifthButton2.Width - AppGlobals.Forms().CreateRoomForm().Width
+        AppGlobals.Forms().CreateRoomForm().goalLeft = tmp.X + GetCreateRoomButton.Width - AppGlobals.Forms().CreateRoomForm().Width
 
         AppGlobals.Forms().CreateRoomForm().txtRoomName.Focus()
 
@@ -474,7 +474,7 @@ Partial Public Class frmMain
     Private Sub HandleRoomListClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstRooms.MouseDoubleClick
         AppState.Log.WriteLogEvent("lstRegistered_DblClick", String.Empty, False)
 
-        Dim thisItem As ListViewItem = GetItemList.GetItemAt(e.X, e.Y)
+        Dim thisItem As ListViewItem = GetRoomList.GetItemAt(e.X, e.Y)
 
         If thisItem IsNot Nothing Then
             AppState.GetConnection().SendChat(thisItem.Text)
@@ -495,7 +495,7 @@ Partial Public Class frmMain
     Private Sub HandleOptionOneChanged(ByVal Sender As Object, ByVal e As EventArgs)
         ' CheckedChanged also fires on the button being unchecked; this check makes only the newly
         ' selected type write the setting.
-        If GetFourthRadioButton.Checked Then
+        If GetHardwareRadio.Checked Then
             AppState.Config.SetValue("MMLoginType", "GameLogin")
         End If
     End Sub
@@ -507,7 +507,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub HandleGameTreeRightClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstUsers.MouseDown
-        Dim thisNode As TreeNode = GetNavigationTree.GetNodeAt(e.X, e.Y)
+        Dim thisNode As TreeNode = GetUserTree.GetNodeAt(e.X, e.Y)
 
         If e.Button = MouseButtons.Right Then
             Dim myUser, thisUser As CharacterInfo
@@ -518,9 +518,9 @@ Partial Public Class frmMain
                 thisUser = AppState.GetConnection().UserManager.GetUser(thisUsr)
 
                 If Not AppState.Buddies.Contains(thisUser.GetName()) Then
-                    GetSecondMenuItem.Text = "Add friend"
+                    GetAlertUponLoginMenuItem.Text = "Add friend"
                 Else
-                    GetSecondMenuItem.Text = "Remove friend"
+                    GetAlertUponLoginMenuItem.Text = "Remove friend"
                 End If
 
                 myUser = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().CurrentRoomId)
@@ -530,19 +530,19 @@ Partial Public Class frmMain
                 If Not (myUser.id() = StringTable.GetString(98199031)) And Not (myUser.id() = StringTable.GetString(98198979)) Then
                     SetStatusToolStripMenuItem.Visible = False
                     SetStatusToolStripMenuItem.Enabled = False
-                    GetThirdMenuItem.Visible = False
-                    GetThirdMenuItem.Enabled = False
+                    GetKickUserMenuItem.Visible = False
+                    GetKickUserMenuItem.Enabled = False
                 ElseIf myUser.id() = StringTable.GetString(98199031) Or myUser.id() = StringTable.GetString(98198979) Then
                     SetStatusToolStripMenuItem.Visible = True
                     SetStatusToolStripMenuItem.Enabled = True
-                    GetThirdMenuItem.Visible = True
-                    GetThirdMenuItem.Enabled = True
+                    GetKickUserMenuItem.Visible = True
+                    GetKickUserMenuItem.Enabled = True
                 End If
             End If
 
             ' The menu opens even when no node is under the cursor. In that case the friend and
             ' admin items keep their text and visibility from the last node.
-            UserOptions.Show(GetNavigationTree, New Point(e.X, e.Y))
+            UserOptions.Show(GetUserTree, New Point(e.X, e.Y))
             ' The click point is stored for the menu handlers; _clickCount holds the Y coordinate.
             _contextMenuX = e.X
             _clickCount = e.Y
@@ -550,7 +550,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub HandlePlayerTreeClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstUsers.MouseClick
-        Dim thisNode As TreeNode = GetNavigationTree.GetNodeAt(e.X, e.Y)
+        Dim thisNode As TreeNode = GetUserTree.GetNodeAt(e.X, e.Y)
 
         If thisNode IsNot Nothing Then
             Dim thisUsr As Integer = Val(thisNode.Tag)
@@ -560,10 +560,10 @@ Partial Public Class frmMain
             If thisUsr > 0 Then
                 ' This prefills a whisper to the clicked player and puts the caret after it, so
                 ' typing continues the command.
-                GetSearchBox.Text = "/w "
+                GetChatInput.Text = "/w "
                 _editingId = thisUsr
-                GetSearchBox.SelectionStart = GetSearchBox.TextLength
-                GetSearchBox.Focus()
+                GetChatInput.SelectionStart = GetChatInput.TextLength
+                GetChatInput.Focus()
             End If
         End If
     End Sub

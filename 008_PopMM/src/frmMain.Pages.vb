@@ -28,95 +28,80 @@ Partial Public Class frmMain
     Public Function GetMainTabControl() As Dotnetrix.Controls.TabControlEX
         Return Tabs
     End Function
-    Public Function GetPageTabControl() As Dotnetrix.Controls.TabControlEX
+    Public Function GetRoomTabs() As Dotnetrix.Controls.TabControlEX
         Return TabRooms
     End Function
-    Public Function GetSecondaryTabControl() As Dotnetrix.Controls.TabControlEX
+    Public Function GetGameTabs() As Dotnetrix.Controls.TabControlEX
         Return TabGame
     End Function
-    Public Function GetNavigationTree() As TreeView
+    Public Function GetUserTree() As TreeView
         Return lstUsers
     End Function
-    Public Function GetSecondaryTree() As TreeView
+    Public Function GetGameTree() As TreeView
         Return lstGames
     End Function
-    Public Function GetItemList() As ListView
+    Public Function GetRoomList() As ListView
         Return lstRooms
     End Function
-    Public Sub SetItemList(ByVal list As ListView)
+    Public Sub SetRoomList(ByVal list As ListView)
         lstRooms = list
     End Sub
-    Public Function GetInfoText() As RichTextBox
+    Public Function GetChatOutput() As RichTextBox
         Return txtChatOut
     End Function
-    Public Function GetSearchBox() As TextBox
+    Public Function GetChatInput() As TextBox
         Return txtChatIn
     End Function
-    Public Function GetTitleLabel2() As Label
+    Public Function GetUsersLabel() As Label
         Return lblUsers
     End Function
-    Public Function GetSubtitleLabel() As Label
+    Public Function GetGamesLabel() As Label
         Return lblGames
     End Function
-    Public Function GetStatusLabel3() As Label
+    Public Function GetRoomsLabel() As Label
         Return lblRooms
     End Function
-    Public Function GetFirstButton() As MMControls.MMButton
+    Public Function GetLeaveHutButton() As MMControls.MMButton
         Return cmdLeaveHut
     End Function
-    Public Function GetSecondButton3() As MMControls.MMButton
+    Public Function GetLaunchGameButton() As MMControls.MMButton
         Return cmdLaunchGame
     End Function
-    Public Function GetFourthButton3() As MMControls.MMButton
+    Public Function GetCloseRoomButton() As MMControls.MMButton
         Return cmdCloseRoom
     End Function
-    Public Function GetFifthButton2() As MMControls.MMButton
+    Public Function GetCreateRoomButton() As MMControls.MMButton
         Return cmdCreateRoom
     End Function
-    Public Function GetApplyButton() As MMControls.MMButton
+    Public Function GetLogoutButton() As MMControls.MMButton
         Return cmdLogout
     End Function
-    Public Function GetCountLabel() As Label
-        Return lblName1
-    End Function
-    Public Function GetSizeLabel() As Label
-        Return lblName2
-    End Function
-    Public Function GetPathLabel() As Label
-        Return lblName3
-    End Function
-    Public Function GetAuthorLabel() As Label
-        Return lblName4
-    End Function
-    Public Function GetSettingsGroup() As MMControls.MMGroupBox
+    Public Function GetModifiersGroup() As MMControls.MMGroupBox
         Return GBGModifiers
     End Function
-    Public Function GetOptionsGroup() As MMControls.MMGroupBox
+    Public Function GetMapPackGroup() As MMControls.MMGroupBox
         Return grpMapPack
     End Function
-    Public Function GetBrowseButton() As MMControls.MMButton
+    Public Function GetDownloadMappacksButton() As MMControls.MMButton
         Return cmdDownloadMappacks
     End Function
-    Public Function GetFileListBox() As ListBox
+    Public Function GetMappackListBox() As ListBox
         Return lstMappacks
     End Function
-    Public Function GetFirstCheckBox() As MMControls.MMCheckBox
+    Public Function GetSymmetricalCheck() As MMControls.MMCheckBox
         Return gMapSymmetrical
     End Function
-    Public Function GetSaveButton() As MMControls.MMButton
+    Public Function GetGenerateButton() As MMControls.MMButton
         Return gGenerate
     End Function
-    Public Function GetResetButton() As MMControls.MMButton
+    Public Function GetRandomizeSeedButton() As MMControls.MMButton
         Return gRandomizeSeed
     End Function
-    Public Function GetPathGroup() As MMControls.MMGroupBox
+    Public Function GetEnginesGroup() As MMControls.MMGroupBox
         Return grprmgengs
     End Function
-    Public Function GetFourthRadioButton() As MMControls.MMRadiobutton
+    Public Function GetHardwareRadio() As MMControls.MMRadiobutton
         Return chkHardware
-    End Function
-    Public Function GetSixthPictureBox() As PictureBox
-        Return picResize
     End Function
     Public Function GetPrimaryPicture() As PictureBox
         Return PBLinks
@@ -127,28 +112,28 @@ Partial Public Class frmMain
     Public Function GetTertiaryPicture() As PictureBox
         Return cmdMaximize
     End Function
-    Public Function GetSecondMenuItem() As ToolStripMenuItem
+    Public Function GetAlertUponLoginMenuItem() As ToolStripMenuItem
         Return AlertUponLoginToolStripMenuItem
     End Function
-    Public Function GetThirdMenuItem() As ToolStripMenuItem
+    Public Function GetKickUserMenuItem() As ToolStripMenuItem
         Return KickUserToolStripMenuItem
     End Function
-    Public Function GetProgressLabel() As Label
+    Public Function GetMappackLabel() As Label
         Return Gm_mappack
     End Function
-    Public Function GetRemainingLabel() As Label
+    Public Function GetConstantsLabel() As Label
         Return Gm_Consts
     End Function
-    Public Function GetElapsedLabel() As Label
+    Public Function GetRankedLabel() As Label
         Return Gm_Ranked
     End Function
-    Public Function GetPercentLabel() As Label
+    Public Function GetModpackLabel() As Label
         Return Gm_modpack
     End Function
     Public Function GetCardsButton() As MMControls.MMButton
         Return GV_Change
     End Function
-    Public Function GetResultTabPage() As TabPage
+    Public Function GetRandomMapTabPage() As TabPage
         Return TabPageRMG
     End Function
 
@@ -302,14 +287,14 @@ Partial Public Class frmMain
 
     ''' <summary>The user tree's menu: its user joins the alert list, or leaves it when listed ("Remove friend")</summary>
     Private Sub OnAlertUponLoginClick(ByVal sender As Object, ByVal e As EventArgs) Handles AlertUponLoginToolStripMenuItem.Click
-        Dim node As TreeNode = GetNavigationTree.GetNodeAt(_contextMenuX, _clickCount)
+        Dim node As TreeNode = GetUserTree.GetNodeAt(_contextMenuX, _clickCount)
         If node Is Nothing Then Exit Sub
         If lstUsrAlert.Items.Contains(node.Text) Then lstUsrAlert.Items.Remove(node.Text) Else lstUsrAlert.Items.Add(node.Text)
         SaveUserList(lstUsrAlert)
     End Sub
 
     Private Sub OnBlockUserClick(ByVal sender As Object, ByVal e As EventArgs) Handles BlockUserToolStripMenuItem.Click
-        Dim node As TreeNode = GetNavigationTree.GetNodeAt(_contextMenuX, _clickCount)
+        Dim node As TreeNode = GetUserTree.GetNodeAt(_contextMenuX, _clickCount)
         If node Is Nothing Then Exit Sub
         BL_Inp.Text = node.Text
         OnBlockListAddClick(sender, e)

@@ -133,10 +133,10 @@ Partial Public Class frmMain
         MyBase.WindowState = System.Windows.Forms.FormWindowState.Maximized
 
         ' Each index 0 to 3 is filled in lblName, lblStatus and lblPing, one per seat.
-        Me.lblName(0) = Me.GetCountLabel
-        Me.lblName(1) = Me.GetSizeLabel
-        Me.lblName(2) = Me.GetPathLabel
-        Me.lblName(3) = Me.GetAuthorLabel
+        Me.lblName(0) = Me.lblName1
+        Me.lblName(1) = Me.lblName2
+        Me.lblName(2) = Me.lblName3
+        Me.lblName(3) = Me.lblName4
         Me.lblStatus(0) = Me.lblStatus1
         Me.lblStatus(1) = Me.lblStatus2
         Me.lblStatus(2) = Me.lblStatus3
@@ -152,8 +152,8 @@ Partial Public Class frmMain
 
     Private Sub ConfigureColumns()
         ' Called only from OnLoad; a second call would add duplicate columns.
-        Me.GetItemList.Columns.Add(StringTable.GetString(98182075), 100)
-        Me.GetItemList.Columns.Add(StringTable.GetString(98172976), 50)
+        Me.GetRoomList.Columns.Add(StringTable.GetString(98182075), 100)
+        Me.GetRoomList.Columns.Add(StringTable.GetString(98172976), 50)
     End Sub
 
     ''' <summary>

@@ -71,16 +71,16 @@ Partial Public Class frmMain
         ' TreeNodeCollection.Add(key, text) takes the key first, so the first resolved string is
         ' the lookup key and the second is the label shown. The two root nodes are kept in public
         ' fields rather than looked up again.
-        nodeC = GetNavigationTree().Nodes.Add(StringTable.GetString(98180575), StringTable.GetString(98180399))
-        nodeP = GetNavigationTree().Nodes.Add(StringTable.GetString(98180412), StringTable.GetString(98180365))
+        nodeC = GetUserTree().Nodes.Add(StringTable.GetString(98180575), StringTable.GetString(98180399))
+        nodeP = GetUserTree().Nodes.Add(StringTable.GetString(98180412), StringTable.GetString(98180365))
         ' IndexOfKey returns -1 when the key is not in the image list. A missing icon therefore
         ' shows as no image rather than raising an error here.
-        nodeC.ImageIndex = GetNavigationTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
+        nodeC.ImageIndex = GetUserTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
         ' SelectedImageIndex is set to the same index as ImageIndex. Without it, the tree would
         ' swap in its default image whenever this node is selected.
-        nodeC.SelectedImageIndex = GetNavigationTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
-        nodeP.ImageIndex = GetNavigationTree().ImageList.Images.IndexOfKey(StringTable.GetString(98173335))
-        nodeP.SelectedImageIndex = GetNavigationTree().ImageList.Images.IndexOfKey(StringTable.GetString(98173335))
+        nodeC.SelectedImageIndex = GetUserTree().ImageList.Images.IndexOfKey(StringTable.GetString(98199929))
+        nodeP.ImageIndex = GetUserTree().ImageList.Images.IndexOfKey(StringTable.GetString(98173335))
+        nodeP.SelectedImageIndex = GetUserTree().ImageList.Images.IndexOfKey(StringTable.GetString(98173335))
         ' Transparent lets the parent's background show through these pictures instead of a solid
         ' fill.
         GetPrimaryPicture().BackColor = Color.Transparent
@@ -88,7 +88,7 @@ Partial Public Class frmMain
         GetTertiaryPicture().BackColor = Color.Transparent
         ' Forces the first page open regardless of which page was selected when the layout was
         ' saved.
-        GetSecondaryTabControl().SelectTab(0)
+        GetGameTabs().SelectTab(0)
         ' Both roots are expanded only after their icons are set. Nodes added under them elsewhere
         ' start out visible.
         nodeC.ExpandAll()

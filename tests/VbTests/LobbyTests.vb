@@ -52,7 +52,7 @@ Public Class LobbyTests
     End Sub
 
     Private Shared Function ChatText() As String
-        Return AppGlobals.Forms.MainForm.GetInfoText().Text
+        Return AppGlobals.Forms.MainForm.GetChatOutput().Text
     End Function
 
     ' A user without the program: logs in through the handshake and the challenge, then joins the default room.
@@ -126,21 +126,21 @@ Public Class LobbyTests
     Public Sub RoomChatAndWhispersReachTheOtherUser()
         Connect(server.Port, "alice", "pw")
         Dim room As String = StringTable.GetString(98199355)
-        Assert.True(Pump(Function() AppGlobals.Forms.MainForm.Visible AndAlso AppGlobals.Forms.MainForm.GetPageTabControl().TabPages.ContainsKey(room)))
+        Assert.True(Pump(Function() AppGlobals.Forms.MainForm.Visible AndAlso AppGlobals.Forms.MainForm.GetRoomTabs().TabPages.ContainsKey(room)))
         Dim bob As New Peer(server.Port, "bob")
         Assert.True(Pump(Function() AppGlobals.Forms.MainForm.nodeC.Nodes.ContainsKey(CStr(bob.Id))))
 
         Dim main As frmMain = AppGlobals.Forms.MainForm
-        main.GetSearchBox().Text = "hello bob"
-        Raise(main.GetSearchBox(), "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        main.GetChatInput().Text = "hello bob"
+        Raise(main.GetChatInput(), "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Dim said As Packet = bob.WaitFor(PacketType.RoomMessage)
         Assert.Equal(AppState.GetConnection().CurrentRoomId, said.ReadInt())
         Assert.Equal(room, said.ReadString())
         Assert.Equal("hello bob", said.ReadString())
         Dim node As Rectangle = main.nodeC.Nodes(CStr(bob.Id)).Bounds
-        Raise(main.GetNavigationTree(), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, node.X + 2, node.Y + 2, 0))
-        main.GetSearchBox().Text &= "psst"
-        Raise(main.GetSearchBox(), "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        Raise(main.GetUserTree(), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, node.X + 2, node.Y + 2, 0))
+        main.GetChatInput().Text &= "psst"
+        Raise(main.GetChatInput(), "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Dim whispered As Packet = bob.WaitFor(PacketType.WhisperReceived)
         Assert.Equal(AppState.GetConnection().CurrentRoomId, whispered.ReadInt())
         Assert.Equal("psst", whispered.ReadString())
@@ -158,22 +158,22 @@ Public Class LobbyTests
     Public Sub ARoomIsCreatedByJoiningItAndLeftFromItsTab()
         Connect(server.Port, "alice", "pw")
         Dim main As frmMain = AppGlobals.Forms.MainForm
-        Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(StringTable.GetString(98199355))))
+        Assert.True(Pump(Function() main.Visible AndAlso main.GetRoomTabs().TabPages.ContainsKey(StringTable.GetString(98199355))))
         ' Create room's name box: typed keys go in as the box lets them, up to its limit (an "o" too); Enter creates it.
-        Raise(main.GetFifthButton2(), "OnClick", EventArgs.Empty)
+        Raise(main.GetCreateRoomButton(), "OnClick", EventArgs.Empty)
         Dim name As TextBox = CType(PopMMToolsTests.Part(AppGlobals.Forms.CreateRoomForm, "txtRoomName"), TextBox)
         For Each key As Char In "secondroomsoo" & ControlChars.Cr
             Dim press As New KeyPressEventArgs(key)
             Raise(name, "OnKeyPress", press)
             If Not press.Handled Then name.AppendText(key)
         Next
-        Assert.True(Pump(Function() main.GetPageTabControl().TabPages.ContainsKey("secondrooms")))
+        Assert.True(Pump(Function() main.GetRoomTabs().TabPages.ContainsKey("secondrooms")))
         Assert.Equal("secondrooms", AppState.GetConnection().CurrentTab)
-        Assert.Equal("1", main.GetItemList().Items("secondrooms").SubItems(1).Text)
-        Raise(main.GetFourthButton3(), "OnClick", EventArgs.Empty)
-        Assert.True(Pump(Function() Not main.GetPageTabControl().TabPages.ContainsKey("secondrooms")))
+        Assert.Equal("1", main.GetRoomList().Items("secondrooms").SubItems(1).Text)
+        Raise(main.GetCloseRoomButton(), "OnClick", EventArgs.Empty)
+        Assert.True(Pump(Function() Not main.GetRoomTabs().TabPages.ContainsKey("secondrooms")))
         Assert.Equal(StringTable.GetString(98199355), AppState.GetConnection().CurrentTab)
-        Assert.Equal("0", main.GetItemList().Items("secondrooms").SubItems(1).Text)
+        Assert.Equal("0", main.GetRoomList().Items("secondrooms").SubItems(1).Text)
     End Sub
 
     <Fact>

@@ -49,10 +49,10 @@ Public Class MappackTests
 
     <Fact>
     Public Sub InstalledPacksAreListedInTheMainFormAndTheGamesPackListAtLogin()
-        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetFileListBox)
+        AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MainForm().GetMappackListBox)
         AppState.Patcher.GetManifest().FillList(AppGlobals.Forms().MappacksForm().GetMapListBox)
 
-        Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
+        Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetMappackListBox.Items.Cast(Of String)())
         Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
     End Sub
 
@@ -72,8 +72,8 @@ Public Class MappackTests
         Try
             AppState.Downloader = New MappackDownloadController
             AppGlobals.Forms().MainForm().Show()
-            AppGlobals.Forms().MainForm().GetMainTabControl().SelectedTab = CType(AppGlobals.Forms().MainForm().GetBrowseButton().Parent, TabPage)
-            CType(AppGlobals.Forms().MainForm().GetBrowseButton(), Button).PerformClick()
+            AppGlobals.Forms().MainForm().GetMainTabControl().SelectedTab = CType(AppGlobals.Forms().MainForm().GetDownloadMappacksButton().Parent, TabPage)
+            CType(AppGlobals.Forms().MainForm().GetDownloadMappacksButton(), Button).PerformClick()
             Assert.True(LobbyTests.Pump(Function() list.Items.Count = 1))
             Assert.Equal("Sample Island", list.Items(0))
 
@@ -81,7 +81,7 @@ Public Class MappackTests
             download.PerformClick()
             Assert.True(LobbyTests.Pump(Function() download.Enabled))
             Assert.Equal(StringTable.GetString(98196466), CType(packs.Controls.Find("StatusStrip1", True)(0), StatusStrip).Items("MPStatus").Text)
-            Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
+            Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetMappackListBox.Items.Cast(Of String)())
             Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
             Assert.True(AppState.Patcher.HasEntry(SampleKey))
             Thread.Sleep(500) : Application.DoEvents()
@@ -90,7 +90,7 @@ Public Class MappackTests
             ' A pack copied into the pack folder joins both lists on the page's Refresh.
             File.Copy(AppState.Patcher.GetBasePath() & "/sample.pak", AppState.Patcher.GetBasePath() & "/copied.pak")
             PopMMToolsTests.Click(PopMMToolsTests.Part(AppGlobals.Forms().MainForm(), "MP_Refresh"))
-            Assert.Equal({"/sample.pak", "/copied.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
+            Assert.Equal({"/sample.pak", "/copied.pak"}, AppGlobals.Forms().MainForm().GetMappackListBox.Items.Cast(Of String)())
             Assert.Equal({"/sample.pak", "/copied.pak"}, AppGlobals.Forms().MappacksForm().GetMapListBox.Items.Cast(Of String)())
         Finally
             packs.Close()
@@ -127,7 +127,7 @@ Public Class MappackTests
             Assert.Equal(CInt(ServerConnection.SeatStatus.Downloading), host.WaitFor(PacketType.PlayerStatus).ReadInt())
             Assert.Equal(CInt(ServerConnection.SeatStatus.Ready), host.WaitFor(PacketType.PlayerStatus).ReadInt())
             Assert.True(AppState.Patcher.HasEntry(SampleKey))
-            Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetFileListBox.Items.Cast(Of String)())
+            Assert.Equal({"/sample.pak"}, AppGlobals.Forms().MainForm().GetMappackListBox.Items.Cast(Of String)())
             Assert.False(ask.Visible)
         Finally
             AppState.GetConnection().Disconnect()

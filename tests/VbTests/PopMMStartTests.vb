@@ -42,9 +42,9 @@ Public Class PopMMStartTests
             LobbyTests.Raise(login.GetConnectButton(), "OnClick", EventArgs.Empty)
             Dim main As frmMain = AppGlobals.Forms.MainForm
             Dim room As String = StringTable.GetString(98199355)
-            Assert.True(LobbyTests.Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(room)))
+            Assert.True(LobbyTests.Pump(Function() main.Visible AndAlso main.GetRoomTabs().TabPages.ContainsKey(room)))
             Assert.Equal(StringTable.GetString(98199089), login.GetStatusLabel().Text)
-            Assert.Equal("1", main.GetItemList().Items(room).SubItems(1).Text)
+            Assert.Equal("1", main.GetRoomList().Items(room).SubItems(1).Text)
             Assert.Equal("alice", main.nodeC.Nodes(0).Text)
         Finally
             If AppState.GetConnection() IsNot Nothing Then AppState.GetConnection().Disconnect()

@@ -82,7 +82,7 @@ Public Class RandomMapTests
         MapSetup.CurrentMapName = "Island.txt"
         Field(Of TextBox)(main, "txSeed").Text = seed
         Field(Of RadioButton)(main, If(scriptEngine, "GTedEngine", "gMadManEngine")).Checked = True
-        Click(main.GetSaveButton())
+        Click(main.GetGenerateButton())
         Assert.True(LobbyTests.Pump(Function() File.Exists(AppPaths.appPath & bb.vm) AndAlso MapSetup.IsMapReady))
         Return New Byte()() {File.ReadAllBytes(AppPaths.appPath & bb.vl), File.ReadAllBytes(AppPaths.appPath & bb.vm)}
     End Function
@@ -91,7 +91,7 @@ Public Class RandomMapTests
     Public Sub ScriptEngineGeneratesTheTablesScriptPreviewsItAndWritesTheFiles()
         HostTable()
         Players(2)
-        Click(main.GetResetButton())
+        Click(main.GetRandomizeSeedButton())
         Dim files As Byte()() = Generate(Field(Of TextBox)(main, "txSeed").Text, True)
         Assert.Equal(192137, files(0).Length)
         Assert.Equal(616, files(1).Length)

@@ -130,13 +130,13 @@ Public Class SkinSettingsTests
         Raise("BL_Users", "OnDoubleClick")
 
         ' The user tree's menu puts a user on the alert list that the buddy alerts read.
-        Dim tree As TreeView = main.GetNavigationTree()
+        Dim tree As TreeView = main.GetUserTree()
         Dim node As TreeNode = main.nodeC.Nodes.Add("7", "bob")
         main.nodeC.ExpandAll()
         Dim unused As IntPtr = tree.Handle
         GetType(frmMain).GetField("_contextMenuX", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, node.Bounds.X + 2)
         GetType(frmMain).GetField("_clickCount", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, node.Bounds.Y + 2)
-        main.GetSecondMenuItem().PerformClick()
+        main.GetAlertUponLoginMenuItem().PerformClick()
         node.Remove()
         Assert.True(AppState.Buddies.Contains("bob"))
         Assert.Equal("bob", Saved("PopMMAlertList"))

@@ -30,7 +30,7 @@ Public Class TablesTests
     Private Function LogIn(ByVal user As String) As frmMain
         LobbyTests.Connect(server.Port, user, "pw")
         Dim main As frmMain = AppGlobals.Forms.MainForm
-        Assert.True(Pump(Function() main.Visible AndAlso main.GetPageTabControl().TabPages.ContainsKey(StringTable.GetString(98199355))))
+        Assert.True(Pump(Function() main.Visible AndAlso main.GetRoomTabs().TabPages.ContainsKey(StringTable.GetString(98199355))))
         Return main
     End Function
 
@@ -86,10 +86,10 @@ Public Class TablesTests
         created.ReadInt()
         Assert.Equal(2, created.ReadInt())
         Assert.True(created.ReadBool())
-        Assert.True(Pump(Function() form.GetSecondaryTree().Nodes.Count = 1))
-        Assert.Equal("alice", form.GetSecondaryTree().Nodes(0).Text)
-        Assert.Equal(1, form.GetSecondaryTree().Nodes(0).Nodes.Count)
-        Assert.True(form.GetSecondButton3().Visible)
+        Assert.True(Pump(Function() form.GetGameTree().Nodes.Count = 1))
+        Assert.Equal("alice", form.GetGameTree().Nodes(0).Text)
+        Assert.Equal(1, form.GetGameTree().Nodes(0).Nodes.Count)
+        Assert.True(form.GetLaunchGameButton().Visible)
         Assert.False(Part(Of Control)(form, "cmdNewGame").Visible)
     End Sub
 
@@ -101,7 +101,7 @@ Public Class TablesTests
         Dim bob As New LobbyTests.Peer(server.Port, "bob")
         bob.Send(LobbyTests.Peer.Frame(PacketType.CreateGame, 2, "secret", 1))
         Dim tableId As Integer = bob.WaitFor(PacketType.GameCreated).ReadInt()
-        Dim tree As TreeView = form.GetSecondaryTree()
+        Dim tree As TreeView = form.GetGameTree()
         Assert.True(Pump(Function() tree.Nodes.Count = 1))
         Dim asked As New List(Of String)
         Using Answering("secret", asked)
@@ -110,10 +110,10 @@ Public Class TablesTests
         Assert.Equal({"Game password"}, asked)
         Assert.Equal(tableId, bob.WaitFor(PacketType.SeatTaken).ReadInt())
         Assert.True(Pump(Function() tree.Nodes(0).Nodes(0).Text = "alice"))
-        Assert.True(form.GetFirstButton().Visible)
-        Assert.False(form.GetSecondButton3().Visible)
+        Assert.True(form.GetLeaveHutButton().Visible)
+        Assert.False(form.GetLaunchGameButton().Visible)
 
-        PopMMToolsTests.Click(form.GetFirstButton())
+        PopMMToolsTests.Click(form.GetLeaveHutButton())
         bob.WaitFor(PacketType.GameClosed)
         Assert.True(Pump(Function() tree.Nodes(0).Nodes(0).Text = StringTable.GetString(98199836)))
         Assert.True(Part(Of Control)(form, "cmdNewGame").Visible)
@@ -134,7 +134,7 @@ Public Class TablesTests
         Dim cards As Packet = bob.WaitFor(PacketType.GameOption)
         Assert.Equal(CInt(ServerConnection.TableOption.Cards), cards.ReadInt())
         Assert.NotEqual(0, cards.ReadInt())
-        Assert.True(Pump(Function() form.GetRemainingLabel().Text = StringTable.GetString(98198454)))
+        Assert.True(Pump(Function() form.GetConstantsLabel().Text = StringTable.GetString(98198454)))
 
         Dim scripts As frmGameScripts = AppGlobals.Forms.ScriptsForm
         scripts.ScriptListBox().ClearSelected()
@@ -160,16 +160,16 @@ Public Class TablesTests
         Dim bob As New LobbyTests.Peer(server.Port, "bob")
         Dim form As frmMain = LogIn("ann")
         Assert.True(Pump(Function() form.nodeC.Nodes.ContainsKey(CStr(bob.Id))))
-        Press(form.GetNavigationTree(), form.nodeC.Nodes(CStr(bob.Id)), MouseButtons.Right)
-        Assert.False(form.GetThirdMenuItem().Enabled)
+        Press(form.GetUserTree(), form.nodeC.Nodes(CStr(bob.Id)), MouseButtons.Right)
+        Assert.False(form.GetKickUserMenuItem().Enabled)
 
         form = LogIn("root")
         ' The user tree's node and the admin's rank have their images.
         Assert.True(form.nodeC.ImageIndex >= 0)
         Assert.True(Pump(Function() form.nodeC.Nodes.Cast(Of TreeNode)().Any(Function(n) n.Text = "root" AndAlso n.ImageIndex >= 0)))
-        Press(form.GetNavigationTree(), form.nodeC.Nodes(CStr(bob.Id)), MouseButtons.Right)
-        Assert.True(form.GetThirdMenuItem().Enabled)
-        form.GetThirdMenuItem().PerformClick()
+        Press(form.GetUserTree(), form.nodeC.Nodes(CStr(bob.Id)), MouseButtons.Right)
+        Assert.True(form.GetKickUserMenuItem().Enabled)
+        form.GetKickUserMenuItem().PerformClick()
         Dim kick As frmKickUsr = Application.OpenForms.OfType(Of frmKickUsr)().Last()
         Assert.Equal(bob.Id, kick.nUserID)
         Part(Of TextBox)(kick, "TimeTextBox").Text = "60"
@@ -203,13 +203,13 @@ Public Class TablesTests
             Dim cards As Packet = bob.WaitFor(PacketType.CardsChanged)
             Assert.Equal({AppState.GetConnection().State, 5, CInt(AppState.Cards.Defaults(5)) + 7}, {cards.ReadInt(), cards.ReadInt(), cards.ReadInt()})
 
-            PopMMToolsTests.Click(form.GetSecondButton3())
+            PopMMToolsTests.Click(form.GetLaunchGameButton())
             bob.WaitFor(PacketType.GameStartedWithMap)
             Assert.True(Pump(Function() AppState.GameMonitor.IsLaunched()))
             Assert.Equal(CStr(AppState.Cards.Defaults(5) + 7), AppState.Config.GetOrSetValue("Constant5", ""))
             Dim running As Process = AppState.GameMonitor.FindGameProcess()
             Assert.NotNull(running)
-            Assert.True(Pump(Function() form.GetInfoText().Text.Contains(bb.vq)))
+            Assert.True(Pump(Function() form.GetChatOutput().Text.Contains(bb.vq)))
 
             running.Kill()
             Assert.True(Pump(Function() Not AppState.GameMonitor.IsMonitoring()))
