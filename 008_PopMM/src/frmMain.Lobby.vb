@@ -185,11 +185,11 @@ Partial Public Class frmMain
         GetChatOutput.SelectionStart = Len(GetChatOutput.Text)
         GetChatOutput.ScrollToCaret()
     End Sub
-    Private Sub HandleRoomTabKeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtChatIn.KeyDown
+    Private Sub HandleChatInputKeyDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtChatIn.KeyDown
         If e.KeyCode <> Keys.Enter OrElse GetChatInput.Text = String.Empty Then Exit Sub
         e.SuppressKeyPress = True
-        If GetChatInput.Text.StartsWith("/w ") AndAlso _editingId > 0 Then
-            AppState.GetConnection().ShowPlayerInfo(_editingId, GetChatInput.Text.Substring(3))
+        If GetChatInput.Text.StartsWith("/w ") AndAlso _whisperUserId > 0 Then
+            AppState.GetConnection().ShowPlayerInfo(_whisperUserId, GetChatInput.Text.Substring(3))
         Else
             AppState.GetConnection().RequestOpenChannel(GetChatInput.Text)
         End If
@@ -388,7 +388,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ShowFloatingPanelAtButton(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdNewGame.Click
+    Private Sub HandleNewGameClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdNewGame.Click
         If AppState.GetConnection() IsNot Nothing Then
             AppState.Log.WriteLogEvent("frmMain-joinButton_Click", String.Empty, False)
 
@@ -412,7 +412,7 @@ Partial Public Class frmMain
         AppState.Log.WriteLogEvent("frmMain-cmdReconnect_Click", String.Empty, False)
     End Sub
 
-    Private Sub HandleAction2Click(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdLaunchGame.Click
+    Private Sub HandleLaunchGameClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdLaunchGame.Click
         AppState.Log.WriteLogEvent("frmMain-cmdReadyOrStart_Click", String.Empty, False)
         AppState.GetConnection().RequestStartGame(AppState.GetConnection().State)
     End Sub
@@ -445,14 +445,14 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub HandleKickUserClick(ByVal Sender As Object, ByVal e As EventArgs) Handles KickUserToolStripMenuItem.Click
-        Dim thisNode As TreeNode = GetUserTree.GetNodeAt(_contextMenuX, _clickCount)
+        Dim thisNode As TreeNode = GetUserTree.GetNodeAt(_contextMenuX, _contextMenuY)
         If thisNode Is Nothing Then Exit Sub
         My.Forms.frmKickUsr.nUserID = Val(thisNode.Tag)
         My.Forms.frmKickUsr.nUserName = thisNode.Text
         My.Forms.frmKickUsr.Show()
     End Sub
 
-    Private Sub ShowPopupAtButton(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdCreateRoom.Click
+    Private Sub HandleCreateRoomClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdCreateRoom.Click
         AppState.Log.WriteLogEvent("cmdMgr_Click", String.Empty, False)
 
         AppGlobals.Forms().CreateRoomForm().StartAnimation()
@@ -492,7 +492,7 @@ Partial Public Class frmMain
         AppState.GetConnection().Disconnect()
     End Sub
 
-    Private Sub HandleOptionOneChanged(ByVal Sender As Object, ByVal e As EventArgs)
+    Private Sub HandleHardwareChanged(ByVal Sender As Object, ByVal e As EventArgs)
         ' CheckedChanged also fires on the button being unchecked; this check makes only the newly
         ' selected type write the setting.
         If GetHardwareRadio.Checked Then
@@ -500,13 +500,13 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub HandleOptionTwoChanged(ByVal Sender As Object, ByVal e As EventArgs)
+    Private Sub HandleSoftwareChanged(ByVal Sender As Object, ByVal e As EventArgs)
         If chkSoftware.Checked Then
             AppState.Config.SetValue("MMLoginType", "SuperNetLogin")
         End If
     End Sub
 
-    Private Sub HandleGameTreeRightClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstUsers.MouseDown
+    Private Sub HandleUserTreeRightClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstUsers.MouseDown
         Dim thisNode As TreeNode = GetUserTree.GetNodeAt(e.X, e.Y)
 
         If e.Button = MouseButtons.Right Then
@@ -543,13 +543,13 @@ Partial Public Class frmMain
             ' The menu opens even when no node is under the cursor. In that case the friend and
             ' admin items keep their text and visibility from the last node.
             UserOptions.Show(GetUserTree, New Point(e.X, e.Y))
-            ' The click point is stored for the menu handlers; _clickCount holds the Y coordinate.
+            ' The click point is stored for the menu handlers.
             _contextMenuX = e.X
-            _clickCount = e.Y
+            _contextMenuY = e.Y
         End If
     End Sub
 
-    Private Sub HandlePlayerTreeClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstUsers.MouseClick
+    Private Sub HandleUserTreeClick(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles lstUsers.MouseClick
         Dim thisNode As TreeNode = GetUserTree.GetNodeAt(e.X, e.Y)
 
         If thisNode IsNot Nothing Then
@@ -561,7 +561,7 @@ Partial Public Class frmMain
                 ' This prefills a whisper to the clicked player and puts the caret after it, so
                 ' typing continues the command.
                 GetChatInput.Text = "/w "
-                _editingId = thisUsr
+                _whisperUserId = thisUsr
                 GetChatInput.SelectionStart = GetChatInput.TextLength
                 GetChatInput.Focus()
             End If
@@ -588,34 +588,34 @@ Partial Public Class frmMain
         WindowState = FormWindowState.Minimized
     End Sub
 
-    Private Sub HandleTitleBarMouseDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseDown
+    Private Sub HandleResizeGripMouseDown(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseDown
         If e.Button = MouseButtons.Left Then
-            _isDragging = True
+            _resizing = True
             _dragStartWidth = Me.Width
             _dragStartHeight = Me.Height
 
-            _dragStartX2 = e.X
-            _dragStartY2 = e.Y
+            _gripStartX = e.X
+            _gripStartY = e.Y
         End If
     End Sub
-    Private Sub HandleTitleBarMouseMove(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseMove
-        If e.Button = MouseButtons.Left And _isDragging = True Then
+    Private Sub HandleResizeGripMouseMove(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseMove
+        If e.Button = MouseButtons.Left And _resizing = True Then
             If WindowState <> FormWindowState.Maximized Then
                 ' This acts as a resize grip: the form is sized by the mouse's move, and the picture
                 ' box, anchored bottom right, follows it. DoEvents repaints while dragging. Maximized
                 ' windows are not resized.
-                Me.Width = Me.Width + e.X - _dragStartX2
-                Me.Height = Me.Height + e.Y - _dragStartY2
+                Me.Width = Me.Width + e.X - _gripStartX
+                Me.Height = Me.Height + e.Y - _gripStartY
                 Application.DoEvents()
             End If
         End If
     End Sub
 
     'when released, not moving mainform
-    Private Sub HandleTitleBarMouseUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseUp
+    Private Sub HandleResizeGripMouseUp(ByVal Sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picResize.MouseUp
         ' Releasing the button ends the drag, so later moves with the button held do nothing until
         ' the next press.
-        _isDragging = False
+        _resizing = False
     End Sub
 
     Private Sub HandleNoOpClick(ByVal Sender As Object, ByVal e As EventArgs)

@@ -195,8 +195,8 @@ Partial Public Class frmMain
 
     ''' <summary>The software and hardware engine: the page's own handlers note the choice, then it is saved</summary>
     Private Sub OnEngineChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkSoftware.CheckedChanged, chkHardware.CheckedChanged
-        HandleOptionOneChanged(sender, e)
-        HandleOptionTwoChanged(sender, e)
+        HandleHardwareChanged(sender, e)
+        HandleSoftwareChanged(sender, e)
         AppState.Config.SaveFile(String.Empty)
     End Sub
 
@@ -287,14 +287,14 @@ Partial Public Class frmMain
 
     ''' <summary>The user tree's menu: its user joins the alert list, or leaves it when listed ("Remove friend")</summary>
     Private Sub OnAlertUponLoginClick(ByVal sender As Object, ByVal e As EventArgs) Handles AlertUponLoginToolStripMenuItem.Click
-        Dim node As TreeNode = GetUserTree.GetNodeAt(_contextMenuX, _clickCount)
+        Dim node As TreeNode = GetUserTree.GetNodeAt(_contextMenuX, _contextMenuY)
         If node Is Nothing Then Exit Sub
         If lstUsrAlert.Items.Contains(node.Text) Then lstUsrAlert.Items.Remove(node.Text) Else lstUsrAlert.Items.Add(node.Text)
         SaveUserList(lstUsrAlert)
     End Sub
 
     Private Sub OnBlockUserClick(ByVal sender As Object, ByVal e As EventArgs) Handles BlockUserToolStripMenuItem.Click
-        Dim node As TreeNode = GetUserTree.GetNodeAt(_contextMenuX, _clickCount)
+        Dim node As TreeNode = GetUserTree.GetNodeAt(_contextMenuX, _contextMenuY)
         If node Is Nothing Then Exit Sub
         BL_Inp.Text = node.Text
         OnBlockListAddClick(sender, e)

@@ -12,9 +12,9 @@ Partial Public Class frmMain
     ''' </summary>
     Public lblName(3), lblStatus(3), lblPing(3) As Label
     Private _isFadingOut As Boolean
-    Private _editingId As Integer
+    Private _whisperUserId As Integer
     Private _contextMenuX As Integer
-    Private _clickCount As Integer
+    Private _contextMenuY As Integer
     Private _backBuffer As Bitmap
     Private _dragging As Boolean = False
     Private _dragStartX As Single
@@ -42,12 +42,12 @@ Partial Public Class frmMain
 
     Private _currentLayoutState As Integer = 0
     ''' <summary>
-    ''' This is a second set of drag fields, in Integer, separate from the Single ones above. Keep
-    ''' each handler on the set it started with, or start and current positions get mixed.
+    ''' The resize grip's (picResize) drag fields, in Integer, separate from the Single ones above that
+    ''' move the form. Keep each handler on its own set, or start and current positions get mixed.
     ''' </summary>
-    Private _isDragging As Boolean
-    Private _dragStartX2 As Integer
-    Private _dragStartY2 As Integer
+    Private _resizing As Boolean
+    Private _gripStartX As Integer
+    Private _gripStartY As Integer
     ''' <summary>
     ''' The width and height at drag start are kept so the new size can be measured from the
     ''' original size, not only from the last mouse position.

@@ -135,7 +135,7 @@ Public Class SkinSettingsTests
         main.nodeC.ExpandAll()
         Dim unused As IntPtr = tree.Handle
         GetType(frmMain).GetField("_contextMenuX", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, node.Bounds.X + 2)
-        GetType(frmMain).GetField("_clickCount", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, node.Bounds.Y + 2)
+        GetType(frmMain).GetField("_contextMenuY", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, node.Bounds.Y + 2)
         main.GetAlertUponLoginMenuItem().PerformClick()
         node.Remove()
         Assert.True(AppState.Buddies.Contains("bob"))
