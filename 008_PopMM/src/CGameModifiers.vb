@@ -110,11 +110,10 @@ Public Class CGameModifiers
     End Sub
 
     Private Sub GoFriendlyGame_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles GoFriendlyGame.CheckedChanged
-        Dim True1 As Boolean = True
         Dim baseState As Boolean = GoFriendlyGame.Checked
         If baseState = False Then
             AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Open, False, False, "")
-        ElseIf baseState = True1 Then
+        ElseIf baseState = True Then
             AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Open, True, False, "")
         End If
     End Sub

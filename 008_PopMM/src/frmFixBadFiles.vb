@@ -144,7 +144,7 @@ Public Class frmFixBadFiles
         If Not l = String.Empty Then
             Return l
         Else
-            Return CStr(-1)
+            Return "-1"
         End If
     End Function
 

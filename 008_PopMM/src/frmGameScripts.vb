@@ -2,8 +2,7 @@ Public Class frmGameScripts
     Private sScriptSelected As String
     Private Sub sScript_Approve(ByVal sender As Object, ByVal e As EventArgs) Handles ApproveButton.Click
         If lstInstalledScripts.SelectedItem Is Nothing Then Exit Sub
-        Dim strArg As String = sScriptSelected
-        MapSetup.CurrentMapName = strArg
+        MapSetup.CurrentMapName = sScriptSelected
         ' MapSetup is set first and the request reads it back, so the server and local setup get
         ' the same name.
         AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Script, True, True, MapSetup.CurrentMapName)

@@ -27,7 +27,7 @@ Partial Public Class frmMain
         ' but changes nothing.
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
 
-        GetMainTabControl.SetBounds(5, TITLEBAR_HEIGHT, Me.Width - RIGHT_MARGIN, Me.Height - BOTTOM_MARGIN)
+        GetMainTabControl.SetBounds(LEFT_MARGIN, TITLEBAR_HEIGHT, Me.Width - RIGHT_MARGIN, Me.Height - BOTTOM_MARGIN)
 
         'left pane (top-left)
         GetMapPackGroup.Height = GetMainTabControl.Height / 2 - 10
@@ -83,8 +83,6 @@ Partial Public Class frmMain
 
         GetGamesLabel.Left = GetGameTree.Left
         GetGamesLabel.Top = GetGameTree.Top - (GetGamesLabel.Height) - 5
-        Dim Tmp As Integer
-        Tmp = GetGameTree.Height
 
         'Middle one-third
         GetChatOutput.Left = GetGameTree.Left + GetGameTree.Width + 5
@@ -171,8 +169,7 @@ Partial Public Class frmMain
 
     Sub selectTab(ByVal roomName As String)
         AppState.Log.WriteLogEvent("frmMain-selectTab(" & roomName & ")", String.Empty, False)
-        Dim newTabIndex As Integer = (GetRoomTabs.TabPages.IndexOfKey(roomName))
-        GetRoomTabs.SelectedIndex = newTabIndex
+        GetRoomTabs.SelectedIndex = GetRoomTabs.TabPages.IndexOfKey(roomName)
     End Sub
 
     Sub addChatLog(ByVal uName As String, ByVal Msg As String)
