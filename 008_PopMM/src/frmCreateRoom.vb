@@ -113,7 +113,7 @@ Public Class frmCreateRoom
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub frmCreateRoom_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
-        ' Hides through the fader animation when enabled; formFader_WidthChanged then sets Visible
+        ' Hides through the fader animation when enabled; formFader_FadeFinished then sets Visible
         ' once the slide ends.
         If AppFlags.UseAnimations = True Then
             formFader.FadeTo(Fader.FadeState.FadeOut, True)
@@ -137,11 +137,11 @@ Public Class frmCreateRoom
         End If
     End Sub
     ''' <summary>
-    ''' Handles the fader de-sizing the screen.
+    ''' Handles the fader finishing a fade.
     ''' </summary>
     ''' <param name="sElement"></param>
     ''' <remarks></remarks>
-    Private Sub formFader_WidthChanged(ByVal sElement As Fader.FadeState) Handles formFader.FadeFinished
+    Private Sub formFader_FadeFinished(ByVal sElement As Fader.FadeState) Handles formFader.FadeFinished
         If sElement = Fader.FadeState.FadeOut Then Visible = False
     End Sub
     ''' <summary>

@@ -83,7 +83,7 @@ Public Class frmFixBadFiles
         FileDL.DownloadWithProgress()
     End Sub
 
-    Private Sub VerifyFiles() Handles FileDL.ProgressChanged
+    Private Sub FileDL_ProgressChanged() Handles FileDL.ProgressChanged
         Application.DoEvents()
 
     End Sub

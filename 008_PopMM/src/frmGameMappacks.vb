@@ -4,8 +4,7 @@
 ''' </summary>
 Public Class frmGameMappacks
     Public WithEvents fader As Fader
-    Dim gmp As MappackCollection
-    Dim gmpString As String
+    Dim selectedPackContent As String
     Private WithEvents tmr As Timer
 
 
@@ -17,7 +16,7 @@ Public Class frmGameMappacks
     ''' <summary>
     ''' Takes focus back whenever the form loses activation.
     ''' </summary>
-    Private Sub FadeOnStart(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Deactivate
+    Private Sub frmGameMappacks_Deactivate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Deactivate
         Me.Focus()
     End Sub
 
@@ -100,7 +99,7 @@ Public Class frmGameMappacks
     End Sub
 
     Private Sub FGP_Submit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FGP_Submit.Click
-        AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Mappack, True, False, gmpString)
+        AppState.GetConnection().SendTableFlags(ServerConnection.TableOption.Mappack, True, False, selectedPackContent)
         fader.FadeTo(Fader.FadeState.FadeOut, False)
     End Sub
 
@@ -109,7 +108,7 @@ Public Class frmGameMappacks
         ' one wins.
         For Each tmp As MappackEntry In AppState.Patcher.GetManifest()._entries
             If tmp.BaseName() = FGP_Maps.SelectedItem.ToString Then
-                gmpString = tmp.LoadContent(False)
+                selectedPackContent = tmp.LoadContent(False)
             End If
         Next
     End Sub

@@ -202,7 +202,7 @@ Partial Public Class frmLogin
         fader.FadeTo(Fader.FadeState.FadeOut, True)
         closingNow = True
     End Sub
-    Private Sub fader_StateDone(ByVal sv As Fader.FadeState) Handles fader.FadeFinished
+    Private Sub fader_FadeFinished(ByVal sv As Fader.FadeState) Handles fader.FadeFinished
         If sv = Fader.FadeState.FadeIn Then Me.Opacity = 0.93
         If sv = Fader.FadeState.FadeOut Then
             If closingNow Then AppState.ExitApplication()

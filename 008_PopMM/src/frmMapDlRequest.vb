@@ -20,7 +20,7 @@ Public Class frmMapDlRequest
         Me.Focus()
     End Sub
 
-    Private Sub fader_StatusChange(ByVal newValue As Fader.FadeState) Handles fader.FadeFinished
+    Private Sub fader_FadeFinished(ByVal newValue As Fader.FadeState) Handles fader.FadeFinished
         If newValue = Fader.FadeState.FadeOut Then
             Me.Visible = False
         End If
@@ -48,7 +48,7 @@ Public Class frmMapDlRequest
 
     End Sub
 
-    Private Sub frmMapDlRequest_Timer(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmr.Tick
+    Private Sub tmr_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmr.Tick
         Me.Left = CInt(goalLeft)
 
         If Me.Height < goalHeight Then

@@ -1,8 +1,8 @@
 Public Class frmNotify
 
     Public WithEvents fader As Fader
-    Dim WithEvents NotTimer As Timer
-    Dim NotNum As Integer
+    Dim WithEvents hideTimer As Timer
+    Dim secondsShown As Integer
     Dim WithEvents tmr As Timer
 
     Sub New()
@@ -36,11 +36,11 @@ Public Class frmNotify
         tmr.Interval = 15
         ' Height starts at 0 so the slide begins from nothing.
         Me.Height = 0
-        NotTimer = New Timer
-        Me.NotTimer.Interval = 1000
-        Me.NotTimer.Enabled = True
+        hideTimer = New Timer
+        Me.hideTimer.Interval = 1000
+        Me.hideTimer.Enabled = True
 
-        NotNum = 0
+        secondsShown = 0
 
 
     End Sub
@@ -89,15 +89,15 @@ Public Class frmNotify
     ''' <summary>
     ''' Starts the fade-out on the sixth one-second tick, about six seconds after StartAnimation.
     ''' </summary>
-    Private Sub NotTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotTimer.Tick
-        NotNum = NotNum + 1
-        If NotNum >= 6 Then
-            NotTimer.Enabled = False
+    Private Sub hideTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles hideTimer.Tick
+        secondsShown = secondsShown + 1
+        If secondsShown >= 6 Then
+            hideTimer.Enabled = False
             Hide()
         End If
     End Sub
 
-    Private Sub fader_NewFader(ByVal newstate As Fader.FadeState) Handles fader.FadeFinished
+    Private Sub fader_FadeFinished(ByVal newstate As Fader.FadeState) Handles fader.FadeFinished
         If newstate = Fader.FadeState.FadeIn Then
             Me.Opacity = 0.93
         End If
@@ -118,7 +118,7 @@ Public Class frmNotify
     ''' <summary>
     ''' Transparent label backgrounds let the Box background image show through.
     ''' </summary>
-    Private Sub NotifySlideDown_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmNotify_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         SignInLabel.BackColor = Color.Transparent
         UserAlertLabel.BackColor = Color.Transparent
 
