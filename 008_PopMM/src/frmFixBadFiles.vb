@@ -7,9 +7,9 @@ Public Class frmFixBadFiles
         Dim IsCorrupt As Boolean
     End Structure
 
-    Dim ArcList$ = AppPaths.sDataPath() & "downloads\"
+    Dim Md5Folder$ = AppPaths.sDataPath() & "downloads\"
     Dim arcFile() As String
-    Dim FileMD5() As FileEntry, FileMD5temp() As FileEntry
+    Dim FileMD5() As FileEntry, LocalMD5() As FileEntry
     Dim Cancel As Boolean
 
     Dim TotalBad As Long
@@ -32,12 +32,12 @@ Public Class frmFixBadFiles
             Application.DoEvents()
             ReDim Preserve arcFile(I)
             ReDim Preserve FileMD5(I)
-            ReDim Preserve FileMD5temp(I)
+            ReDim Preserve LocalMD5(I)
             Dim fn As String = d.Next()
             arcFile(I) = fn
-            FileMD5temp(I).FileName = fn
-            FileMD5temp(I).Hash = AppState.MD5.FileToMD5(AppPaths.appPath & fn)
-            FileMD5(I).Hash = GetMD5(ArcList & fn & ".md5")
+            LocalMD5(I).FileName = fn
+            LocalMD5(I).Hash = AppState.MD5.FileToMD5(AppPaths.appPath & fn)
+            FileMD5(I).Hash = GetMD5(Md5Folder & fn & ".md5")
             FileMD5(I).FileName = fn
             FileMD5(I).IsCorrupt = False
             I += 1L
@@ -54,10 +54,10 @@ Public Class frmFixBadFiles
         For I = 0 To arcFile.Length - 1
             If Cancel Then CancelOut() : Return
             PGStats.Value = I
-            If Not FileMD5temp(I).Hash = FileMD5(I).Hash Then
+            If Not LocalMD5(I).Hash = FileMD5(I).Hash Then
                 FileMD5(I).IsCorrupt = True
                 TotalBad += 1L
-                lstCorruptFiles.Items.Add(FileMD5(I).FileName & " | " & FileMD5temp(I).Hash & " sould be " & FileMD5(I).Hash)
+                lstCorruptFiles.Items.Add(FileMD5(I).FileName & " | " & LocalMD5(I).Hash & " sould be " & FileMD5(I).Hash)
             End If
         Next
     End Sub
