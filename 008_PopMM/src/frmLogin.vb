@@ -6,8 +6,8 @@ Partial Public Class frmLogin
     Private drag As Boolean = False
     Private mX As Single
     Private mY As Single
-    Private mXStart As Single
-    Private mYStart As Single
+    Private formLeft As Single
+    Private formTop As Single
 
     ' -----------------------------------------------------------------------------
     ' drag form methods
@@ -17,14 +17,14 @@ Partial Public Class frmLogin
             drag = True
             mX = e.X
             mY = e.Y
-            mXStart = Me.Left
-            mYStart = Me.Top
+            formLeft = Me.Left
+            formTop = Me.Top
         End If
     End Sub
     Private Sub frmLogin_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         If drag Then
-            Dim newLeft As Single = mXStart + (e.X - mX)
-            Dim newTop As Single = mYStart + (e.Y - mY)
+            Dim newLeft As Single = formLeft + (e.X - mX)
+            Dim newTop As Single = formTop + (e.Y - mY)
             Dim outOfScreen As Boolean = False
 
             If (newLeft < 0) Then : newLeft = 0 : outOfScreen = True : End If
@@ -34,10 +34,10 @@ Partial Public Class frmLogin
 
             Me.Left = newLeft
             Me.Top = newTop
-            mXStart = Me.Left
-            mYStart = Me.Top
+            formLeft = Me.Left
+            formTop = Me.Top
 
-            If outOfScreen Then Cursor.Position = New Point(mXStart + mX, mYStart + mY)
+            If outOfScreen Then Cursor.Position = New Point(formLeft + mX, formTop + mY)
         End If
     End Sub
     Private Sub frmLogin_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp

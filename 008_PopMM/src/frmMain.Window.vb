@@ -72,8 +72,8 @@ Partial Public Class frmMain
             ' cursor.
             Me._dragStartX = e.X
             Me._dragStartY = e.Y
-            Me._dragOffsetX = MyBase.Left
-            Me._dragOffsetY = MyBase.Top
+            Me._formLeft = MyBase.Left
+            Me._formTop = MyBase.Top
         End If
     End Sub
 
@@ -82,8 +82,8 @@ Partial Public Class frmMain
             Dim moved As Boolean
             ' The new edge is the current edge plus the cursor's move from the grab point; for
             ' example, Left 100, grab X 20 and move X 30 give 110.
-            Dim x As Single = (Me._dragOffsetX + (e.X - Me._dragStartX))
-            Dim y As Single = (Me._dragOffsetY + (e.Y - Me._dragStartY))
+            Dim x As Single = (Me._formLeft + (e.X - Me._dragStartX))
+            Dim y As Single = (Me._formTop + (e.Y - Me._dragStartY))
             moved = False
             If (x < 0) Then
                 x = 0.0! : moved = True
@@ -102,12 +102,12 @@ Partial Public Class frmMain
             MyBase.Top = CInt(y)
             ' Rebase on the applied position, because the next e.X is measured from the moved
             ' form.
-            Me._dragOffsetX = MyBase.Left
-            Me._dragOffsetY = MyBase.Top
+            Me._formLeft = MyBase.Left
+            Me._formTop = MyBase.Top
             ' After a clamp the form stops but the cursor does not, so the cursor is put back on
             ' the grab point to keep later moves from jumping.
             If moved Then
-                System.Windows.Forms.Cursor.Position = New Point(CInt(Me._dragOffsetX + Me._dragStartX), CInt(Me._dragOffsetY + Me._dragStartY))
+                System.Windows.Forms.Cursor.Position = New Point(CInt(Me._formLeft + Me._dragStartX), CInt(Me._formTop + Me._dragStartY))
             End If
         End If
     End Sub

@@ -19,8 +19,8 @@ Partial Public Class frmMain
     Private _dragging As Boolean = False
     Private _dragStartX As Single
     Private _dragStartY As Single
-    Private _dragOffsetX As Single
-    Private _dragOffsetY As Single
+    Private _formLeft As Single
+    Private _formTop As Single
     Private _lastMouseX As Integer
     Private _lastMouseY As Integer
 
