@@ -207,7 +207,7 @@ Partial Public Class frmMain
         '
         ' Main tabs: lobby, map packs, mods, players and settings.
         '
-        Me.Tabs.SetBounds(5, TITLEBAR_HEIGHT, 985, 655)
+        Me.Tabs.SetBounds(LEFT_MARGIN, TITLEBAR_HEIGHT, 985, 655)
         Me.TabPageEX1.Text = "Lobby" : Me.TabPageEX5.Text = "Map packs" : Me.TabPageEX11.Text = "Mods"
         Me.TabPageEX2.Text = "Players" : Me.TabPageEX4.Text = "Settings"
         Me.Tabs.TabPages.AddRange(New TabPage() {Me.TabPageEX1, Me.TabPageEX5, Me.TabPageEX11, Me.TabPageEX2, Me.TabPageEX4})
@@ -602,7 +602,7 @@ Partial Public Class frmMain
     Friend WithEvents cmdMaximize As System.Windows.Forms.PictureBox
     Friend WithEvents cmdCloseForm As System.Windows.Forms.PictureBox
     Friend WithEvents MmCheckBox1 As MMControls.MMCheckBox
-    ''' <summary>The skin's banner picture (SkinEditor paints it); the original designer's control is not in these lists.</summary>
+    ''' <summary>The skin's banner picture (SkinEditor paints it).</summary>
     Friend WithEvents BannerPicture As System.Windows.Forms.PictureBox
 #End Region
 End Class
