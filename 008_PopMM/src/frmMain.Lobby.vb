@@ -336,16 +336,16 @@ Partial Public Class frmMain
                 ' non-numeric parts into 0.
                 Dim spacer() As String = Split(thisNode.Tag, StringTable.GetString(98199828))
                 Dim thisGame As Integer = -1
-                Dim thisUsr As Integer = -1
-                Dim reconPass As String = String.Empty
+                Dim thisSeat As Integer = -1
+                Dim password As String = String.Empty
 
                 If thisNode.Parent IsNot Nothing Then
                     thisGame = Val(Split(thisNode.Parent.Tag, StringTable.GetString(98199828))(1))
-                    thisUsr = Val(spacer(UBound(spacer)))
+                    thisSeat = Val(spacer(UBound(spacer)))
                 Else
                     'roomid
                     thisGame = Val(spacer(1))
-                    thisUsr = 0
+                    thisSeat = 0
                 End If
 
                 thisRoom = AppState.GetConnection().GameManager.FindGroup(thisGame)
@@ -354,7 +354,7 @@ Partial Public Class frmMain
 
                     ' An occupied seat only expands the node. Joining happens only for an empty
                     ' seat.
-                    If thisRoom.GetSlot(thisUsr) IsNot Nothing Then
+                    If thisRoom.GetSlot(thisSeat) IsNot Nothing Then
 
                         'select node, expand
                         thisNode.ExpandAll()
@@ -366,10 +366,10 @@ Partial Public Class frmMain
                             If AppState.GetConnection().GameManager.FindGroup(thisGame).GetLabel() <> String.Empty Then
                                 ' Cancelling the prompt returns an empty string, and the join
                                 ' still goes ahead with it.
-                                reconPass = InputBox("Enter your game password", "Game password")
+                                password = InputBox("Enter your game password", "Game password")
                             End If
 
-                            AppState.GetConnection().SendTableSetting(thisGame, thisUsr, reconPass)
+                            AppState.GetConnection().SendTableSetting(thisGame, thisSeat, password)
                         Else
                             'cannot do this
                             MsgBox("Cannot swap seats with a forced-mute user.")
