@@ -31,7 +31,7 @@ Public Module AppState
     Public GameMonitor As GameProcessMonitor
 
     Sub New()
-        Logger2.Open(AppPaths.GetAppPath() & "\logs\PopMM.log")
+        LogFile.Open(AppPaths.GetAppPath() & "\logs\PopMM.log")
         Config = New SettingsFile(AppPaths.GetAppPath() & "\PopMM.ini")
         ThemeName = Config.GetOrSetValue("PopMMSkin", "Default")
         GameMonitor = New GameProcessMonitor()

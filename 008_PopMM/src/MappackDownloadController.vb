@@ -14,7 +14,7 @@ Public NotInheritable Class MappackDownloadController
     Private WithEvents S_MappackDL As FileDownloader
 
     Private _active As Boolean
-    Private _logger As Logger
+    Private _extractor As ArchiveExtractor
     Private _installedPacks As MappackCollection
     Private _worker As System.Threading.Thread
     Private _packCount As Integer
@@ -42,7 +42,7 @@ Public NotInheritable Class MappackDownloadController
 #End Region
 
     Public Sub New()
-        _logger = New Logger
+        _extractor = New ArchiveExtractor
         Initialize()
     End Sub
 
@@ -173,7 +173,7 @@ Public NotInheritable Class MappackDownloadController
     End Sub
 
     Private Sub ExtractPack(ByVal path As String)
-        _logger.ExtractArchive(path, AppPaths.appPath)
+        _extractor.ExtractArchive(path, AppPaths.appPath)
     End Sub
 
     Public Sub ClearQueue()

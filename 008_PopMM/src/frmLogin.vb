@@ -50,7 +50,7 @@ Partial Public Class frmLogin
 
     Private Sub frmLogin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' logfile
-        Logger2.Open(AppPaths.GetAppPath() & "\logs\login" & AppState.ThemeName & ".log")
+        LogFile.Open(AppPaths.GetAppPath() & "\logs\login" & AppState.ThemeName & ".log")
         AppState.Images = New SkinEditor
         AppState.Images.ApplyTheme(AppState.ThemeName)
         AppGlobals.Forms().MainForm().LoadSettings()

@@ -15,7 +15,7 @@ Public Class MappackTests
 
     Public Sub New()
         www = Path.Combine(Checkout.Root(), "stubs", "webserver", "www")
-        Call New Logger().ExtractArchive(Path.Combine(www, "hidden", "98196386sample.zip"), AppPaths.appPath)
+        Call New ArchiveExtractor().ExtractArchive(Path.Combine(www, "hidden", "98196386sample.zip"), AppPaths.appPath)
         AppState.Patcher = New PatchManager
         AppState.Patcher.SyncFiles(New MMControls.MMProgressBar())
         AppState.installDir = game

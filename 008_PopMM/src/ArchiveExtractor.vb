@@ -1,5 +1,5 @@
 ''' <summary>Unpacks downloaded map packs</summary>
-Public NotInheritable Class Logger
+Public NotInheritable Class ArchiveExtractor
     ''' <summary>Extracts the zip archive into the folder, keeping its folder structure and its entry names as they are</summary>
     Public Sub ExtractArchive(ByVal archivePath As String, ByVal targetFolder As String)
         Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(archivePath)
