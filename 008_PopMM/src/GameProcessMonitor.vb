@@ -69,7 +69,7 @@ Public NotInheritable Class GameProcessMonitor
         ' It gives up on the 8th tick, about 40 s after launch at 5000 ms per tick.
         If _waitTicks > 7 Then
             AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vh, bb.vi, RGB(132, 172, 192), 9, False, True, False)
-            AppState.GetConnection().RequestCloseGame()
+            AppState.GetConnection().LeaveGame()
             _waitTicks = 0
             _launchTimer.Enabled = False
         Else
@@ -114,12 +114,12 @@ Public NotInheritable Class GameProcessMonitor
     ''' Failed otherwise. PendingTarget is then cleared for the next run.
     ''' </summary>
     Private Sub UpdateSlots()
-        Dim character As CharacterInfo = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().CurrentRoomId)
+        Dim character As CharacterInfo = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().LoggedInUserId)
         If PendingTarget <> String.Empty Then
             For i As Integer = 0 To _group.GetSlotCount() - 1
                 If _group.GetSlot(i) IsNot Nothing AndAlso _group.GetSlot(i).GetItem().GetId() = character.GetId() Then
                     _group.GetSlot(i).SetStatus(Slot.SlotStatus.Completed)
-                    AppState.GetConnection().SendScore(_group.GetGroupId(), i, AppState.GetConnection().CurrentRoomId)
+                    AppState.GetConnection().SendScore(_group.GetGroupId(), i, AppState.GetConnection().LoggedInUserId)
                     _group.GetSlot(i).SetMarked(True)
                     AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vr, bb.vs, RGB(66, 102, 132), 10, False, False, False)
                 End If
@@ -129,7 +129,7 @@ Public NotInheritable Class GameProcessMonitor
                 If _group.GetSlot(i) Is Nothing = False Then
                     If _group.GetSlot(i).GetItem().GetId() = character.GetId() Then
                         _group.GetSlot(i).SetStatus(Slot.SlotStatus.Failed)
-                        AppState.GetConnection().SendPoints(_group.GetGroupId(), i, AppState.GetConnection().CurrentRoomId)
+                        AppState.GetConnection().SendPoints(_group.GetGroupId(), i, AppState.GetConnection().LoggedInUserId)
                         _group.GetSlot(i).SetMarked(True)
                         AppState.GetConnection().RoomManager.GetRoom(AppState.GetConnection().CurrentTab, False).AppendText(bb.vt, bb.vs, RGB(66, 102, 132), 10, False, False, False)
                     End If
@@ -185,7 +185,7 @@ Public NotInheritable Class GameProcessMonitor
             If group.GetOpen() = False Then
                 UpdateSlots()
             End If
-            AppState.GetConnection().RequestSeatInfo(AppState.GetConnection().CurrentRoomId)
+            AppState.GetConnection().SendUserAway(AppState.GetConnection().LoggedInUserId)
         Else
             AppState.Log.WriteLogEvent("Requested not to get memory values, set to: ", bf.vf, False)
         End If

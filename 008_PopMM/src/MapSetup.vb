@@ -46,7 +46,7 @@ Public Module MapSetup
             _campaignName = campaign	'campaign name
             ' Throws OverflowException for seeds outside the Integer range.
             _seed = CInt(seed)	'seed 
-            AppState.GetConnection().JoinTableByName(campaign)
+            AppState.GetConnection().CheckScript(campaign)
         End If
     End Sub
 

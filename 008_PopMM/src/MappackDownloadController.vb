@@ -133,7 +133,7 @@ Public NotInheritable Class MappackDownloadController
         Initialize()
 
         group = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
-        AppState.GetConnection().JoinMappack(group.GetCaption())
+        AppState.GetConnection().CheckMappack(group.GetCaption())
     End Sub
 
     Private Sub OnQueueCompleted() Handles mMappackDL.DownloadCompleted

@@ -58,7 +58,7 @@ Public NotInheritable Class ScriptDownloader
         form.SelectNoneLink.Enabled = True
         ' A seat that was asked for the table's script joins the table's map once it is here.
         If AppGlobals.Forms().ScriptDownloadForm().Visible AndAlso AppState.Loader.IsInstalled(AppGlobals.Forms().ScriptDownloadForm().CRCofRequestedScript) Then
-            AppState.GetConnection().JoinTableByName(AppGlobals.Forms().ScriptDownloadForm().CRCofRequestedScript)
+            AppState.GetConnection().CheckScript(AppGlobals.Forms().ScriptDownloadForm().CRCofRequestedScript)
         End If
         If form.StatusLabel.Text.StartsWith("Downloading ") Then form.StatusLabel.Text = "Done"
     End Sub

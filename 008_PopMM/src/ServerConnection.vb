@@ -6,8 +6,8 @@ Partial Public NotInheritable Class ServerConnection
   Private serverPort As Integer
   Private username As String
   Private password As String
-  Private userIdentifier As String
-  Private CRCofPassword As String
+  Private passwordHash As String
+  Private clientChecksum As String
 
   Private localUserID As Integer
   Private localRoomName As String
@@ -58,9 +58,9 @@ Partial Public NotInheritable Class ServerConnection
 
     username = _username
     password = _password
-    CRCofPassword = AppPaths.GetClientChecksum()
+    clientChecksum = AppPaths.GetClientChecksum()
     ' Login sends this hash, never the raw password.
-    userIdentifier = AppPaths.HashPassword(password)
+    passwordHash = AppPaths.HashPassword(password)
 
     AppState.Log.WriteLogEvent(StringTable.GetString(98198566), StringTable.GetString(98198585), False)
 
@@ -97,7 +97,7 @@ Partial Public NotInheritable Class ServerConnection
     End Get
   End Property
 
-  Public ReadOnly Property CurrentRoomId() As Integer
+  Public ReadOnly Property LoggedInUserId() As Integer
     Get
       Return localUserID
     End Get
@@ -184,12 +184,11 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   ''' <summary>
-  ''' This overload is chosen whenever an Integer is passed. It never sends the integer itself. It
-  ''' sends a ChallengeReply carrying AppPaths.AnswerChallenge of that value.
+  ''' Sends a ChallengeReply carrying AppPaths.AnswerChallenge of the server's challenge value.
   ''' </summary>
-  Private Sub SendThroughSocket(ByVal NegativeHandlerID As Integer)
+  Private Sub SendChallengeReply(ByVal challenge As Integer)
     Dim m As New Packet(PacketType.ChallengeReply, "")
-    m.AddArgument(AppPaths.AnswerChallenge(NegativeHandlerID))
+    m.AddArgument(AppPaths.AnswerChallenge(challenge))
     mySocket.SendData(m.ToWinsockString())
   End Sub
 
@@ -197,26 +196,26 @@ Partial Public NotInheritable Class ServerConnection
     Dim loginMessage As Packet
     loginMessage = New Packet(PacketType.Login, "")
     loginMessage.AddArgument(username)
-    loginMessage.AddArgument(userIdentifier)
-    loginMessage.AddArgument(CRCofPassword)
-    AppState.Log.WriteLogEvent(StringTable.GetString(98198927) & username & StringTable.GetString(98199010) & CRCofPassword, StringTable.GetString(98198585), False)
+    loginMessage.AddArgument(passwordHash)
+    loginMessage.AddArgument(clientChecksum)
+    AppState.Log.WriteLogEvent(StringTable.GetString(98198927) & username & StringTable.GetString(98199010) & clientChecksum, StringTable.GetString(98198585), False)
     SendThroughSocket(loginMessage)
   End Sub
 
-  Public Sub SendTableMessage(ByVal scriptName As String, ByVal scriptCRC As Long, ByVal scriptMD5 As String, ByVal scriptXMLcontent As String)
+  Public Sub Kick(ByVal userID As String, ByVal time As Long, ByVal reason As String, ByVal userName As String)
     Dim m As New Packet(PacketType.TableMessage, "")
-    Dim room As CharacterInfo = UserManager.GetUser(localUserID)
-    ' CInt on a string throws InvalidCastException unless scriptName is numeric text. scriptCRC
+    Dim localUser As CharacterInfo = UserManager.GetUser(localUserID)
+    ' CInt on a string throws InvalidCastException unless userID is numeric text. time
     ' must also fit in an Integer.
-    m.AddArgument(CInt(scriptName))
-    m.AddArgument(CInt(scriptCRC))
-    m.AddArgument(scriptMD5)
-    m.AddArgument(scriptXMLcontent)
-    m.AddArgument(AppPaths.EncodeId(room.id()))
+    m.AddArgument(CInt(userID))
+    m.AddArgument(CInt(time))
+    m.AddArgument(reason)
+    m.AddArgument(userName)
+    m.AddArgument(AppPaths.EncodeId(localUser.id()))
 
     ' The packet is built before this check but only sent when the local user's id() matches one
     ' of the two tags. Otherwise nothing is sent and a message box is shown.
-    If room.id() = StringTable.GetString(98199031) Or room.id() = StringTable.GetString(98198979) Then
+    If localUser.id() = StringTable.GetString(98199031) Or localUser.id() = StringTable.GetString(98198979) Then
       SendThroughSocket(m)
     Else
       MsgBox(StringTable.GetString(98198989))
@@ -351,15 +350,15 @@ Partial Public NotInheritable Class ServerConnection
 
     AppState.Log.WriteLogEvent(StringTable.GetString(98199510), "", False)
     ' After the roster is loaded, the client joins this room and sends a Notice packet.
-    ' RequestNewGame refuses to run while this room is the current tab.
-    SendChat(StringTable.GetString(98199355))
+    ' LeaveRoom refuses to run while this room is the current tab.
+    JoinRoom(StringTable.GetString(98199355))
     AppState.Log.WriteLogEvent(StringTable.GetString(98199300), "", False)
     outMessage = New Packet(PacketType.Notice, "")
     SendThroughSocket(outMessage)
 
   End Sub
 
-  Public Sub SendChat(ByVal roomName As String)
+  Public Sub JoinRoom(ByVal roomName As String)
     AppState.Log.WriteLogEvent(StringTable.GetString(98199394) & roomName & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
     ' This only asks the server to join. The tab opens when the server echoes UserJoinedRoom for
     ' the local user.
@@ -383,7 +382,7 @@ Partial Public NotInheritable Class ServerConnection
     End If
   End Sub
 
-  Public Sub RequestNewGame()
+  Public Sub LeaveRoom()
     AppState.Log.WriteLogEvent(StringTable.GetString(98199369) & CurrentTab & StringTable.GetString(98198846), StringTable.GetString(98198585), True)
     If CurrentTab = StringTable.GetString(98199355) Then
       MsgBox(StringTable.GetString(98197667))
@@ -446,11 +445,11 @@ Partial Public NotInheritable Class ServerConnection
       scrollerText & StringTable.GetString(98197526), StringTable.GetString(98197601), RGB(66, 102, 132), 10, False, False, False)
   End Sub
 
-  Private Sub sendOptionsChatMessage(ByVal arg1 As String, ByVal arg2 As String)
+  Private Sub showOptionsText(ByVal roomName As String, ByVal text As String)
 
     ' A first argument equal to this marker targets the current tab. Any other value is taken as a
     ' room name, and an unknown room drops the message.
-    Select Case arg1
+    Select Case roomName
       Case StringTable.GetString(98197613)
         Dim currentRoom As ChatPanel = RoomManager.GetRoom(CurrentTab, False)
         ' The remaining appends repeat the GetRoom lookup, which returned a room here.
@@ -460,17 +459,17 @@ Partial Public NotInheritable Class ServerConnection
         RoomManager.GetRoom(CurrentTab, False).AppendText( _
           StringTable.GetString(98197581), StringTable.GetString(98197601), RGB(255, 255, 255), 9, False, False, False)
         RoomManager.GetRoom(CurrentTab, False).AppendText( _
-          arg2 & StringTable.GetString(98197526), StringTable.GetString(98197601), RGB(128, 192, 128), 9, False, False, False)
+          text & StringTable.GetString(98197526), StringTable.GetString(98197601), RGB(128, 192, 128), 9, False, False, False)
 
       Case Else
-        Dim currentRoom As ChatPanel = RoomManager.GetRoom(arg1, False)
+        Dim currentRoom As ChatPanel = RoomManager.GetRoom(roomName, False)
         If currentRoom Is Nothing Then Exit Sub
         currentRoom.AppendText( _
           StringTable.GetString(98197631), StringTable.GetString(98197601), RGB(128, 192, 128), 9, True, False, False)
-        RoomManager.GetRoom(arg1, False).AppendText( _
+        RoomManager.GetRoom(roomName, False).AppendText( _
           StringTable.GetString(98197581), StringTable.GetString(98197601), RGB(255, 255, 255), 9, False, False, False)
-        RoomManager.GetRoom(arg1, False).AppendText( _
-          arg2 & StringTable.GetString(98197526), StringTable.GetString(98197601), RGB(128, 192, 128), 9, False, False, False)
+        RoomManager.GetRoom(roomName, False).AppendText( _
+          text & StringTable.GetString(98197526), StringTable.GetString(98197601), RGB(128, 192, 128), 9, False, False, False)
 
     End Select
 
@@ -498,17 +497,17 @@ Partial Public NotInheritable Class ServerConnection
     End If
   End Sub
 
-  Public Sub RequestJoinGame(ByVal text As String)
+  Public Sub Say(ByVal text As String)
     Dim m As New Packet(PacketType.Say, "")
     m.AddArgument(text)
-    m.AddArgument(CurrentRoomId)
+    m.AddArgument(LoggedInUserId)
     SendThroughSocket(m)
   End Sub
 
-  Public Sub RequestLeaveGame(ByVal text As String)
+  Public Sub Emote(ByVal text As String)
     Dim m As New Packet(PacketType.Emote, "")
     m.AddArgument(text)
-    m.AddArgument(CurrentRoomId)
+    m.AddArgument(LoggedInUserId)
     SendThroughSocket(m)
   End Sub
 
@@ -531,7 +530,7 @@ Partial Public NotInheritable Class ServerConnection
       RGB(CInt(AppState.Images.BorderColor.Blue), CInt(AppState.Images.BorderColor.Green), CInt(AppState.Images.BorderColor.Red)), 9, False, False, False)
   End Sub
 
-  Public Sub RequestOpenChannel(ByVal text As String)
+  Public Sub SayInRoom(ByVal text As String)
     ' RoomSay is only sent when the current tab names a known room.
     If RoomManager.GetRoom(CurrentTab, False) Is Nothing Then
       MsgBox(StringTable.GetString(98197888))
@@ -543,7 +542,7 @@ Partial Public NotInheritable Class ServerConnection
     SendThroughSocket(m)
   End Sub
 
-  Public Sub ShowPlayerMessage(ByVal userID As Integer, ByVal text As String)
+  Public Sub ShowWhisper(ByVal userID As Integer, ByVal text As String)
     Dim sender As CharacterInfo = UserManager.GetUser(userID)
     ' Whispers from ignored users are dropped entirely, with no text and no window flash.
     If Not AppState.IgnoreList.Contains(sender.GetName()) Then
@@ -556,7 +555,7 @@ Partial Public NotInheritable Class ServerConnection
     End If
   End Sub
 
-  Public Sub ShowPlayerInfo(ByVal userID As Integer, ByVal text As String)
+  Public Sub Whisper(ByVal userID As Integer, ByVal text As String)
     Dim m As New Packet(PacketType.Whisper, "")
     Dim recipient As CharacterInfo = UserManager.GetUser(userID)
     m.AddArgument(userID)
@@ -571,14 +570,14 @@ Partial Public NotInheritable Class ServerConnection
       RGB(CInt(AppState.Images.AccentColor.Blue), CInt(AppState.Images.AccentColor.Green), CInt(AppState.Images.AccentColor.Red)), 10, False, False, False)
   End Sub
 
-  Public Sub RequestSpectate(ByVal text As String)
+  Public Sub SendStatus(ByVal text As String)
     Dim m As New Packet(PacketType.Status, "")
     m.AddArgument(text)
-    m.AddArgument(CurrentRoomId)
+    m.AddArgument(LoggedInUserId)
     SendThroughSocket(m)
   End Sub
 
-  Public Sub SetTableState(ByVal userID As Integer, ByVal info As String)
+  Public Sub SetUserStatus(ByVal userID As Integer, ByVal info As String)
     UserManager.SetUserInfo(userID, info)
   End Sub
 
@@ -586,7 +585,7 @@ Partial Public NotInheritable Class ServerConnection
     Dim table As SlotGroup = GameManager.FindGroup(State)
     ' Requires State to name an existing table. Only the occupant of slot 0 may send moves; anyone
     ' else's call sends nothing.
-    If table.GetSlot(0).GetItem().GetId() = CurrentRoomId Then
+    If table.GetSlot(0).GetItem().GetId() = LoggedInUserId Then
       Dim m As New Packet(PacketType.MoveAction, "")
       m.AddArgument(State)
       ' Both CInt conversions throw OverflowException when value is outside the Integer range.
@@ -627,7 +626,7 @@ Partial Public NotInheritable Class ServerConnection
       Case PacketType.Challenge
         AppState.Log.WriteLogEvent(StringTable.GetString(98197820), StringTable.GetString(98198585), False)
         Me.MMProgressBar.Value += 1
-        SendThroughSocket(Message.ReadInt())
+        SendChallengeReply(Message.ReadInt())
 
       Case PacketType.CredentialsRequest
         sendUserInformation()
@@ -636,7 +635,7 @@ Partial Public NotInheritable Class ServerConnection
         processLoginResult(CType(Message.ReadInt(), ConnectResult), Message)
 
       Case PacketType.WhisperReceived
-        ShowPlayerMessage(Message.ReadInt(), Message.ReadString())
+        ShowWhisper(Message.ReadInt(), Message.ReadString())
 
       Case PacketType.RoomMessage
         processRoomMessage(Message.ReadInt(), Message.ReadString(), Message.ReadString())
@@ -658,13 +657,13 @@ Partial Public NotInheritable Class ServerConnection
         SendThroughSocket(New Packet(PacketType.Pong, ""))
 
       Case PacketType.OptionsText
-        sendOptionsChatMessage(Message.ReadString(), Message.ReadString())
+        showOptionsText(Message.ReadString(), Message.ReadString())
 
       Case PacketType.Notice
         appendToScroller(Message.ReadString())
 
       Case PacketType.Status
-        SetTableState(Message.ReadInt(), Message.ReadString())
+        SetUserStatus(Message.ReadInt(), Message.ReadString())
 
       Case PacketType.Say
         WriteSystemMessage(Message.ReadString(), Message.ReadInt())
@@ -712,13 +711,13 @@ Partial Public NotInheritable Class ServerConnection
         ShowHelp()
 
       Case PacketType.SeatStatus
-        SetSeatState(CType(Message.ReadInt(), SeatStatus), Message.ReadInt())
+        SetSeatScriptStatus(CType(Message.ReadInt(), SeatStatus), Message.ReadInt())
 
       Case PacketType.CardsChanged
         applyCardChange(Message.ReadInt(), Message.ReadInt(), Message.ReadInt())
 
       Case PacketType.PlayerStatus
-        ClearSeatState(CType(Message.ReadInt(), SeatStatus), Message.ReadInt())
+        SetSeatMappackStatus(CType(Message.ReadInt(), SeatStatus), Message.ReadInt())
 
       ' Unknown packet types are only logged, and their fields are left unread.
       Case Else
@@ -771,7 +770,7 @@ Partial Public NotInheritable Class ServerConnection
     ' Only the occupant of slot 0 of an existing current table may send StartGame.
     If State <> -1 AndAlso GameManager.FindGroup(State) IsNot Nothing Then
       Dim table As SlotGroup = GameManager.FindGroup(State)
-      If table.GetSlot(0).GetItem().GetId() = CurrentRoomId Then
+      If table.GetSlot(0).GetItem().GetId() = LoggedInUserId Then
         Dim m As New Packet(PacketType.StartGame, "")
         m.AddArgument(State)
         SendThroughSocket(m)
@@ -781,7 +780,7 @@ Partial Public NotInheritable Class ServerConnection
     End If
   End Sub
 
-  Public Sub ShowLobby(ByVal gameType As Integer, ByVal gameName As String, ByVal isPrivate As Boolean)
+  Public Sub CreateGame(ByVal slotCount As Integer, ByVal gamePassword As String, ByVal isPrivate As Boolean)
     ' The labels are set to the same texts ApplyGameOption shows when each option is off. A table
     ' being created starts with the display matching processGameCreated's all-off flags.
     AppGlobals.Forms().GameOptionsForm().GetMappackCheck().Checked = False
@@ -792,8 +791,8 @@ Partial Public NotInheritable Class ServerConnection
     AppGlobals.Forms().MainForm().GetConstantsLabel().Text = StringTable.GetString(98198097)
 
     Dim m As New Packet(PacketType.CreateGame, "")
-    m.AddArgument(gameType)
-    m.AddArgument(gameName)
+    m.AddArgument(slotCount)
+    m.AddArgument(gamePassword)
     m.AddArgument(CInt(isPrivate))
     SendThroughSocket(m)
   End Sub
@@ -822,7 +821,7 @@ Partial Public NotInheritable Class ServerConnection
 
   Public Sub SendPlayerStatus(ByVal status As SeatStatus)
     ' The PlayerStatus packet carries mappack readiness: the incoming packet goes to
-    ' ClearSeatState, which sets the occupant's mappack status.
+    ' SetSeatMappackStatus, which sets the occupant's mappack status.
     Dim m As New Packet(PacketType.PlayerStatus, "")
     m.AddArgument(CInt(status))
     m.AddArgument(State)
@@ -831,7 +830,7 @@ Partial Public NotInheritable Class ServerConnection
 
   Public Sub SendSeatStatus(ByVal status As SeatStatus)
     ' The SeatStatus packet carries script readiness: the incoming SeatStatus packet goes to
-    ' SetSeatState, which sets the occupant's script status. PlayerStatus is the mappack
+    ' SetSeatScriptStatus, which sets the occupant's script status. PlayerStatus is the mappack
     ' counterpart.
     Dim m As New Packet(PacketType.SeatStatus, "")
     m.AddArgument(CInt(status))
@@ -839,7 +838,7 @@ Partial Public NotInheritable Class ServerConnection
     SendThroughSocket(m)
   End Sub
 
-  Public Sub SetSeatState(ByVal status As SeatStatus, ByVal userID As Integer)
+  Public Sub SetSeatScriptStatus(ByVal status As SeatStatus, ByVal userID As Integer)
     Dim table As SlotGroup = GameManager.FindGroup(State)
     Dim i As Integer
     ' Seat 0 is skipped, and only the first seat held by userID is updated. State must name an
@@ -853,7 +852,7 @@ Partial Public NotInheritable Class ServerConnection
     Next
   End Sub
 
-  Public Sub ClearSeatState(ByVal status As SeatStatus, ByVal userID As Integer)
+  Public Sub SetSeatMappackStatus(ByVal status As SeatStatus, ByVal userID As Integer)
     Dim table As SlotGroup = GameManager.FindGroup(State)
     Dim i As Integer
     For i = 1 To table.GetSlotCount() - 1
@@ -918,9 +917,9 @@ Partial Public NotInheritable Class ServerConnection
           If enabled Then
             If locked Then
               table.SetLocked(True)
-              ' A locked script must be installed: JoinTableByName reports Ready or Missing and
+              ' A locked script must be installed: CheckScript reports Ready or Missing and
               ' opens the download form when the script is missing.
-              JoinTableByName(scriptName)
+              CheckScript(scriptName)
             Else
               table.SetLocked(False)
             End If
@@ -935,9 +934,9 @@ Partial Public NotInheritable Class ServerConnection
           table.SetDirty(enabled)
           If enabled Then
             table.SetCaption(value)
-            ' The caption is stored first and then read back, so JoinMappack checks exactly the
+            ' The caption is stored first and then read back, so CheckMappack checks exactly the
             ' value the table now holds.
-            JoinMappack(table.GetCaption())
+            CheckMappack(table.GetCaption())
           Else
             AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198039)
             ' With the mappack option off, the local seat reports mappack Ready at once so it does
@@ -958,7 +957,7 @@ Partial Public NotInheritable Class ServerConnection
     End If
   End Sub
 
-  Public Sub RequestSeatInfo(ByVal userID As Integer)
+  Public Sub SendUserAway(ByVal userID As Integer)
     Dim m As New Packet(PacketType.UserAway, "")
     m.AddArgument(userID)
     SendThroughSocket(m)
@@ -971,7 +970,7 @@ Partial Public NotInheritable Class ServerConnection
     UserManager.Refresh()
   End Sub
 
-  Public Sub JoinTableByName(ByVal scriptCRC As String)
+  Public Sub CheckScript(ByVal scriptCRC As String)
     If AppState.Loader.IsInstalled(scriptCRC) Then
       SendSeatStatus(SeatStatus.Ready)
       AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198516)
@@ -993,7 +992,7 @@ Partial Public NotInheritable Class ServerConnection
     End If
   End Sub
 
-  Public Sub JoinMappack(ByVal mappackCRC As String)
+  Public Sub CheckMappack(ByVal mappackCRC As String)
     If AppState.Patcher.HasEntry(mappackCRC) Then
       SendPlayerStatus(SeatStatus.Ready)
       AppGlobals.Forms().MappackDownloadForm().Visible = False
@@ -1022,14 +1021,14 @@ Partial Public NotInheritable Class ServerConnection
       If table.GetSlot(seat) Is Nothing Then
         table.AddItemAt(UserManager.GetUser(userID), seat)
         TreeViewUpdater.RenameItemNode(table, userID, seat)
-        If userID = CurrentRoomId Then
+        If userID = LoggedInUserId Then
           SetState(gameID)
           AppGlobals.Forms().MainForm().SetStateLayout(2)
           AppGlobals.Forms().MainForm().updateGameTab()
         End If
         ' When the local user holds the first slot and the cards option is on, the host pushes its
         ' non-default card values to the newcomer.
-        If CurrentRoomId = table.GetFirstSlot().GetItem().GetId() Then
+        If LoggedInUserId = table.GetFirstSlot().GetItem().GetId() Then
           AppGlobals.Forms().MainForm().updateGameTab()
           If table.GetEnabled() Then
             SendCardsChanged(userID)
@@ -1057,13 +1056,13 @@ Partial Public NotInheritable Class ServerConnection
     End If
   End Sub
 
-  Public Sub RequestLeaveRoom()
+  Public Sub CloseGame()
     Dim m As New Packet(PacketType.CloseGame, "")
     m.AddArgument(State)
     SendThroughSocket(m)
   End Sub
 
-  Public Sub RequestCloseGame()
+  Public Sub LeaveGame()
     AppState.Log.WriteLogEvent(StringTable.GetString(98200610), StringTable.GetString(98198585), True)
     Dim m As New Packet(PacketType.LeaveGame, "")
     m.AddArgument(State)
@@ -1096,7 +1095,7 @@ Partial Public NotInheritable Class ServerConnection
       Next
       ' When the unready table is the local one, a LeaveGame request follows.
       If gameID = State Then
-        RequestCloseGame()
+        LeaveGame()
       End If
     End If
     UserManager.Refresh()
@@ -1154,7 +1153,7 @@ Partial Public NotInheritable Class ServerConnection
     If AppState.GameMonitor.FindGameProcess() Is Nothing Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
         StringTable.GetString(98201065), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
-      AppState.GameMonitor.LaunchGame(StringTable.GetString(98201025) & UserManager.GetUser(CurrentRoomId).GetName() & _
+      AppState.GameMonitor.LaunchGame(StringTable.GetString(98201025) & UserManager.GetUser(LoggedInUserId).GetName() & _
         StringTable.GetString(98201041) & mySocket.LocalIP & StringTable.GetString(98200885) & CurrentRoomName)
     Else
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
@@ -1187,7 +1186,7 @@ Partial Public NotInheritable Class ServerConnection
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
         StringTable.GetString(98201065), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
       AppState.GameMonitor.LaunchGame(StringTable.GetString(98200857) & mapName & StringTable.GetString(98200935) & _
-        UserManager.GetUser(CurrentRoomId).GetName() & StringTable.GetString(98201041) & mySocket.LocalIP & _
+        UserManager.GetUser(LoggedInUserId).GetName() & StringTable.GetString(98201041) & mySocket.LocalIP & _
         StringTable.GetString(98200885) & CurrentRoomName)
     End If
 

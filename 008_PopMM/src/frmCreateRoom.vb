@@ -100,7 +100,7 @@ Public Class frmCreateRoom
             ' With an empty name nothing is created and the form stays open. The box is cleared
             ' either way.
             If txtRoomName.Text <> String.Empty Then
-                AppState.GetConnection().SendChat(txtRoomName.Text)
+                AppState.GetConnection().JoinRoom(txtRoomName.Text)
                 Visible = False
             End If
             txtRoomName.Text = String.Empty
@@ -302,7 +302,7 @@ Public Class frmCreateRoom
     Private Sub cmdCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCreate.Click
         ' Same rules as pressing Enter in the name box.
         If txtRoomName.Text <> String.Empty Then
-            AppState.GetConnection().SendChat(txtRoomName.Text)
+            AppState.GetConnection().JoinRoom(txtRoomName.Text)
             Visible = False
         End If
         txtRoomName.Text = String.Empty

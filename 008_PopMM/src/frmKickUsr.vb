@@ -8,7 +8,7 @@ Public Class frmKickUsr
             ' CLng reads the time as IsNumeric does (thousands separators too) and rounds it, so
             ' "12.5" gives 12.
             nTime = CLng(TimeTextBox.Text)
-            AppState.GetConnection().SendTableMessage(nUserID, nTime, ReasonTextBox.Text, nUserName)
+            AppState.GetConnection().Kick(nUserID, nTime, ReasonTextBox.Text, nUserName)
             Visible = False
         End If
     End Sub

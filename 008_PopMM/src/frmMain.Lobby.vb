@@ -186,9 +186,9 @@ Partial Public Class frmMain
         If e.KeyCode <> Keys.Enter OrElse GetChatInput.Text = String.Empty Then Exit Sub
         e.SuppressKeyPress = True
         If GetChatInput.Text.StartsWith("/w ") AndAlso _whisperUserId > 0 Then
-            AppState.GetConnection().ShowPlayerInfo(_whisperUserId, GetChatInput.Text.Substring(3))
+            AppState.GetConnection().Whisper(_whisperUserId, GetChatInput.Text.Substring(3))
         Else
-            AppState.GetConnection().RequestOpenChannel(GetChatInput.Text)
+            AppState.GetConnection().SayInRoom(GetChatInput.Text)
         End If
         GetChatInput.Text = String.Empty
     End Sub
@@ -416,7 +416,7 @@ Partial Public Class frmMain
 
     ' The host (layout 1) closes the table (CloseGame); a seated player leaves it (LeaveGame).
     Private Sub HandleLeaveGameClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdLeaveHut.Click
-        If _currentLayoutState = 1 Then AppState.GetConnection().RequestLeaveRoom() Else AppState.GetConnection().RequestCloseGame()
+        If _currentLayoutState = 1 Then AppState.GetConnection().CloseGame() Else AppState.GetConnection().LeaveGame()
     End Sub
 
     Private Sub HandleGameOptionsClick(ByVal Sender As Object, ByVal e As EventArgs) Handles mmGmOpts.Click
@@ -474,7 +474,7 @@ Partial Public Class frmMain
         Dim thisItem As ListViewItem = GetRoomList.GetItemAt(e.X, e.Y)
 
         If thisItem IsNot Nothing Then
-            AppState.GetConnection().SendChat(thisItem.Text)
+            AppState.GetConnection().JoinRoom(thisItem.Text)
         End If
     End Sub
 
@@ -482,7 +482,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub HandleLeaveRoomClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdCloseRoom.Click
-        AppState.GetConnection().RequestNewGame()
+        AppState.GetConnection().LeaveRoom()
     End Sub
 
     Private Sub HandleLogoutClick(ByVal Sender As Object, ByVal e As EventArgs) Handles cmdLogout.Click
@@ -520,7 +520,7 @@ Partial Public Class frmMain
                     GetAlertUponLoginMenuItem.Text = "Remove friend"
                 End If
 
-                myUser = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().CurrentRoomId)
+                myUser = AppState.GetConnection().UserManager.GetUser(AppState.GetConnection().LoggedInUserId)
 
                 ' Only Admin and Moderator ranks (the ranks the kick's send checks) see the admin items. The
                 ' ElseIf is the exact complement, so one branch always runs.

@@ -99,7 +99,7 @@ Public Class frmNewGame
         If cPassworded.Checked Then pass = txtPassword.Text
 
         With AppState.GetConnection()
-            .ShowLobby(maxplayers, pass, pass <> String.Empty)
+            .CreateGame(maxplayers, pass, pass <> String.Empty)
         End With
     End Sub
     Private Sub cancel(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCloseForm.Click

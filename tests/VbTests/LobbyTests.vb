@@ -134,7 +134,7 @@ Public Class LobbyTests
         main.GetChatInput().Text = "hello bob"
         Raise(main.GetChatInput(), "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Dim said As Packet = bob.WaitFor(PacketType.RoomMessage)
-        Assert.Equal(AppState.GetConnection().CurrentRoomId, said.ReadInt())
+        Assert.Equal(AppState.GetConnection().LoggedInUserId, said.ReadInt())
         Assert.Equal(room, said.ReadString())
         Assert.Equal("hello bob", said.ReadString())
         Dim node As Rectangle = main.nodeC.Nodes(CStr(bob.Id)).Bounds
@@ -142,14 +142,14 @@ Public Class LobbyTests
         main.GetChatInput().Text &= "psst"
         Raise(main.GetChatInput(), "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Dim whispered As Packet = bob.WaitFor(PacketType.WhisperReceived)
-        Assert.Equal(AppState.GetConnection().CurrentRoomId, whispered.ReadInt())
+        Assert.Equal(AppState.GetConnection().LoggedInUserId, whispered.ReadInt())
         Assert.Equal("psst", whispered.ReadString())
 
         Dim answer As New Packet(PacketType.RoomSay, "")
         answer.AddArgument(room) : answer.AddArgument("hello alice")
         bob.Send(answer.ToWinsockString())
         Dim whisper As New Packet(PacketType.Whisper, "")
-        whisper.AddArgument(AppState.GetConnection().CurrentRoomId) : whisper.AddArgument("psst back")
+        whisper.AddArgument(AppState.GetConnection().LoggedInUserId) : whisper.AddArgument("psst back")
         bob.Send(whisper.ToWinsockString())
         Assert.True(Pump(Function() ChatText().Contains("hello alice") AndAlso ChatText().Contains("psst back")))
     End Sub

@@ -215,7 +215,7 @@ Public Class TablesTests
             Assert.True(Pump(Function() Not AppState.GameMonitor.IsMonitoring()))
             Assert.Equal(CStr(AppState.Cards.Defaults(5)), AppState.Config.GetOrSetValue("Constant5", ""))
             Assert.Equal(Slot.SlotStatus.Failed, table.GetSlot(0).GetStatus())
-            Assert.Equal(AppState.GetConnection().CurrentRoomId, bob.WaitFor(PacketType.UserAway).ReadInt())
+            Assert.Equal(AppState.GetConnection().LoggedInUserId, bob.WaitFor(PacketType.UserAway).ReadInt())
             PopMMToolsTests.Click(Part(Of Control)(form, "GV_Reset"))
             cards = bob.WaitFor(PacketType.CardsChanged)
             cards.ReadInt()
