@@ -39,7 +39,7 @@ Public Class CharacterInfo
     ''' <summary>
     ''' The rank tag, which the kick and the chat colours compare.
     ''' </summary>
-    Public Function id() As String
+    Public Function GetRank() As String
         Return _rank
     End Function
 

@@ -211,11 +211,11 @@ Partial Public NotInheritable Class ServerConnection
     m.AddArgument(CInt(time))
     m.AddArgument(reason)
     m.AddArgument(userName)
-    m.AddArgument(AppPaths.EncodeId(localUser.id()))
+    m.AddArgument(AppPaths.EncodeId(localUser.GetRank()))
 
-    ' The packet is built before this check but only sent when the local user's id() matches one
+    ' The packet is built before this check but only sent when the local user's rank matches one
     ' of the two tags. Otherwise nothing is sent and a message box is shown.
-    If localUser.id() = StringTable.GetString(98199031) Or localUser.id() = StringTable.GetString(98198979) Then
+    If localUser.GetRank() = StringTable.GetString(98199031) Or localUser.GetRank() = StringTable.GetString(98198979) Then
       SendThroughSocket(m)
     Else
       MsgBox(StringTable.GetString(98198989))
@@ -478,7 +478,7 @@ Partial Public NotInheritable Class ServerConnection
   Private Sub processRoomMessage(ByVal userID As Integer, ByVal roomName As String, ByVal text As String)
     Dim textColor As SkinEditor.RgbColor
     Dim senderName As String = UserManager.GetUser(userID).GetName()
-    Dim senderTag As String = UserManager.GetUser(userID).id()
+    Dim senderTag As String = UserManager.GetUser(userID).GetRank()
 
     If senderTag = StringTable.GetString(98199031) Or senderTag = StringTable.GetString(98198979) Then
       textColor = AppState.Images.HoverColor
@@ -487,7 +487,7 @@ Partial Public NotInheritable Class ServerConnection
     End If
 
     ' And binds tighter than Or, so this reads as (Not ignored) Or (ignored And tag matches).
-    ' Ignored senders are still shown when their id() equals the first tag.
+    ' Ignored senders are still shown when their rank equals the first tag.
     If Not AppState.IgnoreList.Contains(senderName) Or AppState.IgnoreList.Contains(senderName) And senderTag = StringTable.GetString(98199031) Then
       RoomManager.GetRoom(roomName, False).AppendText(senderName, StringTable.GetString(98197601), RGB(220, 220, 180), 10, True, False, False)
       RoomManager.GetRoom(roomName, False).AppendText(StringTable.GetString(98197581), StringTable.GetString(98197601), RGB(255, 255, 255), 10, False, False, False)

@@ -524,12 +524,12 @@ Partial Public Class frmMain
 
                 ' Only Admin and Moderator ranks (the ranks the kick's send checks) see the admin items. The
                 ' ElseIf is the exact complement, so one branch always runs.
-                If Not (myUser.id() = StringTable.GetString(98199031)) And Not (myUser.id() = StringTable.GetString(98198979)) Then
+                If Not (myUser.GetRank() = StringTable.GetString(98199031)) And Not (myUser.GetRank() = StringTable.GetString(98198979)) Then
                     SetStatusToolStripMenuItem.Visible = False
                     SetStatusToolStripMenuItem.Enabled = False
                     GetKickUserMenuItem.Visible = False
                     GetKickUserMenuItem.Enabled = False
-                ElseIf myUser.id() = StringTable.GetString(98199031) Or myUser.id() = StringTable.GetString(98198979) Then
+                ElseIf myUser.GetRank() = StringTable.GetString(98199031) Or myUser.GetRank() = StringTable.GetString(98198979) Then
                     SetStatusToolStripMenuItem.Visible = True
                     SetStatusToolStripMenuItem.Enabled = True
                     GetKickUserMenuItem.Visible = True
