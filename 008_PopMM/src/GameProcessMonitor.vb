@@ -107,7 +107,7 @@ Public NotInheritable Class GameProcessMonitor
     ''' Set by SelectProfile. GetProfileIndex, UpdateSlots and EndMonitoring use it, so
     ''' SelectProfile must run before the game ends.
     ''' </summary>
-    Dim _group As SlotGroup	'campaign which has launched the game
+    Dim _group As SlotGroup	'table which has launched the game
 
     ''' <summary>
     ''' Marks the slot holding the current character as Completed when PendingTarget is set, or

@@ -9,12 +9,12 @@ Public NotInheritable Class MapGenerator
     ''' Exceptions from loading or generating only show a message and are swallowed, so callers
     ''' still go on to FetchMapFiles.
     ''' </summary>
-    Public Sub GenerateMap(ByVal path As String, ByVal wavesPerMinute As Byte, ByVal seed As Long)
+    Public Sub GenerateMap(ByVal path As String, ByVal playerCount As Byte, ByVal seed As Long)
         Try
             _script = New rmg.RMS.RandomMapScript(Nothing)
 
             _script.LoadRMS(path)
-            _randomMap.GenerateMap(_script, wavesPerMinute, CInt(seed), False)
+            _randomMap.GenerateMap(_script, playerCount, CInt(seed), False)
 
         Catch ex As Exception	'catch warning
             MsgBox("Script load exception")

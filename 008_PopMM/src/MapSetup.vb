@@ -6,18 +6,18 @@ Public Module MapSetup
     Public IsMapReady As Boolean
     Public CurrentAction As MapAction
     Public CurrentMapName As String
-    Public _isGenerating As Boolean	'checks if a script needs to be generated before launching w3x
+    Public _isGenerating As Boolean	'checks if a script needs to be generated before launching the game
 
-    Private _wavesPerMinute As Integer
-    Private _getUnitCount As Integer
+    Private _playerCount As Integer
+    Private _symmetrical As Integer
     Private _seed As Integer
-    Private _campaignName As String
+    Private _scriptName As String
 
     ''' <summary>
     ''' Path generates a level at once and shows it in the preview. Script only stores its arguments
     ''' and locks the group for a later RunMapGeneration.
     ''' </summary>
-    Public Sub BeginMapAction(ByVal seed As Long, ByVal action As MapAction, ByVal wavesPerMinute As Integer, ByVal getUnitCount As Boolean, ByVal campaign As String)
+    Public Sub BeginMapAction(ByVal seed As Long, ByVal action As MapAction, ByVal playerCount As Integer, ByVal symmetrical As Boolean, ByVal scriptName As String)
         IsMapReady = False
         AppGlobals.Forms().MainForm.tedProgressGen.Max = 1
         AppGlobals.Forms().MainForm.tedProgressGen.Value = 0
@@ -25,11 +25,11 @@ Public Module MapSetup
             Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
             group.SetLocked(False)
             _mapWriter = New MapFileWriter
-            _mapWriter.SetLevelOption(wavesPerMinute)	'waves per minute
-            _mapWriter.SetFlagOption(getUnitCount) 'getunitcount
+            _mapWriter.SetLevelOption(playerCount)
+            _mapWriter.SetFlagOption(symmetrical)
             _mapWriter.Generate(seed) 'seed 
             _mapWriter.FillLevelBuffer()
-            _mapWriter.WriteHeader(wavesPerMinute)
+            _mapWriter.WriteHeader(playerCount)
             _mapWriter.ReadLevelFromGame()
             _mapWriter.SaveFiles()
             MapGenerated()
@@ -37,16 +37,16 @@ Public Module MapSetup
         ElseIf action = MapAction.Script Then	'script
             Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
             group.SetLocked(True)
-            group.SetTooltip(campaign)
+            group.SetTooltip(scriptName)
             _mapGenerator = New MapGenerator
             _isGenerating = True
-            _wavesPerMinute = wavesPerMinute	'waves per minute
+            _playerCount = playerCount
             ' CInt(True) is -1 in VB, so this holds -1 or 0.
-            _getUnitCount = CInt(getUnitCount)	'getunitcount
-            _campaignName = campaign	'campaign name
+            _symmetrical = CInt(symmetrical)
+            _scriptName = scriptName
             ' Throws OverflowException for seeds outside the Integer range.
             _seed = CInt(seed)	'seed 
-            AppState.GetConnection().CheckScript(campaign)
+            AppState.GetConnection().CheckScript(scriptName)
         End If
     End Sub
 
@@ -54,7 +54,7 @@ Public Module MapSetup
     ''' Uses the values stored by the last Script action. Without one, _mapGenerator is Nothing.
     ''' </summary>
     Public Sub RunMapGeneration()
-        _mapGenerator.GenerateMap(AppState.Loader.GetScriptPath(_campaignName), CByte(_wavesPerMinute), _seed)
+        _mapGenerator.GenerateMap(AppState.Loader.GetScriptPath(_scriptName), CByte(_playerCount), _seed)
         _mapGenerator.FetchMapFiles()
         _mapGenerator.LoadMapIntoGame()
         _mapGenerator.WriteMapFiles()
