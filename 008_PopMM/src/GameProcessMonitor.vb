@@ -163,7 +163,7 @@ Public NotInheritable Class GameProcessMonitor
         AppState.Log.WriteLogEvent("W3 Process gone -> disable timer + set ThreadIsRunning = False", bf.vf, False)
         If _getMemory = True Then
             AppState.Log.WriteLogEvent("Running DoPurges + Saving Data", bf.vf, False)
-            If _group.GetSelected() = True Then
+            If _group.GetScriptOn() = True Then
                 Dim writer As New ConfigWriter
                 Dim store As New LineStore
                 store.ResetToTemplate()
@@ -171,16 +171,16 @@ Public NotInheritable Class GameProcessMonitor
                 writer.Write()
             End If
 
-            If _group.GetEnabled() = True Then
+            If _group.GetCardsOn() = True Then
                 AppState.Cards.Restore()
             End If
 
-            If _group.GetDirty() = True Then
+            If _group.GetMappackOn() = True Then
                 AppState.Patcher.RestoreBackups()
             End If
 
             Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(GetProfileIndex())
-            group.SetVisible(False)
+            group.SetStarted(False)
             group.SetExpanded(False)
             If group.GetOpen() = False Then
                 UpdateSlots()

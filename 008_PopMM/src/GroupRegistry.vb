@@ -75,10 +75,10 @@ Public Class GroupRegistry
         AppState.Log.WriteLogEvent(StringTable.GetString(98200473) & itemId & StringTable.GetString(98199536) & flag & StringTable.GetString(98198846), String.Empty, False)
         Dim clientGroup As SlotGroup
         For Each clientGroup In Me._clients
-            ' And binds tighter than Or, so this reads: not visible, or visible while there is no
+            ' And binds tighter than Or, so this reads: not started, or started while there is no
             ' host. Neither operator short-circuits, so GetHost is called for every non-Nothing
             ' group.
-            If clientGroup IsNot Nothing AndAlso (Not clientGroup.GetVisible() Or clientGroup.GetVisible() And AppState.GameMonitor.FindGameProcess() Is Nothing) Then
+            If clientGroup IsNot Nothing AndAlso (Not clientGroup.GetStarted() Or clientGroup.GetStarted() And AppState.GameMonitor.FindGameProcess() Is Nothing) Then
                 clientGroup.RemoveItem(itemId)
             End If
         Next

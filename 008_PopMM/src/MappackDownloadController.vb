@@ -133,7 +133,7 @@ Public NotInheritable Class MappackDownloadController
         Initialize()
 
         group = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
-        AppState.GetConnection().CheckMappack(group.GetCaption())
+        AppState.GetConnection().CheckMappack(group.GetMappackCrc())
     End Sub
 
     Private Sub OnQueueCompleted() Handles mMappackDL.DownloadCompleted

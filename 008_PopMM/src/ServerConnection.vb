@@ -867,14 +867,12 @@ Partial Public NotInheritable Class ServerConnection
   Private Sub processGameCreated(ByVal gameID As Integer, ByVal gameType As Integer, ByVal isPrivate As Boolean, ByVal hostID As Integer)
     Dim table As SlotGroup
     table = GameManager.AddGroupWithKey(gameType, CStr(IIf(isPrivate, StringTable.GetString(98198439), "")), UserManager.GetUser(hostID), gameID)
-    ' A new table starts with every option off. ApplyGameOption maps them as follows: SetEnabled
-    ' is cards, SetSelected is script, SetLocked is script locked, SetDirty is mappack, and
-    ' SetOpen is open.
-    table.SetVisible(False)
+    ' A new table starts with every option off; SetLocked is the script's lock.
+    table.SetStarted(False)
     table.SetExpanded(False)
-    table.SetDirty(False)
-    table.SetSelected(False)
-    table.SetEnabled(False)
+    table.SetMappackOn(False)
+    table.SetScriptOn(False)
+    table.SetCardsOn(False)
     table.SetLocked(False)
     table.SetOpen(False)
     table.SetTooltip("")
@@ -901,7 +899,7 @@ Partial Public NotInheritable Class ServerConnection
       Dim table As SlotGroup = GameManager.FindGroup(State)
       Select Case optionKind
         Case TableOption.Cards
-          table.SetEnabled(enabled)
+          table.SetCardsOn(enabled)
           If enabled Then
             AppGlobals.Forms().MainForm().GetConstantsLabel().Text = StringTable.GetString(98198454)
             AppState.Cards.Enable()
@@ -912,7 +910,7 @@ Partial Public NotInheritable Class ServerConnection
           End If
 
         Case TableOption.Script
-          table.SetSelected(enabled)
+          table.SetScriptOn(enabled)
           scriptName = value
           If enabled Then
             If locked Then
@@ -931,12 +929,12 @@ Partial Public NotInheritable Class ServerConnection
           End If
 
         Case TableOption.Mappack
-          table.SetDirty(enabled)
+          table.SetMappackOn(enabled)
           If enabled Then
-            table.SetCaption(value)
+            table.SetMappackCrc(value)
             ' The caption is stored first and then read back, so CheckMappack checks exactly the
             ' value the table now holds.
-            CheckMappack(table.GetCaption())
+            CheckMappack(table.GetMappackCrc())
           Else
             AppGlobals.Forms().MainForm().GetMappackLabel().Text = StringTable.GetString(98198039)
             ' With the mappack option off, the local seat reports mappack Ready at once so it does
@@ -1030,7 +1028,7 @@ Partial Public NotInheritable Class ServerConnection
         ' non-default card values to the newcomer.
         If LoggedInUserId = table.GetFirstSlot().GetItem().GetId() Then
           AppGlobals.Forms().MainForm().updateGameTab()
-          If table.GetEnabled() Then
+          If table.GetCardsOn() Then
             SendCardsChanged(userID)
           End If
         End If
@@ -1071,7 +1069,7 @@ Partial Public NotInheritable Class ServerConnection
 
   Public Sub ReadyGameSeats(ByVal gameID As Integer)
     Dim table As SlotGroup = GameManager.FindGroup(gameID)
-    table.SetVisible(True)
+    table.SetStarted(True)
     Dim i As Integer
     ' Unlike the status handlers, this loop includes seat 0, so every occupant is marked ready
     ' before the table node is removed from the tree.
@@ -1109,13 +1107,13 @@ Partial Public NotInheritable Class ServerConnection
       ' Seat 0 is not checked, so every seat from 1 up must be ready. The mappack check applies
       ' only when the table's mappack option is on. The script check applies only when the script
       ' option is both on and locked.
-      If table.GetDirty() AndAlso table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetItem().GetMappackStatus() <> CharacterInfo.OccupantStatus.Ready Then
+      If table.GetMappackOn() AndAlso table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetItem().GetMappackStatus() <> CharacterInfo.OccupantStatus.Ready Then
         MsgBox(StringTable.GetString(98200631))
         Exit Sub
       End If
       ' One seat that is not ready stops the whole start request, and no SeatsReady packet is
       ' sent.
-      If table.GetSelected() And table.GetLocked() AndAlso table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetItem().GetScriptStatus() <> CharacterInfo.OccupantStatus.Ready Then
+      If table.GetScriptOn() And table.GetLocked() AndAlso table.GetSlot(i) IsNot Nothing AndAlso table.GetSlot(i).GetItem().GetScriptStatus() <> CharacterInfo.OccupantStatus.Ready Then
         MsgBox(StringTable.GetString(98200605))
         Exit Sub
       End If
@@ -1137,12 +1135,12 @@ Partial Public NotInheritable Class ServerConnection
 
   Private Sub startGame()
     Dim table As SlotGroup = GameManager.FindGroup(State)
-    If table.GetDirty() Then
+    If table.GetMappackOn() Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
-        StringTable.GetString(98201003) & table.GetCaption() & StringTable.GetString(98197526), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
-      AppState.Patcher.ApplyEntry(table.GetCaption())
+        StringTable.GetString(98201003) & table.GetMappackCrc() & StringTable.GetString(98197526), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
+      AppState.Patcher.ApplyEntry(table.GetMappackCrc())
     End If
-    If table.GetEnabled() Then
+    If table.GetCardsOn() Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
         StringTable.GetString(98200964), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
       AppState.Cards.Apply()
@@ -1169,12 +1167,12 @@ Partial Public NotInheritable Class ServerConnection
 
   Private Sub startGameWithMap(ByVal mapName As String)
     Dim table As SlotGroup = GameManager.FindGroup(State)
-    If table.GetDirty() Then
+    If table.GetMappackOn() Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
-        StringTable.GetString(98201003) & table.GetCaption() & StringTable.GetString(98197526), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
-      AppState.Patcher.ApplyEntry(table.GetCaption())
+        StringTable.GetString(98201003) & table.GetMappackCrc() & StringTable.GetString(98197526), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
+      AppState.Patcher.ApplyEntry(table.GetMappackCrc())
     End If
-    If table.GetEnabled() Then
+    If table.GetCardsOn() Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
         StringTable.GetString(98200964), StringTable.GetString(98197751), RGB(192, 192, 192), 9, False, True, False)
       AppState.Cards.Apply()

@@ -12,13 +12,13 @@ Public Class SlotGroup
     Private _slotCount As Integer
     Private _hasLabel As Boolean
     Private _label As String
-    Private _visible As Boolean
+    Private _started As Boolean
     Private _expanded As Boolean
     Private _group As Integer
-    Private _selected As Boolean
-    Private _dirty As Boolean
-    Private _enabled As Boolean
-    Private _caption As String
+    Private _scriptOn As Boolean
+    Private _mappackOn As Boolean
+    Private _cardsOn As Boolean
+    Private _mappackCrc As String
     Private _open As Boolean
     Private _locked As Boolean
     Private _tooltip As String
@@ -76,12 +76,12 @@ Public Class SlotGroup
         _tooltip = value
     End Sub
 
-    Public Function GetVisible() As Boolean
-        Return _visible
+    Public Function GetStarted() As Boolean
+        Return _started
     End Function
 
-    Public Sub SetVisible(ByVal value As Boolean)
-        _visible = value
+    Public Sub SetStarted(ByVal value As Boolean)
+        _started = value
     End Sub
 
     Public Function GetExpanded() As Boolean
@@ -96,36 +96,36 @@ Public Class SlotGroup
         Return _owner
     End Function
 
-    Public Function GetSelected() As Boolean
-        Return _selected
+    Public Function GetScriptOn() As Boolean
+        Return _scriptOn
     End Function
 
-    Public Sub SetSelected(ByVal value As Boolean)
-        _selected = value
+    Public Sub SetScriptOn(ByVal value As Boolean)
+        _scriptOn = value
     End Sub
 
-    Public Function GetDirty() As Boolean
-        Return _dirty
+    Public Function GetMappackOn() As Boolean
+        Return _mappackOn
     End Function
 
-    Public Sub SetDirty(ByVal value As Boolean)
-        _dirty = value
+    Public Sub SetMappackOn(ByVal value As Boolean)
+        _mappackOn = value
     End Sub
 
-    Public Function GetEnabled() As Boolean
-        Return _enabled
+    Public Function GetCardsOn() As Boolean
+        Return _cardsOn
     End Function
 
-    Public Sub SetEnabled(ByVal value As Boolean)
-        _enabled = value
+    Public Sub SetCardsOn(ByVal value As Boolean)
+        _cardsOn = value
     End Sub
 
-    Public Function GetCaption() As String
-        Return _caption
+    Public Function GetMappackCrc() As String
+        Return _mappackCrc
     End Function
 
-    Public Sub SetCaption(ByVal value As String)
-        _caption = value
+    Public Sub SetMappackCrc(ByVal value As String)
+        _mappackCrc = value
     End Sub
 
     Public Function GetGroupId() As Integer

@@ -282,7 +282,7 @@ Partial Public Class frmMain
                     ' The connection state is only shown when the room is dirty; otherwise every
                     ' occupant reads "Playing". A status outside these three keeps the previous
                     ' text. Ping is not written for occupied seats.
-                    If cg.GetDirty() Then
+                    If cg.GetMappackOn() Then
                         Select Case u.GetMappackStatus()
                             Case CharacterInfo.OccupantStatus.Ready
                                 lblStatus(I).Text = "Playing"
@@ -360,7 +360,7 @@ Partial Public Class frmMain
                         thisNode.ExpandAll()
 
                     Else
-                        If Not thisRoom.GetVisible() Then
+                        If Not thisRoom.GetStarted() Then
                             'if required ask for password
 
                             If AppState.GetConnection().GameManager.FindGroup(thisGame).GetLabel() <> String.Empty Then

@@ -196,7 +196,7 @@ Public Class TablesTests
             Part(Of CheckBox)(AppGlobals.Forms.GameOptionsForm, "GoRandomMap").Checked = True
             bob.WaitFor(PacketType.GameOption)
             Dim table As SlotGroup = AppState.GetConnection().GameManager.FindGroup(AppState.GetConnection().State)
-            Assert.True(Pump(Function() table.GetEnabled() AndAlso table.GetSelected()))
+            Assert.True(Pump(Function() table.GetCardsOn() AndAlso table.GetScriptOn()))
             Part(Of ListBox)(form, "GV_IList").SelectedIndex = 5
             Part(Of TextBox)(form, "GV_TxVal").Text = CStr(AppState.Cards.Defaults(5) + 7)
             PopMMToolsTests.Click(Part(Of Control)(form, "GV_Change"))
