@@ -23,7 +23,7 @@ Public Module AppState
     ''' <summary>The points listener (port 7589); what it receives is shown by frmPointsDat</summary>
     Public Connection As New SocketServer
     ''' <summary>The chat word filter, the users whose chat is dropped, the taskbar flash and the game's watcher</summary>
-    Public ChatFilter As New MappackList
+    Public ChatFilter As New WordFilter
     Public IgnoreList As New List(Of String)
     Public Flasher As New WindowFlasher
     Public Buddies As New BuddyList

@@ -243,7 +243,7 @@ Partial Public Class frmMain
         AppState.Images.ApplyTheme(AppState.ThemeName)
     End Sub
 
-    ' The language filter: Add takes the word typed, a double click removes a word; MappackList saves its file.
+    ' The language filter: Add takes the word typed, a double click removes a word; WordFilter saves its file.
     Private Sub OnAddFilterWordClick(ByVal sender As Object, ByVal e As EventArgs) Handles MmAddLangFilter.Click
         If lf_txword.Text <> String.Empty Then AppState.ChatFilter.Add(lf_txword.Text, False)
         lf_txword.Clear()

@@ -148,7 +148,7 @@ Public Class SkinSettingsTests
     ' The filter replaces the pieces between separators that equal a word, and nothing else; strict lowers the case.
     <Fact>
     Public Sub ChatFilterMasksWholeWordsOnlyAndWorksFromAnEmptyList()
-        Dim filter As New MappackList
+        Dim filter As New WordFilter
         filter.Add("darn", True)
         Part(Of ListBox)("lstlangfilter").Items.Remove("darn")
         Dim sep As String = StringTable.GetString(98197599)

@@ -1,21 +1,21 @@
 ''' <summary>
-''' Keeps map pack paths in an array mirrored by ListBox1 and by a text file with one path per line.
+''' Keeps the chat filter's words in an array mirrored by a text file with one word per line.
 ''' An empty or Nothing slot is free.
 ''' </summary>
-Public NotInheritable Class MappackList
+Public NotInheritable Class WordFilter
     Public _entries() As String
 
     ''' <summary>
-    ''' With WildCardBefore set and entries loaded, each separator-delimited piece of input that
+    ''' With enabled set and entries loaded, each separator-delimited piece of input that
     ''' equals an entry is replaced. The pieces are rejoined with a separator after every one, so
     ''' the result always ends with a separator.
     ''' </summary>
     Public Function Filter(ByVal input As String,
-                   ByVal WildCardBefore As Boolean,
+                   ByVal enabled As Boolean,
                    ByVal ConvertToLowerCase As Boolean) _
     As String
 
-        If WildCardBefore Then
+        If enabled Then
             If _entries IsNot Nothing Then
                 Dim myLCase() As String = Nothing
                 myLCase = Strings.Split( _
@@ -118,9 +118,9 @@ Public NotInheritable Class MappackList
     Public Sub Load()
         Dim d As Integer
         Dim pData As String
-        Dim shipfile As String = AppPaths.appPath & StringTable.GetString(98195734)
+        Dim listFile As String = AppPaths.appPath & StringTable.GetString(98195734)
 
-        Dim file As System.IO.StreamReader = System.IO.File.OpenText(shipfile)
+        Dim file As System.IO.StreamReader = System.IO.File.OpenText(listFile)
 
         pData = file.ReadLine()
 
@@ -163,9 +163,9 @@ Public NotInheritable Class MappackList
             Kill(AppPaths.appPath & StringTable.GetString(98195734))
         End If
 
-        Dim shipfile As String = AppPaths.appPath & StringTable.GetString(98195734)
+        Dim listFile As String = AppPaths.appPath & StringTable.GetString(98195734)
 
-        Dim file As System.IO.StreamWriter = System.IO.File.CreateText(shipfile)
+        Dim file As System.IO.StreamWriter = System.IO.File.CreateText(listFile)
 
         For i = 0 To UBound(_entries)
             If _entries(i) <> String.Empty Then
