@@ -15,13 +15,13 @@ Public Module AppPaths
     End Property
 
     ''' <summary>The folder of the program's data, with a trailing separator: the program's folder</summary>
-    Public Function sDataPath() As String
+    Public Function DataPath() As String
         Return appPath
     End Function
 
     ''' <summary>The list of the files frmFixBadFiles checks, separated by "|"; each has its MD5 in downloads\name.md5</summary>
-    Public Function LPath() As String
-        Return sDataPath() & "downloads\filelist.txt"
+    Public Function FileListPath() As String
+        Return DataPath() & "downloads\filelist.txt"
     End Function
 
     ''' <summary>Clears a file's attributes (read-only and the like) so it can be replaced; a missing file is left alone</summary>

@@ -37,8 +37,8 @@ Public Module AppState
         GameMonitor = New GameProcessMonitor()
         ' The game's folder as "Fix registry" or the game download last recorded it (they set it again).
         Dim locator As New GameLocator
-        installIsBasic = Not locator.getValue()
-        If locator.getValue() Then installDir = locator.fullPath()
+        installIsBasic = Not locator.HasGamePath()
+        If locator.HasGamePath() Then installDir = locator.GetGamePath()
     End Sub
 
     Public Sub Connect(ByVal connection As ServerConnection)

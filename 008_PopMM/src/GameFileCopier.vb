@@ -157,8 +157,8 @@ cleaninstall:
         AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "PZ", "configversion", 9)
         AppState.RegistryStore.WriteValue(dn.LogLevel.BackOptions, "GPDB", "steamvalve", "http://www.gamepressdb.com/product/Project-Zomboid")
         Dim locator As New GameLocator
-        If locator.getValue() Then
-            AppState.installDir = locator.fullPath()
+        If locator.HasGamePath() Then
+            AppState.installDir = locator.GetGamePath()
             AppState.installIsBasic = False
         Else
             AppState.installDir = String.Empty

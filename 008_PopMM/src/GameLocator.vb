@@ -9,13 +9,13 @@ Public Class GameLocator
     End Sub
 
     ''' <summary>True when a path is recorded and its folder exists</summary>
-    Public Function getValue() As Boolean
+    Public Function HasGamePath() As Boolean
         Return Not String.IsNullOrEmpty(_path) AndAlso IO.Directory.Exists(_path)
     End Function
 
     ''' <summary>The game's folder as recorded, ending in this system's separator (under Mono no process starts in a
     ''' folder whose name ends in the recorded "\")</summary>
-    Public Function fullPath() As String
+    Public Function GetGamePath() As String
         Return _path.TrimEnd("\"c) & IO.Path.DirectorySeparatorChar
     End Function
 End Class

@@ -7,7 +7,7 @@ Public Class frmFixBadFiles
         Dim IsCorrupt As Boolean
     End Structure
 
-    Dim Md5Folder$ = AppPaths.sDataPath() & "downloads\"
+    Dim Md5Folder$ = AppPaths.DataPath() & "downloads\"
     Dim arcFile() As String
     Dim FileMD5() As FileEntry, LocalMD5() As FileEntry
     Dim Cancel As Boolean
@@ -21,7 +21,7 @@ Public Class frmFixBadFiles
         Dim s As StreamReader
         Dim d As TokenReader
 
-        s = File.OpenText(LPath())
+        s = File.OpenText(FileListPath())
         d = New TokenReader(s.ReadToEnd, "|")
         s.Close()
         lbState.Text = "Building list"

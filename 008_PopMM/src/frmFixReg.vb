@@ -43,8 +43,8 @@ Public Class frmFixReg
         ' installDir is empty and installIsBasic is True.
         Dim rg As New GameLocator()
 
-        If rg.getValue() Then
-            AppState.installDir = rg.fullPath()
+        If rg.HasGamePath() Then
+            AppState.installDir = rg.GetGamePath()
             AppState.installIsBasic = False
         Else
             AppState.installDir = String.Empty
