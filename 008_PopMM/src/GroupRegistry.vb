@@ -6,7 +6,7 @@ Public Class GroupRegistry
     ''' <summary>
     ''' Entries become Nothing when groups are removed. An array index is not a group ID.
     ''' </summary>
-    Private _clients() As SlotGroup
+    Private _groups() As SlotGroup
     Private _nextGroupNumber As Integer
     Private _strDebugName As String
 
@@ -20,7 +20,7 @@ Public Class GroupRegistry
     Public Sub New()
         Me._strDebugName = StringTable.GetString(98200081)
         ' ReDim with an upper bound of 10 gives 11 entries, indices 0 to 10.
-        ReDim Me._clients(10)
+        ReDim Me._groups(10)
     End Sub
 
     Friend Sub RaiseGroupAdded(ByRef group As SlotGroup)
@@ -43,7 +43,7 @@ Public Class GroupRegistry
     Public Function GetGroups() As SlotGroup()
         ' This returns the array itself, not a copy, with its Nothing gaps. Callers must skip
         ' Nothing entries, and any change they make affects the registry.
-        Return Me._clients
+        Return Me._groups
     End Function
 
     ''' <summary>
@@ -55,9 +55,9 @@ Public Class GroupRegistry
         AppState.Log.WriteLogEvent(StringTable.GetString(98200149) & groupId & StringTable.GetString(98198846), _strDebugName, True)
         ' Only the first group with this ID is cleared. The array never shrinks, and the gap is
         ' reused by GetFirstEmpty.
-        For index As Integer = 0 To UBound(_clients)
-            If _clients(index) IsNot Nothing AndAlso _clients(index).GetGroupId() = groupId Then
-                _clients(index) = Nothing
+        For index As Integer = 0 To UBound(_groups)
+            If _groups(index) IsNot Nothing AndAlso _groups(index).GetGroupId() = groupId Then
+                _groups(index) = Nothing
                 AppState.Log.WriteLogEvent(StringTable.GetString(98200487), _strDebugName, True)
                 Return True
             End If
@@ -74,7 +74,7 @@ Public Class GroupRegistry
     Public Sub RemoveItemFromAll(ByVal itemId As Integer, ByVal flag As Boolean)
         AppState.Log.WriteLogEvent(StringTable.GetString(98200473) & itemId & StringTable.GetString(98199536) & flag & StringTable.GetString(98198846), String.Empty, False)
         Dim clientGroup As SlotGroup
-        For Each clientGroup In Me._clients
+        For Each clientGroup In Me._groups
             ' And binds tighter than Or, so this reads: not started, or started while there is no
             ' host. Neither operator short-circuits, so GetHost is called for every non-Nothing
             ' group.
@@ -87,7 +87,7 @@ Public Class GroupRegistry
     Public Function FindGroup(ByVal groupId As Integer) As SlotGroup
         AppState.Log.WriteLogEvent(StringTable.GetString(98200567) & groupId & StringTable.GetString(98198846), _strDebugName, True)
         Dim clientGroup As SlotGroup
-        For Each clientGroup In Me._clients
+        For Each clientGroup In Me._groups
             If clientGroup IsNot Nothing AndAlso clientGroup.GetGroupId() = groupId Then
                 Return clientGroup
             End If
@@ -120,8 +120,8 @@ Public Class GroupRegistry
         AppState.Log.WriteLogEvent(StringTable.GetString(98200530) & slotCount & StringTable.GetString(98199536) & label & StringTable.GetString(98199536) & character.GetName() & StringTable.GetString(98199536) & groupId & StringTable.GetString(98198846), _strDebugName, True)
         ' Gaps left by RemoveGroup are filled before the array grows.
         index = GetFirstEmpty()
-        Me._clients(index) = New SlotGroup(Me, groupId, slotCount, label, character)
-        Return Me._clients(index)
+        Me._groups(index) = New SlotGroup(Me, groupId, slotCount, label, character)
+        Return Me._groups(index)
     End Function
 
     ''' <summary>
@@ -131,7 +131,7 @@ Public Class GroupRegistry
     Public Function FindGroupIdForItem(ByVal itemId As Integer) As Integer
         AppState.Log.WriteLogEvent(StringTable.GetString(98200106) & itemId & StringTable.GetString(98198846), _strDebugName, True)
         Dim clientGroup As SlotGroup
-        For Each clientGroup In Me._clients
+        For Each clientGroup In Me._groups
             ' The first group in array order that holds the character wins, including a group
             ' where the character is the owner.
             If clientGroup IsNot Nothing AndAlso clientGroup.ContainsItem(itemId) Then
@@ -147,14 +147,14 @@ Public Class GroupRegistry
     ''' <returns>The first free index.</returns>
     Private Function GetFirstEmpty() As Integer
         AppState.Log.WriteLogEvent(StringTable.GetString(98200356), _strDebugName, True)
-        For index As Integer = 0 To UBound(_clients)
-            If _clients(index) Is Nothing Then
+        For index As Integer = 0 To UBound(_groups)
+            If _groups(index) Is Nothing Then
                 Return index
             End If
         Next
         ' The array grows by 10 and the search runs again. With 11 full entries it grows to 21 and
         ' returns 11.
-        ReDim Preserve _clients(UBound(_clients) + 10)
+        ReDim Preserve _groups(UBound(_groups) + 10)
         Return GetFirstEmpty()
     End Function
 
@@ -169,7 +169,7 @@ Public Class GroupRegistry
         Dim retVal() As SlotGroup = Nothing
         Dim selected As Integer = -1
 
-        For Each temp In Me._clients
+        For Each temp In Me._groups
             If temp Is Nothing Then
                 Continue For
             Else
