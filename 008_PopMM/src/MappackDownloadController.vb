@@ -10,8 +10,8 @@ Public NotInheritable Class MappackDownloadController
 
     Private WithEvents _downloader As AsyncDownloader
     Private WithEvents M_MapDownloader As AsyncDownloader
-    Private WithEvents mMappackDL As FileDownloader
-    Private WithEvents S_MappackDL As FileDownloader
+    Private WithEvents _queueDownloader As FileDownloader
+    Private WithEvents _singleDownloader As FileDownloader
 
     Private _active As Boolean
     Private _extractor As ArchiveExtractor
@@ -65,15 +65,15 @@ Public NotInheritable Class MappackDownloadController
     Public Sub DownloadNext()
         ' The index moves before the read, so the first call after queuing takes _queue(1).
         _queueIndex += 1
-        mMappackDL = New FileDownloader()
+        _queueDownloader = New FileDownloader()
         If _queue(_queueIndex) IsNot Nothing Then
-            mMappackDL._sourceUrl = StringTable.GetString(98196386) & _queue(_queueIndex)
+            _queueDownloader._sourceUrl = StringTable.GetString(98196386) & _queue(_queueIndex)
             AppGlobals.Forms().MappackListForm().MPStatus.Text = StringTable.GetString(98196365) & _queue(_queueIndex)
             AppGlobals.Forms().MappackListForm().MPDownloadBar.Value = 0
             ' Every pack goes to the same temporary path, so each must be extracted and deleted
             ' before the next download starts.
-            mMappackDL._destinationPath = AppPaths.appPath & StringTable.GetString(98196449)
-            mMappackDL.DownloadWithProgress()
+            _queueDownloader._destinationPath = AppPaths.appPath & StringTable.GetString(98196449)
+            _queueDownloader.DownloadWithProgress()
         End If
     End Sub
 
@@ -85,36 +85,36 @@ Public NotInheritable Class MappackDownloadController
             If _items(i).Key = key Then
                 _queueIndex = 1
                 _queueCount = 1
-                S_MappackDL = New FileDownloader()
-                S_MappackDL._sourceUrl = StringTable.GetString(98196386) & _items(i).Name
-                S_MappackDL._destinationPath = AppPaths.appPath & StringTable.GetString(98196449)
-                S_MappackDL.DownloadWithProgress()
+                _singleDownloader = New FileDownloader()
+                _singleDownloader._sourceUrl = StringTable.GetString(98196386) & _items(i).Name
+                _singleDownloader._destinationPath = AppPaths.appPath & StringTable.GetString(98196449)
+                _singleDownloader.DownloadWithProgress()
                 Exit For
             End If
         Next
     End Sub
 
-    Private Sub SetQueueMaximum(ByVal e As Long) Handles mMappackDL.StartingDownload
+    Private Sub SetQueueMaximum(ByVal e As Long) Handles _queueDownloader.StartingDownload
         ' CInt throws an OverflowException for sizes above 2,147,483,647 bytes.
         AppGlobals.Forms().MappackListForm().MPDownloadBar.Maximum = CInt(e)
     End Sub
 
-    Private Sub SetQueueProgress(ByVal e As Long) Handles mMappackDL.ProgressChanged
+    Private Sub SetQueueProgress(ByVal e As Long) Handles _queueDownloader.ProgressChanged
         AppGlobals.Forms().MappackListForm().MPDownloadBar.Value = CInt(e)
         ' Lets the form repaint the progress bar between updates.
         Application.DoEvents()
     End Sub
 
-    Private Sub SetSingleMaximum(ByVal e As Long) Handles S_MappackDL.StartingDownload
+    Private Sub SetSingleMaximum(ByVal e As Long) Handles _singleDownloader.StartingDownload
         AppGlobals.Forms().MappackDownloadForm().DownloadProgress.Max = CInt(e)
     End Sub
 
-    Private Sub SetSingleProgress(ByVal e As Long) Handles S_MappackDL.ProgressChanged
+    Private Sub SetSingleProgress(ByVal e As Long) Handles _singleDownloader.ProgressChanged
         AppGlobals.Forms().MappackDownloadForm().DownloadProgress.Value = CInt(e)
         Application.DoEvents()
     End Sub
 
-    Private Sub OnSingleCompleted() Handles S_MappackDL.DownloadCompleted
+    Private Sub OnSingleCompleted() Handles _singleDownloader.DownloadCompleted
         ' Extract first, then delete the temporary file that the next download will reuse.
         ExtractPack(AppPaths.appPath & StringTable.GetString(98196449))
         If File.Exists(AppPaths.appPath & StringTable.GetString(98196449)) Then
@@ -136,7 +136,7 @@ Public NotInheritable Class MappackDownloadController
         AppState.GetConnection().CheckMappack(group.GetMappackCrc())
     End Sub
 
-    Private Sub OnQueueCompleted() Handles mMappackDL.DownloadCompleted
+    Private Sub OnQueueCompleted() Handles _queueDownloader.DownloadCompleted
         ExtractPack(AppPaths.appPath & StringTable.GetString(98196449))
         Kill(AppPaths.appPath & StringTable.GetString(98196449))
 
