@@ -15,7 +15,7 @@ Public NotInheritable Class LineStore
     ''' Indexes run from 0 to 1500. A file with more fields makes Load hit the array bound and show
     ''' its error message.
     ''' </summary>
-    Private myScripts(1500) As String
+    Private myFields(1500) As String
     Private myCount As Integer = 0
 
     Public Function GetLine(ByVal offset As Long) As String
@@ -61,7 +61,7 @@ Public NotInheritable Class LineStore
                         ' character plus the two end-of-field zeros written by Save. An empty
                         ' field has only its two zeros, so the closing zero stands for the zero
                         ' after a character and two more zeros close the next field.
-                        myScripts(myItem) = myStringBuilder.ToString
+                        myFields(myItem) = myStringBuilder.ToString
                         myStringBuilder.Remove(0, myStringBuilder.Length)
                         myLastbyte = -1
 
@@ -100,7 +100,7 @@ Public NotInheritable Class LineStore
     ''' index must be 0 to 1500. Fields above the last index found by Load are not written by Save.
     ''' </summary>
     Public Sub SetLine(ByVal index As Integer, ByVal value As String)
-        myScripts(index) = value
+        myFields(index) = value
     End Sub
 
     Public Sub Save()
@@ -138,10 +138,10 @@ Public NotInheritable Class LineStore
                 myBuffByte = 0
 
                 For nIndex = 0 To myCount
-                    For nIndex2 = 0 To Len(myScripts(nIndex)) - 1
+                    For nIndex2 = 0 To Len(myFields(nIndex)) - 1
                         ' Example: "AB" is written as 41 00 42 00, and then 00 00 closes the
                         ' field.
-                        myByte = Asc(myScripts(nIndex)(nIndex2))
+                        myByte = Asc(myFields(nIndex)(nIndex2))
                         myBW.Write(myByte)
                         myBW.Write(myBuffByte)
                     Next
