@@ -109,15 +109,15 @@ Public NotInheritable Class FileDownloader
             ' howBig counts kilobytes, and each unit threshold is tested against it. For example,
             ' 5,242,880 bytes gives 5120, which is under 1,000,000, so it returns "5 MB". Counts
             ' of 10,000,000 KB or more fall through to Nothing.
-            Dim howBig As Double = CDbl(bytecount / kbyte)
+            Dim howBig As Double = bytecount / kbyte
             If howBig < 1000 Then
-                Return (CDbl(bytecount / kbyte)).ToString("#0.##") + " KB"
+                Return (bytecount / kbyte).ToString("#0.##") + " KB"
             End If
             If howBig < 1000000 Then
-                Return (CDbl(bytecount / mbyte)).ToString("#0.##") + " MB"
+                Return (bytecount / mbyte).ToString("#0.##") + " MB"
             End If
             If howBig < 10000000 Then
-                Return (CDbl(bytecount / mbyte / kbyte)).ToString("#0.##") + " GB"
+                Return (bytecount / mbyte / kbyte).ToString("#0.##") + " GB"
             End If
 
         Catch ex As Exception

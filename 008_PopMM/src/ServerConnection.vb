@@ -603,8 +603,8 @@ Partial Public NotInheritable Class ServerConnection
   Public Sub ApplyGameCommand(ByVal value As Long, ByVal kind As MapSetup.MapAction, ByVal amount As Integer, ByVal flag As Boolean, ByVal data As String)
     ' CurrentAction is set before BeginMapAction, so it already holds the kind while that call
     ' runs.
-    MapSetup.CurrentAction = CType(kind, MapSetup.MapAction)
-    MapSetup.BeginMapAction(value, CType(kind, MapSetup.MapAction), amount, flag, data)
+    MapSetup.CurrentAction = kind
+    MapSetup.BeginMapAction(value, kind, amount, flag, data)
   End Sub
 
   Public Sub ShowHelp()
@@ -798,10 +798,8 @@ Partial Public NotInheritable Class ServerConnection
   End Sub
 
   Public Sub SendTableFlags(ByVal optionKind As TableOption, ByVal enabled As Boolean, ByVal locked As Boolean, ByVal value As String)
-    Dim tableID As Integer
     Dim m As New Packet(PacketType.GameOption, "")
-    tableID = State
-    m.AddArgument(tableID)
+    m.AddArgument(State)
     m.AddArgument(CInt(optionKind))
     ' Both flags go out as -1 or 0. ApplyGameOption on the receiving side treats any nonzero value
     ' as True.
