@@ -30,12 +30,12 @@ Public NotInheritable Class GameProcessMonitor
         End If
     End Sub
 
-    Public Function GetProfileIndex() As Integer
+    Public Function GetTableId() As Integer
         Return _group.GetGroupId()
     End Function
 
-    Public Sub SelectProfile(ByVal e As Integer)
-        _group = AppState.GetConnection().GameManager.FindGroup(e)
+    Public Sub SelectTable(ByVal tableId As Integer)
+        _group = AppState.GetConnection().GameManager.FindGroup(tableId)
     End Sub
 
     Public Function FindGameProcess() As Process
@@ -104,8 +104,8 @@ Public NotInheritable Class GameProcessMonitor
     End Sub
 
     ''' <summary>
-    ''' Set by SelectProfile. GetProfileIndex, UpdateSlots and EndMonitoring use it, so
-    ''' SelectProfile must run before the game ends.
+    ''' Set by SelectTable. GetTableId, UpdateSlots and EndMonitoring use it, so
+    ''' SelectTable must run before the game ends.
     ''' </summary>
     Dim _group As SlotGroup	'table which has launched the game
 
@@ -179,7 +179,7 @@ Public NotInheritable Class GameProcessMonitor
                 AppState.Patcher.RestoreBackups()
             End If
 
-            Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(GetProfileIndex())
+            Dim group As SlotGroup = AppState.GetConnection().GameManager.FindGroup(GetTableId())
             group.SetStarted(False)
             group.SetExpanded(False)
             If group.GetOpen() = False Then

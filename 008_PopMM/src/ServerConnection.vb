@@ -1144,7 +1144,7 @@ Partial Public NotInheritable Class ServerConnection
       AppState.Cards.Apply()
     End If
 
-    AppState.GameMonitor.SelectProfile(State)
+    AppState.GameMonitor.SelectTable(State)
     ' The game is launched only when no game process is found; otherwise only a notice is written.
     If AppState.GameMonitor.FindGameProcess() Is Nothing Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
@@ -1176,7 +1176,7 @@ Partial Public NotInheritable Class ServerConnection
       AppState.Cards.Apply()
     End If
 
-    AppState.GameMonitor.SelectProfile(State)
+    AppState.GameMonitor.SelectTable(State)
     ' Unlike startGame, nothing is written when a game process is already found.
     If AppState.GameMonitor.FindGameProcess() Is Nothing Then
       RoomManager.GetRoom(CurrentTab, False).AppendText( _
