@@ -108,10 +108,10 @@ Partial Public NotInheritable Class PatchManager
     End Function
 
     ''' <summary>
-    ''' Only the first manifest entry whose content equals e is applied. If none matches, no files
+    ''' Only the first manifest entry whose content equals mappackCrc is applied. If none matches, no files
     ''' or lines change.
     ''' </summary>
-    Public Function ApplyEntry(ByVal e As String) As Boolean
+    Public Function ApplyEntry(ByVal mappackCrc As String) As Boolean
         Dim result As Boolean
 
         ' Loaded before editing so SetLine changes apply on top of the current lines and Save
@@ -119,7 +119,7 @@ Partial Public NotInheritable Class PatchManager
         _lines.Load()
 
         For Each entry As MappackEntry In Manifest._entries
-            If entry.LoadContent(False) = e Then
+            If entry.LoadContent(False) = mappackCrc Then
 
                 ' Cleared so a campaign with fewer missions keeps nothing from the one applied
                 ' before.
@@ -245,18 +245,18 @@ Partial Public NotInheritable Class PatchManager
         Return result
     End Function
 
-    Public Function HasEntry(ByVal e As String) As Boolean
+    Public Function HasEntry(ByVal mappackCrc As String) As Boolean
         For Each entry As MappackEntry In Manifest._entries
-            If entry.LoadContent(False) = e Then Return True
+            If entry.LoadContent(False) = mappackCrc Then Return True
         Next
 
         Return False
     End Function
 
-    Public Function GetEntryName(ByVal e As String) As String
+    Public Function GetEntryName(ByVal mappackCrc As String) As String
         For Each entry As MappackEntry In Manifest._entries
             ' The first match wins, and bb.qx is returned when nothing matches.
-            If entry.LoadContent(False) = e Then Return entry.BaseName()
+            If entry.LoadContent(False) = mappackCrc Then Return entry.BaseName()
         Next
 
         Return bb.qx
@@ -266,18 +266,18 @@ Partial Public NotInheritable Class PatchManager
     ''' _isSyncing blocks re-entry, because DoEvents lets UI events run mid-loop and they could call
     ''' SyncFiles again. The bar and _progress both count files added.
     ''' </summary>
-    Public Sub SyncFiles(ByRef e As MMProgressBar)
+    Public Sub SyncFiles(ByRef progressBar As MMProgressBar)
         If _isSyncing = False Then
             _isSyncing = True
             AppState.Log.WriteLogEvent("CoDManager: Calculating total size of campaigns", bf.pf, False)
             Dim files As New FileEnumerator(GetBasePath(), bb.ra)
-            e.Value = 0
-            e.Max = files.Count()
+            progressBar.Value = 0
+            progressBar.Max = files.Count()
             SetProgress(0) 'reset
 
             While files.HasNext()
                 Manifest.Add(New MappackEntry(files.NextFile(False)))
-                e.Value += 1
+                progressBar.Value += 1
                 Application.DoEvents()
                 SetProgress(GetProgress() + 1)
             End While
@@ -290,17 +290,17 @@ Partial Public NotInheritable Class PatchManager
     ''' Returns the text after the last bb.rc. With none present, lastSlash stays 0 and the whole
     ''' string comes back, and a trailing bb.rc gives an empty string.
     ''' </summary>
-    Public Function GetFileName(ByVal e As String) As String
+    Public Function GetFileName(ByVal path As String) As String
         Dim result As String
 
         'get the index of the last slash so the path can be extracted
         Dim lastSlash As Long = 0
-        For i As Long = 1 To Len(e)
-            If Mid(e, i, 1) = bb.rc Then lastSlash = i
+        For i As Long = 1 To Len(path)
+            If Mid(path, i, 1) = bb.rc Then lastSlash = i
         Next
 
         'extract path
-        result = Mid(e, lastSlash + 1)
+        result = Mid(path, lastSlash + 1)
         Return result
     End Function
 
