@@ -6,7 +6,7 @@ Imports System.IO
 ''' </summary>
 Public NotInheritable Class SkinEditor
     ''' <summary>
-    ''' Field initialisers run before the body of New, so BasePath is already set when LoadPages
+    ''' Field initialisers run before the body of New, so BasePath is already set when LoadSkinList
     ''' uses it. Each skin file path is BasePath, then the skin name, then a fixed suffix.
     ''' </summary>
     Public BasePath As String = AppPaths.GetAppPath() & StringTable.GetString(98183863)
@@ -14,7 +14,7 @@ Public NotInheritable Class SkinEditor
     Dim backgroundImg As Image
     Dim tileImg As Image
 
-    Public PageNames As ArrayList
+    Public SkinNames As ArrayList
     ''' <summary>
     ''' Channels are stored as Single but treated as whole numbers from 0 to 255 whenever they
     ''' become a Color.
@@ -33,16 +33,16 @@ Public NotInheritable Class SkinEditor
     Public TextColor, BorderColor, HoverColor, DisabledColor, AccentColor, SeparatorColor As RgbColor
 
     Public Sub New()
-        LoadPages()
+        LoadSkinList()
     End Sub
 
     ''' <summary>
-    ''' Rebuilds PageNames and SkinList.Items from the same tokens in the same order, so an index in
+    ''' Rebuilds SkinNames and SkinList.Items from the same tokens in the same order, so an index in
     ''' one matches the same index in the other. A name listed twice is added twice. Calling this
     ''' again replaces both lists rather than appending.
     ''' </summary>
-    Public Sub LoadPages()
-        PageNames = New ArrayList
+    Public Sub LoadSkinList()
+        SkinNames = New ArrayList
         Dim reader As New StreamReader(BasePath & StringTable.GetString(98184973))
         Dim tokens As New TokenReader(reader.ReadToEnd, StringTable.GetString(98197526))
         ' ReadToEnd has already taken the whole text, so the reader can be closed before the
@@ -50,9 +50,9 @@ Public NotInheritable Class SkinEditor
         reader.Close()
         AppGlobals.Forms.MainForm.SK_Lstskins.Items.Clear()
         While tokens.HasMore
-            Dim pageName As String = tokens.Next
-            PageNames.Add(pageName)
-            AppGlobals.Forms.MainForm.SK_Lstskins.Items.Add(pageName)
+            Dim skinName As String = tokens.Next
+            SkinNames.Add(skinName)
+            AppGlobals.Forms.MainForm.SK_Lstskins.Items.Add(skinName)
         End While
     End Sub
     Public Sub ApplyTheme(ByVal skinName As String)

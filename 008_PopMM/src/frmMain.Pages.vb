@@ -207,7 +207,7 @@ Partial Public Class frmMain
 
     ''' <summary>Choosing a skin applies it at once and keeps it for the next start</summary>
     Private Sub OnSkinChosen(ByVal sender As Object, ByVal e As EventArgs) Handles SK_Lstskins.SelectedIndexChanged
-        ' LoadPages empties the list, and LoadSettings marks the skin already applied.
+        ' LoadSkinList empties the list, and LoadSettings marks the skin already applied.
         If SK_Lstskins.SelectedIndex < 0 OrElse SK_Lstskins.SelectedItem = AppState.ThemeName Then Exit Sub
         AppState.ThemeName = SK_Lstskins.SelectedItem
         AppState.Images.ApplyTheme(AppState.ThemeName)
@@ -215,7 +215,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub OnSkinsRefreshClick(ByVal sender As Object, ByVal e As EventArgs) Handles SK_Refresh.Click
-        AppState.Images.LoadPages()
+        AppState.Images.LoadSkinList()
     End Sub
 
     Private Sub OnColorChosen(ByVal sender As Object, ByVal e As EventArgs) Handles lstOfColors.SelectedIndexChanged

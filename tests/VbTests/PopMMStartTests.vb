@@ -21,7 +21,7 @@ Public Class PopMMStartTests
         login.Show()
         Try
             Assert.Equal("tester", login.Controls.Find("txtUserName", True)(0).Text)
-            Assert.Contains("Default", AppState.Images.PageNames.ToArray())
+            Assert.Contains("Default", AppState.Images.SkinNames.ToArray())
             Assert.Equal(Color.FromArgb(28, 55, 64).ToArgb(), AppGlobals.Forms.MainForm.BackColor.ToArgb())
             ' Without a proxy the server list's address (a hidden string) fails, and the form offers to load again.
             Dim comment As Control = login.Controls.Find("lblComment", True)(0)
