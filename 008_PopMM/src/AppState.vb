@@ -21,7 +21,7 @@ Public Module AppState
     ''' <summary>Checks the program's files (frmFixBadFiles)</summary>
     Public MD5 As New Md5Calculator
     ''' <summary>The points listener (port 7589); what it receives is shown by frmPointsDat</summary>
-    Public Connection As New SocketServer
+    Public PointsListener As New SocketServer
     ''' <summary>The chat word filter, the users whose chat is dropped, the taskbar flash and the game's watcher</summary>
     Public ChatFilter As New WordFilter
     Public IgnoreList As New List(Of String)

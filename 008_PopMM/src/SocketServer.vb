@@ -4,7 +4,7 @@
 Public Class SocketServer
     Private WithEvents SckPoints As MSWinsockLib.Winsock
     Private WithEvents sckPoints2 As MSWinsockLib.Winsock
-    ''' <summary>What the listener received, each arrival followed by a terminator (AppState.Connection's is shown by frmPointsDat)</summary>
+    ''' <summary>What the listener received, each arrival followed by a terminator (AppState.PointsListener's is shown by frmPointsDat)</summary>
     Public ReceivedData As String
 
     Public Sub New()
@@ -47,7 +47,7 @@ Public Class SocketServer
             End If
         Next
         ' Each arrival is appended to ReceivedData, followed by a terminator.
-        AppState.Connection.ReceivedData = AppState.Connection.ReceivedData & text & StringTable.GetString(98197526)
+        AppState.PointsListener.ReceivedData = AppState.PointsListener.ReceivedData & text & StringTable.GetString(98197526)
         ' A reply is sent after every arrival.
         sckPoints2.SendData(StringTable.GetString(98202761))
     End Sub

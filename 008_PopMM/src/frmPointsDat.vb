@@ -3,9 +3,9 @@
 ''' </summary>
 Public Class frmPointsDat
 
-    ''' <summary>Shows what the points listener (AppState.Connection) has received so far</summary>
+    ''' <summary>Shows what the points listener (AppState.PointsListener) has received so far</summary>
     Private Sub ShowReceivedData(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
-        If Visible Then PointsTextBox.Text = AppState.Connection.ReceivedData
+        If Visible Then PointsTextBox.Text = AppState.PointsListener.ReceivedData
     End Sub
 
 End Class

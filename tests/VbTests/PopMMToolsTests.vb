@@ -178,7 +178,7 @@ Public Class PopMMToolsTests
         ' The program's listener, made again on this thread, which the main form gives its WinForms context (the
         ' program makes it on its UI thread).
         Dim main As frmMain = AppGlobals.Forms.MainForm
-        AppState.Connection.StopListening()
+        AppState.PointsListener.StopListening()
         ' The port is the program's own: another PopMM (or test run) on this machine may hold it for a while.
         Pump(Function()
                  Try
@@ -193,7 +193,7 @@ Public Class PopMMToolsTests
         ' The socket raises its events on the thread that made it under a WinForms context, as the program's UI thread.
         Dim previous As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        AppState.Connection = New SocketServer()
+        AppState.PointsListener = New SocketServer()
         Threading.SynchronizationContext.SetSynchronizationContext(previous)
         Using client As New TcpClient("127.0.0.1", 7589)
             client.GetStream().Write(Text.Encoding.ASCII.GetBytes("points 12"), 0, 9)
@@ -202,7 +202,7 @@ Public Class PopMMToolsTests
             client.GetStream().Read(reply, 0, reply.Length)
             Assert.Equal(StringTable.GetString(98202761), Text.Encoding.ASCII.GetString(reply))
         End Using
-        Assert.Equal("points 12" & StringTable.GetString(98197526), AppState.Connection.ReceivedData)
+        Assert.Equal("points 12" & StringTable.GetString(98197526), AppState.PointsListener.ReceivedData)
         Using form As frmPointsDat = OpenWith(Of frmPointsDat)("MmButton4")
             Assert.Equal("points 12" & StringTable.GetString(98197526), DirectCast(Part(form, "PointsTextBox"), TextBox).Text)
         End Using
