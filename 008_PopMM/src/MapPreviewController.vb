@@ -2,7 +2,7 @@ Public NotInheritable Class MapPreviewController
 
 #Region "Class Members"
 
-    Private myIniParse As ArchiveIndex
+    Private myArchive As ArchiveIndex
     ''' <summary>
     ''' Used from index 1 to maxmaps; index 0 is never filled.
     ''' </summary>
@@ -24,7 +24,7 @@ Public NotInheritable Class MapPreviewController
 #Region "Constructors"
     Public Sub New()
 
-        myIniParse = New ArchiveIndex
+        myArchive = New ArchiveIndex
 
     End Sub
 #End Region
@@ -54,9 +54,9 @@ Public NotInheritable Class MapPreviewController
         myLoadedCurrentPack = NewMapPack
 
         ' The pack's infoext.txt is extracted to the Temp folder and read whole before parsing.
-        myIniParse.Load(AppState.Patcher.GetBasePath() & NewMapPack)
+        myArchive.Load(AppState.Patcher.GetBasePath() & NewMapPack)
 
-        myIniParse.ExtractFile( _
+        myArchive.ExtractFile( _
                   "infoext.txt", _
                   AppPaths.appPath & "Temp\infoext.txt")
 
@@ -99,13 +99,13 @@ Public NotInheritable Class MapPreviewController
     ' Description: Extracts and previews the map at a given index
     Public Sub LoadMap(ByVal index As Integer)
         ' Load the map pack
-        myIniParse.Load( _
+        myArchive.Load( _
                   AppState.Patcher.GetBasePath() & myLoadedCurrentPack)
 
         ' Extract the map files
-        myIniParse.ExtractFile(mapcol(index).MapFile, AppPaths.appPath & StringTable.GetString(98182842))
+        myArchive.ExtractFile(mapcol(index).MapFile, AppPaths.appPath & StringTable.GetString(98182842))
         ' mapcol is 1-based, so index must be a lstMaps position plus 1.
-        myIniParse.ExtractFile(mapcol(index).ImageFile, AppPaths.appPath & StringTable.GetString(98182811))
+        myArchive.ExtractFile(mapcol(index).ImageFile, AppPaths.appPath & StringTable.GetString(98182811))
 
         ' Add the map to the preview pane
         AppGlobals.Forms().MainForm().MapPreviewer3d.LoadModels()
