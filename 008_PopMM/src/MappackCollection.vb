@@ -27,15 +27,15 @@ Public NotInheritable Class MappackCollection
     End Sub
 
     Private Function Find(ByVal Filename As String) As MappackEntry
-        Dim ValidateItm As MappackEntry
+        Dim entry As MappackEntry
         Dim f As MappackEntry
 
         ' Only the argument is lowered, so a stored base name must already be lower case to match.
         Filename = Strings.LCase(Filename)
 
-        For Each ValidateItm In _entries
-            If ValidateItm.BaseName() = Filename Then
-                f = ValidateItm
+        For Each entry In _entries
+            If entry.BaseName() = Filename Then
+                f = entry
                 Exit For
 
             End If
@@ -46,21 +46,21 @@ Public NotInheritable Class MappackCollection
         Return f
     End Function
 
-    Public Sub Add(ByRef ValidateItm As MappackEntry)
+    Public Sub Add(ByRef entry As MappackEntry)
         If Find( _
-                           ValidateItm.BaseName()) Is Nothing Then
-            _entries.Add(ValidateItm)
+                           entry.BaseName()) Is Nothing Then
+            _entries.Add(entry)
         End If
     End Sub
 
-    Public Sub FillList(ByRef ValidateItm As Windows.Forms.ListBox)
+    Public Sub FillList(ByRef list As Windows.Forms.ListBox)
         Dim item As MappackEntry
 
         ' The list box is cleared first, so it ends with exactly the entries in insertion order.
-        ValidateItm.Items.Clear()
+        list.Items.Clear()
 
         For Each item In _entries
-            ValidateItm.Items.Add(item.BaseName())
+            list.Items.Add(item.BaseName())
         Next
 
 
