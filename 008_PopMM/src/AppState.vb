@@ -56,7 +56,7 @@ Public Module AppState
     End Sub
 
     ''' <summary>The screen position of a control's top left corner</summary>
-    Public Function goFindFunctionPoint(ByVal control As Control) As Point
+    Public Function GetScreenPosition(ByVal control As Control) As Point
         Return control.PointToScreen(Point.Empty)
     End Function
 

@@ -95,7 +95,7 @@ Public Class CGameModifiers
         ' the box. Only unchecking sends _RandomPack, as False.
         If GoMapPacks.Checked Then
             ' animated presentation of what types there are
-            Dim pt As Point = AppState.goFindFunctionPoint(GoMapPacks)
+            Dim pt As Point = AppState.GetScreenPosition(GoMapPacks)
             AppGlobals.Forms().MappacksForm.goalLeft = Me.Left + Me.Width
             AppGlobals.Forms().MappacksForm.goalTop = pt.Y
             AppGlobals.Forms().MappacksForm.StartAnimation()
